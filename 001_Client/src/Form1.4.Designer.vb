@@ -1,0 +1,4 @@
+Partial Class Form1
+    Inherits DevExpress.XtraEditors.XtraForm
+
+End Class

@@ -1,0 +1,22 @@
+using System.Reflection;
+using Microsoft.VisualBasic.ApplicationServices;
+
+namespace UpdateFile {
+    /// <summary>
+    /// Application
+    /// </summary>
+    internal class Application : System.Windows.Application {
+        /// <summary>
+        /// Application Constructor
+        /// </summary>
+        public Application() {
+        }
+
+        internal AssemblyInfo Info {
+            [System.Diagnostics.DebuggerHidden]
+            get {
+                return new AssemblyInfo(Assembly.GetExecutingAssembly());
+            }
+        }
+    }
+}

@@ -1,0 +1,188 @@
+using System;
+using System.Linq;
+using System.Windows;
+using System.Diagnostics;
+using System.IO;
+using System.Threading;
+using System.Windows.Forms;
+using System.Runtime.CompilerServices;
+using AppConfigSet;
+using Microsoft.VisualBasic.CompilerServices;
+using SevenZip;
+
+/// <summary>
+/// 文件更新处理过程内部类，主要处理对应逻辑
+/// </summary>
+namespace UpdateFile
+{
+    public class UpdateHandle
+    {
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public UpdateHandle()
+            : base()
+        {
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
+        private static void ExtractFinishedHandle(object sender, EndProgressEventArgs e)
+        {
+            try
+            {
+                File.Delete(e.FileName);
+            }
+            catch (Exception)
+            {
+            }
+            try
+            {
+                string VUpdataFileOrginPath = e.VDir + GetText(678);
+                if (!File.Exists(e.VDir + GetText(678)))
+                {
+                    string[] strFiles = Directory.GetFiles(e.VDir, GetText(718));
+                    if (strFiles.Count() > 0)
+                        VUpdataFileOrginPath = strFiles[0];
+                }
+                Process.Start(VUpdataFileOrginPath, GetText(732) + System.Windows.Forms.Application.ExecutablePath + GetText(766));
+                ProjectData.EndApp();
+            }
+            catch (Exception ex)
+            {
+                Exception fileError = ex;
+                Module1.MLog.WriteLog(GetText(772), ref fileError);
+                ProjectData.EndApp();
+            }
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
+        public static void UpdateSelfHandle_(string VSourcesFilePath)
+        {
+            try
+            {
+                Process[] _processes = Process.GetProcesses();
+                for (int i = 0; i < _processes.Length; i++)
+                {
+                    Process process = _processes[i];
+                    if (process.ProcessName.ToLower() == Path.GetFileNameWithoutExtension(VSourcesFilePath).ToLower()
+                        && process.Modules[0].FileName.ToLower() == VSourcesFilePath.ToLower())
+                    {
+                        process.Kill();
+                    }
+                }
+                File.Delete(VSourcesFilePath);
+                File.Copy(System.Windows.Forms.Application.ExecutablePath, VSourcesFilePath);
+                Process.Start(VSourcesFilePath, GetText(804) + System.Windows.Forms.Application.ExecutablePath + GetText(766));
+                ProjectData.EndApp();
+            }
+            catch (Exception ex)
+            {
+                Exception fileError = ex;
+                Module1.MLog.WriteLog(GetText(830), ref fileError);
+            }
+        }
+
+        /// <summary>
+        /// 删除对应文件
+        /// </summary>
+        /// <param name="VFilePath">文件全路径</param>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static void DeleteUpdateFile(string VFilePath)
+        {
+            string VNewPath = VFilePath == null ? null : VFilePath.Trim();
+            if (string.IsNullOrWhiteSpace(VNewPath))
+                return;
+            try
+            {
+                Process[] _processes = Process.GetProcesses();
+                for (int i = 0; i < _processes.Length; i++)
+                {
+                    Process process = _processes[i];
+                    if (process.ProcessName.ToLower() == Path.GetFileNameWithoutExtension(VNewPath).ToLower()
+                        && process.Modules[0].FileName.ToLower() == VFilePath.ToLower())
+                    {
+                        process.Kill();
+                        break;
+                    }
+                }
+                Thread.Sleep(200);
+                File.Delete(VFilePath);
+            }
+            catch (Exception ex)
+            {
+                Exception updateError = ex;
+                Module1.MLog.WriteLog(GetText(862), ref updateError);
+            }
+        }
+
+        /// <summary>
+        /// 结束占用对应文件的进程
+        /// </summary>
+        /// <param name="VFilePath">文件全路径</param>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static void KillFileProcess(string VFilePath)
+        {
+            try
+            {
+                Process[] _processes = Process.GetProcesses();
+                for (int i = 0; i < _processes.Length; i++)
+                {
+                    Process process = _processes[i];
+                    if (process.ProcessName.ToLower() == Path.GetFileNameWithoutExtension(VFilePath).ToLower()
+                        && process.Modules[0].FileName.ToLower() == VFilePath.ToLower())
+                    {
+                        process.Kill();
+                        break;
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                Exception updateError = ex;
+                Module1.MLog.WriteLog(GetText(862), ref updateError);
+            }
+        }
+
+        /// <summary>
+        /// 获取对应的下载文件地址
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static string GetDownFileAddress(string VUrl)
+        {
+            string downUrl = VUrl;
+            if (downUrl.ToLower().IndexOf(GetText(894)) > -1 || downUrl.ToLower().IndexOf(GetText(912)) > -1)
+                return downUrl;
+            if (!string.IsNullOrWhiteSpace(downUrl) && downUrl.Substring(0, 1) != GetText(122))
+                downUrl = GetText(122) + downUrl;
+            string sReturnUrl = Module1.MUpdateConfig.BassUri + Module1.MUpdateConfig.UpdateToke + downUrl;
+            return sReturnUrl;
+        }
+
+        /// <summary>
+        /// 老版本更新方式
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
+        public static void OldV10()
+        {
+            string VUrl = System.Windows.Forms.Application.StartupPath + GetText(932);
+            KillFileProcess(VUrl);
+            try
+            {
+                Thread.Sleep(100);
+                File.Delete(VUrl);
+                File.Copy(System.Windows.Forms.Application.ExecutablePath, VUrl);
+                Process.Start(VUrl, GetText(804) + System.Windows.Forms.Application.ExecutablePath + GetText(766));
+                ProjectData.EndApp();
+            }
+            catch (Exception ex)
+            {
+                Exception oldError = ex;
+                Module1.MLog.WriteLog(GetText(958), ref oldError);
+            }
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static string GetText(int index)
+        {
+            return (string)vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(index);
+        }
+    }
+}
