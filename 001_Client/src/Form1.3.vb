@@ -92,13 +92,14 @@ Partial Public Class Form1
         ProcessPendingEvents()
 
         For rowIndex As Integer = 0 To GetRowCount(GetGridView1(Me)) - 1
-            If IsGroupRow2(GetGridView1(Me), rowIndex) Then
+            Dim rowHandle As Integer = GetGridView1(Me).GetVisibleRowHandle(rowIndex)
+            If IsGroupRow2(GetGridView1(Me), rowHandle) Then
                 Continue For
             End If
 
             Dim handleInfo As New VVideoHandeInfo()
             With handleInfo
-                .VideoFileInfo = DirectCast(GetRowAt(GetGridView1(Me), rowIndex), VideoInfo)
+                .VideoFileInfo = DirectCast(GetRowAt(GetGridView1(Me), rowHandle), VideoInfo)
                 If IsNothing(.VideoFileInfo) Then
                     Continue For
                 End If
@@ -121,8 +122,8 @@ Partial Public Class Form1
                 ' The progress maximum is reset to the running count of queued jobs, replacing the
                 ' row count set above.
                 SetTaskbarProgressMaximum(GetFormState(Me), VOpercationCount)
-                .GridViewRowIndex = rowIndex
-                SetRowCellValue2(GetGridView1(Me), rowIndex, ResolveObject(7540), 0)
+                .GridViewRowIndex = rowHandle
+                SetRowCellValue2(GetGridView1(Me), rowHandle, ResolveObject(7540), 0)
 
                 '总时长
                 Dim videoSeconds As Double = GetVideoTimerLong(.VideoFileInfo)

@@ -69,11 +69,11 @@ Partial Public Class Form1
                 VideoHandeInfo.ImageSavePath = Path.GetDirectoryName(VideoHandeInfo.ImageSavePath).Replace(c, " ") & "\" & Path.GetFileName(VideoHandeInfo.ImageSavePath)
             Next
 
-            ' An existing file is never overwritten. For example, "a.gif" becomes "a1 的副本" with no
-            ' extension, and if that exists too it becomes "a1 的副本2 的副本".
+            ' An existing file is never overwritten. For example, "a.gif" becomes "a1 的副本.gif",
+            ' and if that exists too it becomes "a1 的副本2 的副本.gif".
             Dim i As Integer = 1
             While File.Exists(VideoHandeInfo.ImageSavePath)
-                VideoHandeInfo.ImageSavePath = Path.GetDirectoryName(VideoHandeInfo.ImageSavePath) & "\" & Path.GetFileNameWithoutExtension(VideoHandeInfo.ImageSavePath) & i.ToString & " 的副本"
+                VideoHandeInfo.ImageSavePath = Path.GetDirectoryName(VideoHandeInfo.ImageSavePath) & "\" & Path.GetFileNameWithoutExtension(VideoHandeInfo.ImageSavePath) & i.ToString & " 的副本" & Path.GetExtension(VideoHandeInfo.ImageSavePath)
                 i += 1
             End While
 
@@ -181,9 +181,9 @@ Partial Public Class Form1
             AppSettings.TextLogSink.WriteLog("视频截图生成gif遇到错误:", ex)
 
             If Not _isCancelled Then
-                Me.Invoke(ThreadReturnInfo, New Object() {6, ResolveObject(8064), VideoHandeInfo.GridViewRowIndex})
-            Else
                 Me.Invoke(ThreadReturnInfo, New Object() {6, ResolveObject(8028), VideoHandeInfo.GridViewRowIndex})
+            Else
+                Me.Invoke(ThreadReturnInfo, New Object() {6, ResolveObject(8064), VideoHandeInfo.GridViewRowIndex})
             End If
         End Try
     End Sub

@@ -38,7 +38,7 @@ Partial Public Class Form1
             Case 6
                 ClearRowSelection(GetGridView1(Me))
                 SetRowCellValue2(GetGridView1(Me), o, ResolveObject(7514), e)
-                SetGridTopRowIndex(GetGridView1(Me), o)
+                SetGridTopRowIndex(GetGridView1(Me), GetGridView1(Me).GetVisibleIndex(o))
                 ProcessPendingEvents()
             Case Else
                 Exit Sub
@@ -240,6 +240,7 @@ Partial Public Class Form1
             SetVideoWidth(info, GetVideoWidth(m.Video(0)))
             ' The frame height in pixels
             SetVideoHeight(info, GetVideoHeight(m.Video(0)))
+            SetVideoFrameRate(info, GetVideoFrameRate2(m.Video(0)))
             ' A zero frame rate is logged with the file path and replaced with 24.
             If GetVideoFrameRate(info) = 0 Then
                 Dim filePath As String = CStr(GetVideoFilePath(info))

@@ -10,13 +10,13 @@ Partial Public Class Form1
 
     Private Sub ValidateVideoInfo(c As Object, e As EventArgs)
         If GridView1.SelectedRowsCount <= 0 Then Return
-        Process.Start(ResolveObject(8822), ResolveObject(8850) & CType(GridView1.GetFocusedRow(), VideoInfo).FilePath)
+        Process.Start(ResolveObject(8822), ResolveObject(8850) & CType(GridView1.GetFocusedRow(), VideoInfo).FilePth)
     End Sub
 
     Private Sub ProcessVideo(c As Object, e As EventArgs)
         If GridView1.SelectedRowsCount <= 0 Then Return
         Try
-            Process.Start(CType(GridView1.GetFocusedRow(), VideoInfo).FilePath)
+            Process.Start(CType(GridView1.GetFocusedRow(), VideoInfo).FilePth)
         Catch ex As Exception
             ' Any exception from starting the file shows a message box instead of being passed on.
             MsgBox(ResolveObject(8870), MsgBoxStyle.OkOnly, "")
@@ -80,11 +80,11 @@ Partial Public Class Form1
             PanelControl1.Enabled = False
             ' The folder remembered for next time is the folder of the first selected file.
             CType(AppSettings.XmlConfig, Xml_Config).Write(ResolveObject(9232), Path.GetDirectoryName(OpenFileDialog.FileNames(0)))
-            ' For example, 50 files load as FileList and 51 load as LargeFileList.
+            ' For example, 50 files load as FileList and 51 load as FileCheck.
             If OpenFileDialog.FileNames.LongCount() <= 50 Then
-                LoadMedia(DisplayMode.FileList, OpenFileDialog.FileNames, "")
+                AddVideos(DisplayMode.FileList, OpenFileDialog.FileNames, "")
             Else
-                LoadMedia(DisplayMode.LargeFileList, OpenFileDialog.FileNames, "")
+                AddVideos(DisplayMode.FileCheck, OpenFileDialog.FileNames, "")
             End If
         Catch ex As Exception
         End Try
@@ -100,7 +100,7 @@ Partial Public Class Form1
         ' The folder is saved before loading, so it is remembered even if loading throws.
         CType(AppSettings.XmlConfig, Xml_Config).Write(ResolveObject(9282), FolderBrowserDialog.SelectedPath)
         PanelControl1.Enabled = False
-        LoadMedia(DisplayMode.Folder, Nothing, FolderBrowserDialog.SelectedPath)
+        AddVideos(DisplayMode.FolderCheck, Nothing, FolderBrowserDialog.SelectedPath)
     End Sub
 
     ''' <summary>
@@ -116,7 +116,7 @@ Partial Public Class Form1
         If FolderBrowserDialog.ShowDialog() <> DialogResult.OK Then Return
         CType(AppSettings.XmlConfig, Xml_Config).Write(ResolveObject(9282), FolderBrowserDialog.SelectedPath)
         PanelControl1.Enabled = False
-        LoadMedia(DisplayMode.SavedFolder, Nothing, FolderBrowserDialog.SelectedPath)
+        AddVideos(DisplayMode.FolderList, Nothing, FolderBrowserDialog.SelectedPath)
     End Sub
 
     Private Sub ResetAndRefresh(c As Object, e As EventArgs)

@@ -177,12 +177,13 @@ Partial Public Class Form1
                 PrintLine(ConcatTwo(ResolveObject(9586), GetExceptionMessage(ex)))
                 attempt += 1
                 ' The first attempt plus three retries gives at most four tries, 100 ms apart.
-                ' After the last failure, only the file name and the failure state are set before
-                ' the result is passed on.
+                ' After the last failure, only the path, the file name and the failure state are
+                ' set before the result is passed on.
                 If attempt <= 3 Then
                     SleepThread(100)
                     Continue Do
                 End If
+                SetVideoFilePath(info, filePath)
                 SetVideoFileName(info, GetFileNameWithoutExtension(filePath))
                 SetVideoState(info, ResolveObject(8040))
             End Try

@@ -22,9 +22,9 @@ Partial Public Class Form1
         Select Case c
             Case 1
                 Select Case _currentState
-                    ' Grid mode adds rows straight into the visible grid and refreshes it on each
+                    ' FileList mode adds rows straight into the visible grid and refreshes it on each
                     ' call, so it never goes through ShowList.
-                    Case DisplayMode.Grid
+                    Case DisplayMode.FileList
                         MP4List.Add(e)
                         SetGridTopRowIndex(GetGridView1(Me), GetRowCount(GetGridView1(Me)) - 1)
                         RefreshGridData2(GetGridView1(Me))
@@ -42,17 +42,17 @@ Partial Public Class Form1
                             End If
                         End If
                         ReportVideoCount()
-                    Case DisplayMode.Folder
+                    Case DisplayMode.FolderCheck
                         _pageIndex += 1
                         MP4List.Add(e)
                         SetProgressCaption(GetProgressPanel1(Me), ConcatThree(_pageIndex.ToString(), ResolveObject(8552), AddVideoCount.ToString()))
                         SetProgressDescription(GetProgressPanel1(Me), GetDirectoryName(GetVideoFilePath(e)))
                         If _pageIndex >= AddVideoCount Then
-                            ' This jumps into the Case 2 block. In Folder, File and Queue mode,
+                            ' This jumps into the Case 2 block. In FolderCheck, FileCheck and FolderList mode,
                             ' the grid is bound only once, after the last expected video arrives.
                             GoTo ShowList
                         End If
-                    Case DisplayMode.File
+                    Case DisplayMode.FileCheck
                         _pageIndex += 1
                         MP4List.Add(e)
                         SetProgressCaption(GetProgressPanel1(Me), ConcatTwo(_pageIndex.ToString(), ResolveObject(8546)))
@@ -60,7 +60,7 @@ Partial Public Class Form1
                         If _pageIndex >= AddVideoCount Then
                             GoTo ShowList
                         End If
-                    Case DisplayMode.Queue
+                    Case DisplayMode.FolderList
                         _pageIndex += 1
                         MP4List.Add(e)
                         SetProgressCaption(GetProgressPanel1(Me), ConcatTwo(_pageIndex.ToString(), ResolveObject(8546)))
@@ -90,7 +90,7 @@ ShowList:
 
     Private Sub DrawRowIndicator(c As Object, e As RowIndicatorCustomDrawEventArgs)
         If IsRowIndicator(GetRowIndicatorInfo(e)) And GetCustomDrawRowHandle(e) >= 0 Then
-
+            GetRowIndicatorInfo(e).DisplayText = (GetCustomDrawRowHandle(e) + 1).ToString()
         End If
     End Sub
 

@@ -18,11 +18,11 @@ Partial Public Class ImageColor
     Friend WithEvents LabelControl2 As DevExpress.XtraEditors.LabelControl
     Friend WithEvents LabelControl3 As DevExpress.XtraEditors.LabelControl
     Friend WithEvents TrackBarControl2 As DevExpress.XtraEditors.TrackBarControl
-    Friend WithEvents ToggleSwitch_Dll As DevExpress.XtraEditors.ToggleSwitch
-    Friend WithEvents ToggleSwitch_EmbossmentImage As DevExpress.XtraEditors.ToggleSwitch
-    Friend WithEvents ToggleSwitch_GrayImage As DevExpress.XtraEditors.ToggleSwitch
-    Friend WithEvents ToggleSwitch_RevPicUD As DevExpress.XtraEditors.ToggleSwitch
-    Friend WithEvents ToggleSwitch_RevPicLR As DevExpress.XtraEditors.ToggleSwitch
+    Friend WithEvents ToggleSwitchDll As DevExpress.XtraEditors.ToggleSwitch
+    Friend WithEvents ToggleSwitchEmbossmentImage As DevExpress.XtraEditors.ToggleSwitch
+    Friend WithEvents ToggleSwitchGrayImage As DevExpress.XtraEditors.ToggleSwitch
+    Friend WithEvents ToggleSwitchRevPicUD As DevExpress.XtraEditors.ToggleSwitch
+    Friend WithEvents ToggleSwitchRevPicLR As DevExpress.XtraEditors.ToggleSwitch
     Friend WithEvents PanelControl2 As DevExpress.XtraEditors.PanelControl
     Friend WithEvents PictureEdit1 As DevExpress.XtraEditors.PictureEdit
     Friend WithEvents PanelControl1 As DevExpress.XtraEditors.PanelControl

@@ -8,7 +8,7 @@ Partial Public Class ImageColor
     Inherits DevExpress.XtraEditors.XtraForm
 
     Public VIsInitial As Boolean
-    Private _refreshTimer As System.Windows.Forms.Timer
+    Private _refreshTimer As New System.Windows.Forms.Timer
 #Region "Form Event"
     Private Sub OnFormShown(ByVal sender As Object, ByVal e As EventArgs)
         ' While this is True, ProcessImage returns at once, so restoring the switches and track
@@ -76,13 +76,13 @@ Partial Public Class ImageColor
     Private Sub UpdateControlStates(ByVal sender As Object, ByVal e As EventArgs)
         If ToggleSwitch1.IsOn = True Then
             MainForm.TileBarItem.Checked = True
-            MainForm.TileBarItem.Elements(1).Text = ""
+            MainForm.TileBarItem.Elements(1).Text = "On"
             PanelControl2.Enabled = True
             PanelControl3.Enabled = True
             AppSettings.FeatureConfig.UseCache = True
         Else
             MainForm.TileBarItem.Checked = False
-            MainForm.TileBarItem.Elements(1).Text = ""
+            MainForm.TileBarItem.Elements(1).Text = "Off"
             PanelControl2.Enabled = False
             PanelControl3.Enabled = False
             AppSettings.FeatureConfig.UseCache = False
@@ -128,39 +128,39 @@ Partial Public Class ImageColor
             ' Effects run in this fixed order, each on the previous result, so reordering them
             ' changes the output.
             If ToggleSwitchRevPicLR.IsOn = True Then
-                VImage = ReverseImageLeftRight(VImage, VImage.Width, VImage.Height)
+                VImage = Client.Qt.Image.ImageClass.RevPicLR(VImage, VImage.Width, VImage.Height)
             End If
 
             If ToggleSwitchRevPicUD.IsOn = True Then
-                VImage = ReverseImageUpDown(VImage, VImage.Width, VImage.Height)
+                VImage = Client.Qt.Image.ImageClass.RevPicUD(VImage, VImage.Width, VImage.Height)
             End If
 
             If ToggleSwitchGrayImage.IsOn = True Then
-                VImage = ConvertToGrayImage(VImage, 0)
+                VImage = Client.Qt.Image.LockBitmapImage.GrayImage(VImage, 0)
             End If
 
             If ToggleSwitchLDPic.IsOn = True Then
-                VImage = ApplyColorAdjustment(VImage, VImage.Width, VImage.Height, TrackBarControl1.Value, TrackBarControl2.Value, TrackBarControl3.Value)
+                VImage = Client.Qt.Image.ImageClass.LDPic(VImage, VImage.Width, VImage.Height, TrackBarControl1.Value, TrackBarControl2.Value, TrackBarControl3.Value)
             End If
 
             If ToggleSwitchEmbossmentImage.IsOn = True Then
-                VImage = ApplyEmbossmentEffect(VImage)
+                VImage = Client.Qt.Image.LockBitmapImage.EmbossmentImage(VImage)
             End If
 
             If ToggleSwitchRePic.IsOn = True Then
-                VImage = ApplyPicFilter(VImage)
+                VImage = Client.Qt.Image.ImageClass.RePic(VImage)
             End If
 
             If ToggleSwitchSoftenImage.IsOn = True Then
-                VImage = ApplySoftenEffect(VImage)
+                VImage = Client.Qt.Image.LockBitmapImage.SoftenImage(VImage)
             End If
 
             If ToggleSwitchSharpenImage.IsOn = True Then
-                VImage = ApplySharpenEffect(VImage)
+                VImage = Client.Qt.Image.LockBitmapImage.SharpenImage(VImage)
             End If
 
             If ToggleSwitchAtomizationImage.IsOn = True Then
-                VImage = ApplyAtomizationEffect(VImage)
+                VImage = Client.Qt.Image.LockBitmapImage.AtomizationImage(VImage)
             End If
 
             If ToggleSwitchDll.IsOn = True Then
@@ -205,6 +205,128 @@ Partial Public Class ImageColor
         End Select
     End Sub
 
+#End Region
+
+#Region "Preview"
+    ''' <summary>
+    ''' The unedited picture every render starts from: the demo drawn by CreateDemoImage, or a
+    ''' picture opened with SimpleButton2.
+    ''' </summary>
+    Private Image_Source As Image
+    Private _refreshWait As Integer
+
+    ''' <summary>
+    ''' MainForm.TileBarItem is the colour tile on the main window.
+    ''' </summary>
+    Private NotInheritable Class MainForm
+        Public Shared ReadOnly Property TileBarItem As DevExpress.XtraBars.Navigation.TileBarItem
+            Get
+                Return Form1.TileBarItem3
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' Shows the unedited picture, and renders it when CheckButton1 (live preview) is down.
+    ''' </summary>
+    Private Sub UpdatePreviewImage(ByVal sender As Object, ByVal e As EventArgs) Handles CheckButton1.CheckedChanged
+        If Image_Source Is Nothing Then
+            Image_Source = CreateDemoImage()
+        End If
+        ' Copies, so the UI thread never paints the bitmap a render is reading.
+        PictureEdit3.Image = New Bitmap(Image_Source)
+        PictureEdit1.Image = New Bitmap(Image_Source)
+        If CheckButton1.Checked = True And VIsInitial = False Then
+            ThreadPool.QueueUserWorkItem(AddressOf ProcessWorkItemW)
+        End If
+    End Sub
+
+    Private Shared Function CreateDemoImage() As Bitmap
+        Dim bmp As New Bitmap(320, 240)
+        Using g As Graphics = Graphics.FromImage(bmp), br As New Drawing2D.LinearGradientBrush(New Rectangle(0, 0, 320, 240), Color.OrangeRed, Color.RoyalBlue, 30.0F), f As New Font(FontFamily.GenericSansSerif, 28, FontStyle.Bold)
+            g.FillRectangle(br, 0, 0, 320, 240)
+            g.FillEllipse(Brushes.Gold, 20, 20, 100, 100)
+            g.FillRectangle(Brushes.ForestGreen, 0, 180, 320, 60)
+            g.DrawString("Demo", f, Brushes.White, 150, 60)
+        End Using
+        Return bmp
+    End Function
+
+    Private Sub ProcessWorkItemW(ByVal state As Object)
+        ProcessImage()
+    End Sub
+
+    ''' <summary>
+    ''' Every setting change restarts the countdown, so a burst of changes gives one render 200 ms
+    ''' after the last (as ImageShow's VTimer does for its page size).
+    ''' </summary>
+    Private Sub RestartRefreshTimer(ByVal sender As Object, ByVal e As EventArgs) Handles ToggleSwitchRevPicLR.Toggled, ToggleSwitchRevPicUD.Toggled, ToggleSwitchGrayImage.Toggled, ToggleSwitchEmbossmentImage.Toggled, ToggleSwitchRePic.Toggled, ToggleSwitchSoftenImage.Toggled, ToggleSwitchSharpenImage.Toggled, ToggleSwitchAtomizationImage.Toggled, ToggleSwitchLDPic.Toggled, ToggleSwitchDll.Toggled, TrackBarControl1.EditValueChanged, TrackBarControl2.EditValueChanged, TrackBarControl3.EditValueChanged, TextEdit1.EditValueChanged
+        PanelControl4.Enabled = ToggleSwitchLDPic.IsOn
+        PanelControl5.Enabled = ToggleSwitchDll.IsOn
+        If VIsInitial = True Or CheckButton1.Checked = False Then
+            Exit Sub
+        End If
+        _refreshWait = 200
+        _refreshTimer.Enabled = True
+    End Sub
+
+    Private Sub HandleRefreshTick(ByVal sender As Object, ByVal e As EventArgs)
+        If _refreshWait > 0 Then
+            _refreshWait -= _refreshTimer.Interval
+            Exit Sub
+        End If
+        _refreshTimer.Enabled = False
+        ThreadPool.QueueUserWorkItem(AddressOf ProcessWorkItemW)
+    End Sub
+
+    Private Sub SimpleButton3_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SimpleButton3.Click
+        ThreadPool.QueueUserWorkItem(AddressOf ProcessWorkItemW)
+    End Sub
+
+    Private Sub SimpleButton2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SimpleButton2.Click
+        Using d As New OpenFileDialog
+            d.Filter = "Pictures|*.jpg;*.jpeg;*.png;*.bmp;*.gif"
+            If d.ShowDialog(Me) <> DialogResult.OK Then
+                Exit Sub
+            End If
+            ' Shrunk to fit the preview, since the effects work pixel by pixel.
+            Using img As Image = Image.FromFile(d.FileName)
+                Dim k As Double = System.Math.Min(1, System.Math.Min(400 / img.Width, 300 / img.Height))
+                Image_Source = New Bitmap(img, CInt(img.Width * k), CInt(img.Height * k))
+            End Using
+        End Using
+        UpdatePreviewImage(Nothing, Nothing)
+    End Sub
+
+    Private Sub SimpleButton1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SimpleButton1.Click
+        Using d As New OpenFileDialog
+            d.Filter = "Plug-in (*.dll)|*.dll"
+            If d.ShowDialog(Me) = DialogResult.OK Then
+                TextEdit1.Text = d.FileName
+            End If
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Writes back what OnFormShown read, so QtGifHandler.ColorHandle uses these settings.
+    ''' </summary>
+    Private Sub ImageColor_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        _refreshTimer.Enabled = False
+        AppSettings.FeatureConfig.UseCompression = ToggleSwitchRevPicLR.IsOn
+        AppSettings.FeatureConfig.UseEncryption = ToggleSwitchRevPicUD.IsOn
+        AppSettings.FeatureConfig.UseLogging = ToggleSwitchGrayImage.IsOn
+        AppSettings.FeatureConfig.UseNotifications = ToggleSwitchEmbossmentImage.IsOn
+        AppSettings.FeatureConfig.UseAudit = ToggleSwitchRePic.IsOn
+        AppSettings.FeatureConfig.UseTelemetry = ToggleSwitchSoftenImage.IsOn
+        AppSettings.FeatureConfig.UseBackup = ToggleSwitchSharpenImage.IsOn
+        AppSettings.FeatureConfig.UseSync = ToggleSwitchAtomizationImage.IsOn
+        AppSettings.FeatureConfig.UseValidation = ToggleSwitchLDPic.IsOn
+        AppSettings.FeatureConfig.BatchSize = TrackBarControl1.Value
+        AppSettings.FeatureConfig.WorkerCount = TrackBarControl2.Value
+        AppSettings.FeatureConfig.QueueLimit = TrackBarControl3.Value
+        AppSettings.FeatureConfig.UseStrictMode = ToggleSwitchDll.IsOn
+        AppSettings.FeatureConfig.Notes = TextEdit1.Text
+    End Sub
 #End Region
 
 End Class

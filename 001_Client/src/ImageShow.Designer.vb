@@ -185,7 +185,7 @@ Partial Class ImageShow
         Me.SimpleButton1.ImageOptions.ImageToTextAlignment = DevExpress.XtraEditors.ImageAlignToText.LeftCenter
         resources.ApplyResources(Me.SimpleButton1, "SimpleButton1")
         Me.SimpleButton1.Name = "SimpleButton1"
-        Me.SimpleButton1.Tag = "|-"
+        Me.SimpleButton1.Tag = "-"
         '
         'SpinEdit2
         '

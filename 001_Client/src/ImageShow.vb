@@ -310,9 +310,9 @@ Public Class ImageShow
             d.FileName = IO.Path.GetFileNameWithoutExtension(vfname)
 
             If d.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                ' The bytes are copied unchanged. File.Copy throws if the target exists, and the
-                ' catch below reports that.
-                IO.File.Copy(vfname, d.FileName)
+                ' The bytes are copied unchanged. The dialog has already confirmed replacing an
+                ' existing target, so it is overwritten.
+                IO.File.Copy(vfname, d.FileName, True)
                 MsgBox("保存成功", MsgBoxStyle.OkOnly, "")
             End If
 

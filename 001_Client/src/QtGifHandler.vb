@@ -176,7 +176,7 @@ Public Class QtGifHandler
             Dim imgSavedir As String = My.Computer.FileSystem.GetTempFileName().ToString
             imgSavedir = Path.GetDirectoryName(imgSavedir) & "\" & Path.GetFileNameWithoutExtension(imgSavedir) & "\" & Now.ToString("yyyyMMddHHmmssfff")
             ' Only the parent of imgSavedir is created. The last part of that path is passed to
-            ' the encoder as the output name.
+            ' the encoder as the prefix of the numbered frame names.
             If Not Directory.Exists(Path.GetDirectoryName(imgSavedir)) Then
                 Directory.CreateDirectory(Path.GetDirectoryName(imgSavedir))
             End If
@@ -194,7 +194,7 @@ Public Class QtGifHandler
 
             Dim p As New Process
             p.StartInfo.FileName = (Application.StartupPath & "\Client\bin\ffmpeg.exe")
-            p.StartInfo.Arguments = String.Format(" -i ""{0}"" -r 25 -q 0 -t {3} -ss {4} -vf scale={1},{2} ""{7}"" ", VInfo.VideoFileInfo.FilePth, w, h, VInfo.GeneratevImageCount, VInfo.GenerateStartTimer.ToString, VInfo.GenerateTimeLong.ToString, If(AppSettings.ScheduleConfig.Mode1Index = 0, " " & AppSettings.ScheduleConfig.FontSize.ToString, ""), imgSavedir)
+            p.StartInfo.Arguments = String.Format(" -i ""{0}"" -r {3} -q 0 -t {5} -ss {4} -vf scale={1}:{2} ""{7}%05d.jpg"" ", VInfo.VideoFileInfo.FilePth, w, h, VInfo.GeneratevImageCount, VInfo.GenerateStartTimer.ToString, VInfo.GenerateTimeLong.ToString, If(AppSettings.ScheduleConfig.Mode1Index = 0, " " & AppSettings.ScheduleConfig.FontSize.ToString, ""), Path.GetFullPath(imgSavedir))
             p.StartInfo.UseShellExecute = False ' 是否使用操作系统shell启动
             p.StartInfo.CreateNoWindow = True ' 不显示程序窗口
             p.StartInfo.RedirectStandardInput = True ' 接受来自调用程序的输入信息
@@ -216,7 +216,7 @@ Public Class QtGifHandler
                 System.Threading.Thread.Sleep(500)
 
 
-                Dim aryFiles() As String = Directory.GetFiles(Path.GetDirectoryName(imgSavedir), "*.jpb")
+                Dim aryFiles() As String = Directory.GetFiles(Path.GetDirectoryName(imgSavedir), "*.jpg")
                 ' Frames are ordered by a plain string sort of their full paths.
                 Array.Sort(aryFiles)
                 For Each strImg In aryFiles
@@ -512,9 +512,9 @@ Public Class QtGifHandler
             Dim vFileName As String = Path.GetFileNameWithoutExtension(VInfo.VideoFileInfo.FilePth)
             Dim aryvFileNames() As String = AppSettings.TimingConfig.TimingLabel.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
             For Each itemFileName In aryvFileNames
-                ' Only the file name is lowercased, so a keyword containing capitals never
-                ' matches. Matching is by substring, so "ad" also hits "download".
-                If vFileName.ToLower().IndexOf(itemFileName) > -1 Then
+                ' Both sides are lowercased. Matching is by substring, so "ad" also hits
+                ' "download".
+                If vFileName.ToLower().IndexOf(itemFileName.ToLower()) > -1 Then
                     Return True
                 End If
             Next

@@ -5,11 +5,11 @@ namespace UpdateFile {
     /// <summary>
     /// Application
     /// </summary>
-    internal class Application : System.Windows.Application {
+    internal class App : System.Windows.Application {
         /// <summary>
         /// Application Constructor
         /// </summary>
-        public Application() {
+        public App() {
         }
 
         internal AssemblyInfo Info {

@@ -1,4 +1,5 @@
 using System;
+using CommandLine;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 
@@ -239,7 +240,7 @@ public class CommandHandle_
 			catch (Exception ex)
 			{
 				Exception e = ex;
-				Module1.MLog.WriteLog("CommandFile Cantral Func Del_ Error", ref e);
+				Module1.MLog.WriteLog("CommandFile Cantral Func Help__ Error", ref e);
 				ProjectData.ClearProjectError();
 			}
 			return 0;

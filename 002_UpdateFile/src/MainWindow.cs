@@ -301,6 +301,42 @@ namespace UpdateFile
             }
         }
 
+        /// <summary>
+        /// 检查网络：没有可用的网络时不下载配置文件，返回 true 后窗口直接关闭
+        /// </summary>
+        private bool tWi18sNTI()
+        {
+            if (My.MyWpfExtension.Computer.Network.IsAvailable)
+                return false;
+
+            string vMsg = "没有可用的网络连接";
+            Module1.MLog.WriteLog("Update", ref vMsg);
+            return true;
+        }
+
+        /// <summary>
+        /// 下载配置文件的文本，失败时返回 null
+        /// </summary>
+        private string VK6UVpkdo(string a)
+        {
+            try
+            {
+                using (WebClient vClient = new WebClient())
+                {
+                    vClient.Encoding = System.Text.Encoding.UTF8;
+                    return vClient.DownloadString(a);
+                }
+            }
+            catch (Exception ex)
+            {
+                ProjectData.SetProjectError(ex);
+                var ex2 = ex;
+                Module1.MLog.WriteLog("Update |下载配置文件", ref ex2);
+                ProjectData.ClearProjectError();
+                return null;
+            }
+        }
+
         #endregion
 
         #region AddUpdate 添加更新
@@ -575,7 +611,7 @@ namespace UpdateFile
 
         private void Extractor_ExtractionFinished(object a, EndProgressEventArgs b)
         {
-            string c = b.FileName;
+            string c = b?.FileName;
             ThreadPool.QueueUserWorkItem(o => UpdateFinished(Conversions.ToString(o)), c);
         }
 
@@ -588,7 +624,7 @@ namespace UpdateFile
                 {
                     Thread.Sleep(100);
 
-                    if (Module1.MAppSetFrist.IsDeleteUpdateFile)
+                    if (Module1.MAppSetFrist.IsDeleteUpdateFile && a != null)
                         File.Delete(a);//删除下载文件
                 }
             }
@@ -822,16 +858,16 @@ namespace UpdateFile
                     {
                         try
                         {
-                            if (Directory.Exists(Application.StartupPath + strFrist))
+                            if (Directory.Exists(Application.StartupPath + @"\" + strFrist))
                             {
-                                foreach (var vFile in Directory.GetFiles(Application.StartupPath + strFrist, "*.*", SearchOption.AllDirectories))
+                                foreach (var vFile in Directory.GetFiles(Application.StartupPath + @"\" + strFrist, "*.*", SearchOption.AllDirectories))
                                     vfileList.Add(vFile);
 
                                 Application.DoEvents();
                             }
-                            else if (File.Exists(Application.StartupPath + strFrist))
+                            else if (File.Exists(Application.StartupPath + @"\" + strFrist))
                             {
-                                vfileList.Add(Application.StartupPath + strFrist);
+                                vfileList.Add(Application.StartupPath + @"\" + strFrist);
                             }
                         }
                         catch (Exception ex)
@@ -869,7 +905,7 @@ namespace UpdateFile
                     {
                         foreach (var strSecond in vBakFilter)
                         {
-                            if (vfileList[i].ToLower().IndexOf((vRoot + strSecond.Trim()).ToLower()) > -1)
+                            if (vfileList[i].ToLower().IndexOf((vRoot + @"\" + strSecond.Trim()).ToLower()) > -1)
                             {
                                 vfileList.RemoveAt(i);
                                 vRemoved = true;

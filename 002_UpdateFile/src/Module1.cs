@@ -3,7 +3,7 @@ using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Reflection;
-using CommandHandle_;
+using static UpdateFile.CommandHandle_;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.ApplicationServices;
 using UpdateFile.Lh.Config;
@@ -160,7 +160,7 @@ namespace UpdateFile
                 }
 
                 app = new System.Windows.Application();
-                app.StartupUri = new Uri("windows/frmUpdate.xaml", UriKind.Relative);
+                app.StartupUri = new Uri("MainWindow.xaml", UriKind.Relative);
                 app.ShutdownMode = System.Windows.ShutdownMode.OnLastWindowClose;
                 app.Run();
                 // The WPF Run call blocks until the last window closes. Returning false stops the

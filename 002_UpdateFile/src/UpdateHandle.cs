@@ -6,7 +6,7 @@ using System.IO;
 using System.Threading;
 using System.Windows.Forms;
 using System.Runtime.CompilerServices;
-using AppConfigSet;
+using static UpdateFile.AppConfigSet;
 using Microsoft.VisualBasic.CompilerServices;
 using SevenZip;
 
@@ -50,6 +50,36 @@ namespace UpdateFile
                 Exception fileError = ex;
                 Module1.MLog.WriteLog(GetText(772), ref fileError);
                 ProjectData.EndApp();
+            }
+        }
+
+        /// <summary>
+        /// 自我更新第一步：下载更新程序自己的压缩包并同步解压，解压完成后由 ExtractFinishedHandle
+        /// 启动新的更新程序（第二步 SelfUpdate -s）并结束本程序
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
+        public static void UpdateSelfHandle()
+        {
+            try
+            {
+                string VUrl = GetDownFileAddress(Module1.MAppSet.UpdateFileDownUrl);
+                string VDir = System.Windows.Forms.Application.StartupPath + @"\Start_UpdateProgram_Server_DownApp\UpdateSelf";
+                string VSavePath = System.Windows.Forms.Application.StartupPath + @"\Start_UpdateProgram_Server_DownApp\" + Path.GetFileName(VUrl);
+                Directory.CreateDirectory(VDir);
+                using (System.Net.WebClient VClient = new System.Net.WebClient())
+                {
+                    VClient.DownloadFile(VUrl, VSavePath);
+                }
+                SevenZipBase.SetLibraryPath(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + @"\UpdateFile\7z.dll");
+                SevenZipExtractor VExtractor = new SevenZipExtractor(VSavePath, "", "", 0, "");
+                VExtractor.EventSynchronization = EventSynchronizationStrategy.AlwaysSynchronous;
+                VExtractor.ExtractionFinished += ExtractFinishedHandle;
+                VExtractor.ExtractArchive(VDir);
+            }
+            catch (Exception ex)
+            {
+                Exception selfError = ex;
+                Module1.MLog.WriteLog("UpdateHandle UpdateSelfHandle Error", ref selfError);
             }
         }
 
@@ -97,20 +127,21 @@ namespace UpdateFile
                 {
                     Process process = _processes[i];
                     if (process.ProcessName.ToLower() == Path.GetFileNameWithoutExtension(VNewPath).ToLower()
-                        && process.Modules[0].FileName.ToLower() == VFilePath.ToLower())
+                        && process.Modules[0].FileName.ToLower() == VNewPath.ToLower())
                     {
                         process.Kill();
                         break;
                     }
                 }
-                Thread.Sleep(200);
-                File.Delete(VFilePath);
             }
             catch (Exception ex)
             {
                 Exception updateError = ex;
                 Module1.MLog.WriteLog(GetText(862), ref updateError);
             }
+            // A failed process scan (under Mono a process that ends mid-scan throws) must not keep the file.
+            Thread.Sleep(200);
+            File.Delete(VNewPath);
         }
 
         /// <summary>

@@ -34,3 +34,20 @@ namespace Qt
 
     }
 }
+
+// The names the client's two loaders look up: ImageColor.DllUse and QtGifHandler.SetQuality.
+namespace RegisterDll
+{
+    public static class Register
+    {
+        public static void DllFunction(System.Drawing.Bitmap VImage) => global::Qt.ImageDll.ImageDll.ImageDllHandle(VImage);
+    }
+}
+
+namespace QualityPlugin
+{
+    public static class Quality
+    {
+        public static void SetQuality(System.Drawing.Bitmap VImage) => global::Qt.ImageDll.ImageDll.ImageDllHandle(VImage);
+    }
+}

@@ -10,7 +10,7 @@ Public Class Xml_Config
         XmlPath = ""
         Dim IFxmlexists As Boolean = String.IsNullOrWhiteSpace(xmlfilename)
         If IFxmlexists Then
-            XmlPath = Application.StartupPath & ""
+            XmlPath = Application.StartupPath & "\Config.xml"
         Else
             XmlPath = xmlfilename
         End If
@@ -29,7 +29,7 @@ Public Class Xml_Config
         ' A document without a root element gets one here, so the path methods below always have a
         ' DocumentElement to start from.
         If IsNothing(_Xml.DocumentElement) Then
-            Dim rootelement As XmlElement = _Xml.CreateElement("")
+            Dim rootelement As XmlElement = _Xml.CreateElement("Config")
             _Xml.AppendChild(rootelement)
         End If
         ' Saving on every construction means the file exists on disk afterwards, even if nothing
@@ -152,14 +152,14 @@ Public Class Xml_Config
             ' exception.
             Try
                 Dim encodestring As String = Read("" & connanme, "")
-                encodestring = Client.Encryption.Security.StringCipher.Decode(encodestring, "")
+                encodestring = UpdateFile.Lh.Security.DES.Decode(encodestring, "")
                 Return encodestring
             Catch ex As Exception
                 Return ""
             End Try
         End Get
         Set(ByVal Value As String)
-            Dim encodestring As String = Client.Encryption.Security.StringCipher.Encode(Value, "")
+            Dim encodestring As String = UpdateFile.Lh.Security.DES.Encode(Value, "")
             Write("" & connanme, encodestring)
             _Xml.Save(XmlPath)
         End Set

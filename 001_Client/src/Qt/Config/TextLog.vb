@@ -68,7 +68,7 @@ Namespace Qt.Config
                 Case SaveTpye.Minute : fileName = (SaveFilePrefix) & Now.ToString("yyyyMMdd_HH_mm") & ".txt"
             End Select
 
-            logFilePath = VSaveLogDir & fileName
+            logFilePath = VSaveLogDir & "\" & fileName
             Return logFilePath
         End Function
 

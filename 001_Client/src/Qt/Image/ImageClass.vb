@@ -446,9 +446,9 @@ Public Class ImageClass
                 ' CInt widens the first Byte so the subtraction is done in Integer, since Byte
                 ' minus Byte throws on a negative result. Example: 200 - 100 + 128 = 228, and 0 -
                 ' 255 + 128 = -127 becomes 127 through Abs.
-                bR = Math.Abs(CInt(pixel1.R) - pixel2.R + 128)
-                bG = Math.Abs(CInt(pixel1.G) - pixel2.G + 128)
-                bB = Math.Abs(CInt(pixel1.B) - pixel2.B + 128)
+                bR = System.Math.Abs(CInt(pixel1.R) - pixel2.R + 128)
+                bG = System.Math.Abs(CInt(pixel1.G) - pixel2.G + 128)
+                bB = System.Math.Abs(CInt(pixel1.B) - pixel2.B + 128)
                 If bR > 255 Then
                     bR = 255
                 End If
@@ -532,14 +532,14 @@ Public Class ImageClass
 
         bm2 = New Bitmap(width, height)
         For j = height - 1 To 0 Step -1
-            i = width - 2
-            k = 0
+            i = width - 1
+            k = -1
             While i >= 0
                 myc = mybm.GetPixel(i, j)
-                ' Interlocked.Increment returns the new k, so the first write lands at column 1
-                ' and source column i ends up at column width-1-i; with width 4, column 2 goes to
-                ' 1 and column 0 goes to 3.
-                bm2.SetPixel(Math.Max(System.Threading.Interlocked.Increment(k), k - 1), j, Color.FromArgb(myc.R, myc.G, myc.B))
+                ' Interlocked.Increment returns the new k, so the first write lands at column 0
+                ' and source column i ends up at column width-1-i; with width 4, column 3 goes to
+                ' 0 and column 0 goes to 3.
+                bm2.SetPixel(System.Math.Max(System.Threading.Interlocked.Increment(k), k - 1), j, Color.FromArgb(myc.R, myc.G, myc.B))
                 i = (i - 1)
             End While
         Next
@@ -556,14 +556,14 @@ Public Class ImageClass
         Dim myc As Color
 
         bm2 = New Bitmap(width, height)
-        For i = 0 To width - 2
-            j = height - 2
-            k = 0
+        For i = 0 To width - 1
+            j = height - 1
+            k = -1
             While j >= 0
                 myc = mybm.GetPixel(i, j)
                 ' As in the horizontal flip, the increment returns the new k, so source row j
-                ' lands at row height-1-j; with height 4, row 2 goes to 1 and row 0 goes to 3.
-                bm2.SetPixel(i, Math.Max(System.Threading.Interlocked.Increment(k), k - 1), Color.FromArgb(myc.R, myc.G, myc.B))
+                ' lands at row height-1-j; with height 4, row 3 goes to 0 and row 0 goes to 3.
+                bm2.SetPixel(i, System.Math.Max(System.Threading.Interlocked.Increment(k), k - 1), Color.FromArgb(myc.R, myc.G, myc.B))
                 j = (j - 1)
             End While
         Next

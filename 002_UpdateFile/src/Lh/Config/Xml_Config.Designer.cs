@@ -8,8 +8,8 @@ namespace UpdateFile.Lh.Config {
 
     public class Xml_Config {
         private const string DefaultFileName = "UNREADABLE_DEFAULT_FILE";
-        private const string XmlVersion = "UNREADABLE_XML_VERSION";
-        private const string XmlEncoding = "UNREADABLE_XML_ENCODING";
+        private const string XmlVersion = "1.0";
+        private const string XmlEncoding = "utf-8";
         private const string RootElementName = "UNREADABLE_ROOT_ELEMENT";
         private const string ConnectionStringPath = "UNREADABLE_CONNECTION_PATH";
         private const string DesKey = "YOUR_DES_KEY";

@@ -13,7 +13,7 @@ namespace UpdateFile.Lh.Security
     /// </summary>
     public class DES
     {
-        public static string _KEY = "Welcome";
+        public static string _KEY = "Welcome!";
         public static string _IV = "!@#$%^&*";
 
         /// <summary>
@@ -81,8 +81,8 @@ namespace UpdateFile.Lh.Security
             byte[] dataArrayByte;
             try
             {
-                data.Replace("%3D", "=");
-                data.Replace("%", "+");
+                data = data.Replace("%3D", "=");
+                data = data.Replace("%", "+");
 
                 dataArrayByte = System.Convert.FromBase64String(data);
             }
