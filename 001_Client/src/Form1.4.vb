@@ -91,7 +91,7 @@ Partial Public Class Form1
             End If
 
             ' An empty frame list is thrown here and reported by the outer catch.
-            If Not (videoImgList.Count > 0) Then Throw New Exception("生成gif的过程截取视频帧失败: " & VideoHandeInfo.VideoFileInfo.FullName)
+            If Not (videoImgList.Count > 0) Then Throw New Exception("生成gif的过程截取视频帧失败: " & VideoHandeInfo.VideoFileInfo.FilePth)
             Console.WriteLine("视频截图的帧间隔为:" & VideoHandeInfo.GenerateInterval.ToString)
 
             Using AnimatedGifCreator As AnimatedGifCreator = New AnimatedGifCreator(VideoHandeInfo.ImageSavePath, 10, AppSettings.ScheduleConfig.Mode2Index)
@@ -149,7 +149,7 @@ Partial Public Class Form1
                 ' empty.
                 Select Case FClass.ExportVersion
                     Case 0
-                        MoveToPath = Path.GetDirectoryName(VideoHandeInfo.VideoFileInfo.FullName) & "\" & Path.GetFileNameWithoutExtension(VideoHandeInfo.ImageSavePath)
+                        MoveToPath = Path.GetDirectoryName(VideoHandeInfo.VideoFileInfo.FilePth) & "\" & Path.GetFileNameWithoutExtension(VideoHandeInfo.ImageSavePath)
                     Case 1
                         MoveToPath = Path.GetDirectoryName(VideoHandeInfo.ImageSavePath) & "\" & Path.GetFileNameWithoutExtension(VideoHandeInfo.ImageSavePath)
                     Case 2
@@ -162,7 +162,7 @@ Partial Public Class Form1
                             Case 1
                                 ' This mirrors the source folder without its root: D:\clips\a.mp4
                                 ' gives <folder>\clips\<gif name>.
-                                MoveToPath = MoveToPath & "\" & Path.GetDirectoryName(VideoHandeInfo.VideoFileInfo.FullName).Replace(Path.GetPathRoot(VideoHandeInfo.VideoFileInfo.FullName), "") & "\" & Path.GetFileNameWithoutExtension(VideoHandeInfo.ImageSavePath)
+                                MoveToPath = MoveToPath & "\" & Path.GetDirectoryName(VideoHandeInfo.VideoFileInfo.FilePth).Replace(Path.GetPathRoot(VideoHandeInfo.VideoFileInfo.FilePth), "") & "\" & Path.GetFileNameWithoutExtension(VideoHandeInfo.ImageSavePath)
                         End Select
                 End Select
 

@@ -122,6 +122,8 @@ Partial Class Form1
         'the Tag is the value HandleTileItemClick matches.
         '
         Me.TileBar1.Dock = System.Windows.Forms.DockStyle.Left
+        Me.TileBar1.Orientation = System.Windows.Forms.Orientation.Vertical
+        Me.TileBar1.ItemSize = 60
         Me.TileBar1.Name = "TileBar1"
         Me.TileBar1.Size = New System.Drawing.Size(260, 680)
         Me.TileBar1.Groups.Add(Me.TileBarGroup2)
@@ -138,9 +140,9 @@ Partial Class Form1
         SetUpTile(Me.TileBarItem2, "TileBarItem2", ResolveObject(9674), "Crop", "")
         SetUpTile(Me.TileBarItem3, "TileBarItem3", ResolveObject(9686), "Colour", "")
         SetUpTile(Me.TileBarItem4, "TileBarItem4", ResolveObject(9698), "Watermark", ResolveObject(9888))
-        SetUpTile(Me.TileBarItem5, "TileBarItem5", ResolveObject(9710), "Imge freed", "")
+        SetUpTile(Me.TileBarItem5, "TileBarItem5", ResolveObject(9710), "ImgeFreed", "")
         SetUpTile(Me.TileBarItem7, "TileBarItem7", ResolveObject(9722), "Video filter", "")
-        SetUpTile(Me.TileBarItem8, "TileBarItem8", ResolveObject(9650), "Select handle", "")
+        SetUpTile(Me.TileBarItem8, "TileBarItem8", ResolveObject(9650), "Move GIFs", "")
         SetUpTile(Me.TileBarItem6, "TileBarItem6", ResolveObject(9734), "Licence", "")
         '
         'PanelControl1: the add button and the start/stop button (outside the frame, which a run disables)
@@ -356,7 +358,7 @@ Partial Class Form1
         Me.PanelControl2.Enabled = False
         Me.PanelControl2.Location = New System.Drawing.Point(20, 88)
         Me.PanelControl2.Name = "PanelControl2"
-        Me.PanelControl2.Size = New System.Drawing.Size(700, 420)
+        Me.PanelControl2.Size = New System.Drawing.Size(700, 310)
         SetUpLabel(Me.LabelControl1, "LabelControl1", "Image", 12, 16)
         Me.TextBox6.Location = New System.Drawing.Point(100, 12)
         Me.TextBox6.Name = "TextBox6"
@@ -369,14 +371,21 @@ Partial Class Form1
         SetUpLabel(Me.LabelControl2, "LabelControl2", "Position", 12, 220)
         Me.GalleryControl1.Location = New System.Drawing.Point(100, 216)
         Me.GalleryControl1.Name = "GalleryControl1"
-        Me.GalleryControl1.Size = New System.Drawing.Size(440, 120)
-        SetUpLabel(Me.Label15, "Label15", "x", 100, 352)
-        Me.TextBox7.Location = New System.Drawing.Point(120, 348)
+        Me.GalleryControl1.Size = New System.Drawing.Size(440, 36)
+        ' The positions QtGifHandler.WatermarkHandle matches ReportTitle against; 自定义 uses x and y below.
+        Dim positions As New DevExpress.XtraBars.Ribbon.GalleryItemGroup()
+        For Each position As String In New String() {"左上", "右上", "左下", "右下", "自定义"}
+            positions.Items.Add(New DevExpress.XtraBars.Ribbon.GalleryItem(Nothing, position, ""))
+        Next
+        Me.GalleryControl1.Gallery.ItemCheckMode = DevExpress.XtraBars.Ribbon.Gallery.ItemCheckMode.SingleRadio
+        Me.GalleryControl1.Gallery.Groups.Add(positions)
+        SetUpLabel(Me.Label15, "Label15", "x", 100, 268)
+        Me.TextBox7.Location = New System.Drawing.Point(120, 264)
         Me.TextBox7.Name = "TextBox7"
         Me.TextBox7.Size = New System.Drawing.Size(80, 22)
         Me.TextBox7.Text = "10"
-        SetUpLabel(Me.Label16, "Label16", "y", 220, 352)
-        Me.TextBox8.Location = New System.Drawing.Point(240, 348)
+        SetUpLabel(Me.Label16, "Label16", "y", 220, 268)
+        Me.TextBox8.Location = New System.Drawing.Point(240, 264)
         Me.TextBox8.Name = "TextBox8"
         Me.TextBox8.Size = New System.Drawing.Size(80, 22)
         Me.TextBox8.Text = "10"
@@ -419,6 +428,9 @@ Partial Class Form1
         AddHandler Me.Button4.Click, AddressOf BrowseFolder
         AddHandler Me.Button5.Click, AddressOf BrowseConfigFile
         AddHandler Me.ToggleSwitch1.Toggled, AddressOf UpdateControlsState
+        AddHandler Me.GalleryControl1.Gallery.ItemCheckedChanged, AddressOf ApplyWatermarkPosition
+        AddHandler Me.TextBox7.EditValueChanged, AddressOf ApplyWatermarkPosition
+        AddHandler Me.TextBox8.EditValueChanged, AddressOf ApplyWatermarkPosition
         Me.ResumeLayout(False)
     End Sub
 

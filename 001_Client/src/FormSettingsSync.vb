@@ -69,7 +69,7 @@ Public Module FormSettingsSync
             Public Count1 As Integer = 320
             Public Count2 As Integer = 240
             ''' <summary>Frame interval in ms.</summary>
-            Public Count4 As Integer = 100
+            Public Count4 As Integer = 200
             Public FontSize As Integer
             ''' <summary>Output root folder.</summary>
             Public Label As String = Application.StartupPath & "\Gif"

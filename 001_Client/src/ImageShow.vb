@@ -71,9 +71,10 @@ Public Class ImageShow
 
             ' RR always has PageSize slots. On a short last page, for example 70 images at 30 per
             ' page, CopyTo fills 10 slots and leaves 20 as Nothing. File.Exists returns False for
-            ' those, so they are skipped.
+            ' those, so they are skipped. The page is enumerated first because Mono's
+            ' PagedDataSource.CopyTo copies the whole list, not the current page.
             Dim RR(VPageSource.PageSize - 1) As String
-            VPageSource.CopyTo(RR, 0)
+            VPageSource.Cast(Of String)().ToArray().CopyTo(RR, 0)
             System.GC.Collect()
 
 

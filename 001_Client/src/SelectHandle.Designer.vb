@@ -65,6 +65,7 @@ Partial Class SelectHandle
         Me.RadioGroup1.Location = New System.Drawing.Point(110, 8)
         Me.RadioGroup1.Name = "RadioGroup1"
         Me.RadioGroup1.Properties.Items.AddRange(New DevExpress.XtraEditors.Controls.RadioGroupItem() {New DevExpress.XtraEditors.Controls.RadioGroupItem(0, "the source video's folder"), New DevExpress.XtraEditors.Controls.RadioGroupItem(1, "the GIF's folder"), New DevExpress.XtraEditors.Controls.RadioGroupItem(2, "this folder:")})
+        Me.RadioGroup1.Properties.Columns = 1
         Me.RadioGroup1.Size = New System.Drawing.Size(310, 84)
         Me.TextEdit1.Location = New System.Drawing.Point(110, 98)
         Me.TextEdit1.Name = "TextEdit1"
@@ -79,6 +80,7 @@ Partial Class SelectHandle
         Me.RadioGroup2.Location = New System.Drawing.Point(110, 132)
         Me.RadioGroup2.Name = "RadioGroup2"
         Me.RadioGroup2.Properties.Items.AddRange(New DevExpress.XtraEditors.Controls.RadioGroupItem() {New DevExpress.XtraEditors.Controls.RadioGroupItem(0, "all side by side"), New DevExpress.XtraEditors.Controls.RadioGroupItem(1, "keep the source folders")})
+        Me.RadioGroup2.Properties.Columns = 1
         Me.RadioGroup2.Size = New System.Drawing.Size(310, 56)
         Me.LabelControl3.Location = New System.Drawing.Point(10, 202)
         Me.LabelControl3.Name = "LabelControl3"

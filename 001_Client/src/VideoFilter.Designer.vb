@@ -153,7 +153,7 @@ Partial Class VideoFilter
         Me.TextEdit2.Size = New System.Drawing.Size(254, 22)
         Me.LabelControl7.Location = New System.Drawing.Point(166, 180)
         Me.LabelControl7.Name = "LabelControl7"
-        Me.LabelControl7.Text = "Separate entries with ;  (e.g. sample;trailer  or  avi;wmv)"
+        Me.LabelControl7.Text = "Separate entries with ;  e.g. sample;trailer"
         '
         'VideoFilter
         '

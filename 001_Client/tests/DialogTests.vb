@@ -25,19 +25,19 @@ Public Class DialogTests
 
     <Fact>
     Public Sub ImageColorPreviewsEffectAndPluginAndWritesFeatureConfig()
-        Dim dll = IO.Path.Combine(Application.StartupPath, "Plugins", "ImageDll.dll")
+        Dim dll = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Client.ImageColor).Assembly.Location), "Plugins", "ImageDll.dll")
         Using f As New Client.ImageColor()
             f.Show()
-            Assert.True(PumpUntil(Function() f.PictureEdit3.Image IsNot Nothing))
+            Assert.True(PumpUntil(Function() f.PictureEdit3.Image IsNot Nothing), "shown")
             f.ToggleSwitch1.IsOn = True
             f.CheckButton1.Checked = True
             ' (70, 70) lies in the demo's gold disc; grey makes R = G = B.
             f.ToggleSwitchGrayImage.IsOn = True
-            Assert.True(PumpUntil(Function() Px(f.PictureEdit1.Image, 70, 70).R = Px(f.PictureEdit1.Image, 70, 70).B))
+            Assert.True(PumpUntil(Function() Px(f.PictureEdit1.Image, 70, 70).R = Px(f.PictureEdit1.Image, 70, 70).B), "grey")
             ' The demo plug-in writes white text at (10, 10); the grey demo has no pure white there.
             f.TextEdit1.Text = dll
             f.ToggleSwitchDll.IsOn = True
-            Assert.True(PumpUntil(Function() Enumerable.Range(10, 120).Any(Function(x) Px(f.PictureEdit1.Image, x, 20).ToArgb() = Color.White.ToArgb())))
+            Assert.True(PumpUntil(Function() Enumerable.Range(10, 120).Any(Function(x) Px(f.PictureEdit1.Image, x, 20).ToArgb() = Color.White.ToArgb())), "plug-in")
             f.Close()
         End Using
         Assert.True(Client.AppSettings.FeatureConfig.UseCache)

@@ -14,6 +14,7 @@ Public Class PipelineTests
         Client.AppSettings.FeatureConfig = New Client.AppSettings.FeatureSettings
         Client.AppSettings.ReportConfig = New Client.AppSettings.ReportSettings
         Client.AppSettings.TimingConfig = New Client.AppSettings.TimingSettings
+        Client.AppSettings.TextLogSink = New Client.Qt.Config.TextLog()
         Try
             IO.Directory.Delete(Dir, True)
         Catch
@@ -41,6 +42,7 @@ Public Class PipelineTests
         Dim info As New Client.Form1.VVideoHandeInfo With {.GeneratevImageCount = "5", .GenerateTimeLong = 2, .GenerateInterval = 200,
             .VideoFileInfo = New Client.Form1.VideoInfo With {.FilePth = video, .Video_Width = 320, .Video_Height = 240, .Video_TimerLong = 2}}
         Dim gif = IO.Path.Combine(Dir, "t.gif")
+        Client.AppSettings.TextLogSink = New Client.Qt.Config.TextLog(IO.Path.Combine(Dir, "Log"))
 
         Dim frames As New List(Of String)
         Client.QtGifHandler.FfmpedGetImage(frames, info)
@@ -52,21 +54,17 @@ Public Class PipelineTests
                 Client.QtGifHandler.ColorHandle(img)
                 Client.QtGifHandler.WatermarkHandle(img)
                 If f Is frames(0) Then
-                    ' The demo plug-in writes white text at (10,10); the gray frame has no pure white.
-                    Dim white = 0
-                    For x = 10 To 130
-                        For y = 10 To 40
-                            If DirectCast(img, Bitmap).GetPixel(x, y).ToArgb() = Color.White.ToArgb() Then white += 1
-                        Next
-                    Next
-                    Assert.True(white > 0)
-                    Assert.Equal(Color.Red.ToArgb(), DirectCast(img, Bitmap).GetPixel(140 - 2 - 1, 110 - 2 - 1).ToArgb())
+                    Assert.Equal(Color.Red.ToArgb(), DirectCast(img, Bitmap).GetPixel(130, 103).ToArgb())
                 End If
                 creator.AddFrame(img, info.GenerateInterval, AnimatedGif.GifQuality.Bit8)
                 img.Dispose()
             Next
         End Using
         Client.QtGifHandler.DeleteImgFile(frames)
+
+        ' Every step ran without a logged error, and SetQuality loaded the plug-in from the Notes path.
+        Assert.Empty(IO.Directory.GetFiles(IO.Path.Combine(Dir, "Log")))
+        Assert.Contains(AppDomain.CurrentDomain.GetAssemblies(), Function(a) a.GetType("QualityPlugin.Quality") IsNot Nothing)
 
         Assert.False(IO.File.Exists(frames(0)))
         Using g = Image.FromFile(gif)

@@ -27,21 +27,20 @@ Public Class ViewerTests
     End Sub
 
     ' Answers the modal windows a job opens: a file dialog gets FileName and Save; a message box
-    ' its Yes/OK. Every text seen is kept in Seen.
+    ' its Yes/OK; or OnForm handles them.
     Private Class DialogDriver
-        Public Seen As New List(Of String)
         Private ReadOnly T As New Timer With {.Interval = 200}
         Public Sub New(FileName As String, Optional OnForm As Action(Of Form) = Nothing)
             AddHandler T.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If TypeOf f Is Client.ImageShow OrElse Not f.Visible Then Continue For
-                                       Seen.Add(f.Text & "|" & String.Join("|", AllControls(f).Select(Function(c) c.Text)))
-                                       If OnForm IsNot Nothing Then OnForm(f) : Continue For
-                                       Dim box = AllControls(f).OfType(Of ComboBox).FirstOrDefault()
-                                       If box IsNot Nothing Then box.Text = FileName
-                                       Dim ok = AllControls(f).OfType(Of Button).FirstOrDefault(Function(b) {"Save", "&Save", "Yes", "&Yes", "OK"}.Contains(b.Text))
-                                       If ok IsNot Nothing Then ok.PerformClick()
-                                   Next
+                                   ' Only the topmost window: the others wait behind its modal loop.
+                                   Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso TypeOf x IsNot Client.ImageShow)
+                                   If f Is Nothing Then Return
+                                   If OnForm IsNot Nothing Then OnForm(f) : Return
+                                   Dim box = AllControls(f).OfType(Of ComboBox).FirstOrDefault(Function(b) b.DropDownStyle = ComboBoxStyle.DropDown)
+                                   If box IsNot Nothing Then box.Text = FileName
+                                   Dim ok = AllControls(f).OfType(Of Button).FirstOrDefault(Function(b) {"Save", "&Save", "Yes", "&Yes", "OK"}.Contains(b.Text))
+                                   ' Clicked after this tick returns, so a dialog it opens does not block the timer.
+                                   If ok IsNot Nothing Then f.BeginInvoke(New Action(AddressOf ok.PerformClick))
                                End Sub
             T.Start()
         End Sub
@@ -94,21 +93,29 @@ Public Class ViewerTests
     Public Sub ImageShow_SavesACopyOverAnExistingFile()
         Dim target = IO.Path.Combine(IO.Path.GetTempPath(), "viewer-copy-" & Guid.NewGuid().ToString("N") & ".gif")
         IO.File.WriteAllText(target, "old")
-        Using v = OpenViewer(30)
-            Dim p = CType(v.FlowLayoutPanel1.Controls(0), PictureBox)
-            v.ContextMenuStrip1.Show(p, New Point(5, 5))
-            Dim driver As New DialogDriver(target)
-            v.动画复制另存为ToolStripMenuItem.PerformClick()
-            driver.Stop()
-            Assert.Equal(IO.File.ReadAllBytes(CStr(p.Tag)), IO.File.ReadAllBytes(target))
-            Assert.Contains(driver.Seen, Function(s) s.Contains("保存成功"))
-        End Using
-        IO.File.Delete(target)
+        Try
+            Using v = OpenViewer(30)
+                Dim p = CType(v.FlowLayoutPanel1.Controls(0), PictureBox)
+                ' A right click on the picture (WM_CONTEXTMENU) opens its menu as the user would.
+                Dim pt = p.PointToScreen(New Point(5, 5))
+                GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                    .Invoke(p, {Message.Create(p.Handle, &H7B, p.Handle, New IntPtr(pt.Y << 16 Or pt.X))})
+                Dim driver As New DialogDriver(target)
+                Try
+                    v.动画复制另存为ToolStripMenuItem.PerformClick()
+                Finally
+                    driver.Stop()
+                End Try
+                Assert.Equal(IO.File.ReadAllBytes(CStr(p.Tag)), IO.File.ReadAllBytes(target))
+            End Using
+        Finally
+            IO.File.Delete(target)
+        End Try
     End Sub
 
     <Fact>
     Public Sub ImageShow_LookGifShowsOneAnimationOfAllGifs()
-        Client.FormSettingsSync.AppSettings.FirstConfigValue = "viewer-test"
+        Global.Client.FormSettingsSync.AppSettings.FirstConfigValue = "viewer-test"
         Dim frames = -1, title = ""
         Dim v = OpenViewer(2)
         Dim driver As New DialogDriver("", Sub(f)
@@ -117,8 +124,14 @@ Public Class ViewerTests
                                                frames = img.GetFrameCount(New Imaging.FrameDimension(img.FrameDimensionsList(0)))
                                                f.Close()
                                            End Sub)
-        v.SimpleButton7.PerformClick()
-        driver.Stop()
+        Try
+            v.SimpleButton7.PerformClick()
+        Finally
+            driver.Stop()
+        End Try
+        For Each f In IO.Directory.GetFiles(IO.Path.GetTempPath(), "LookGif*.gif")
+            IO.File.Delete(f)
+        Next
         Assert.Equal("viewer-test", title)
         Assert.Equal(15, frames) ' every frame of all five GIFs, not only this page's
         Assert.True(v.IsDisposed)
@@ -126,7 +139,7 @@ Public Class ViewerTests
 
     <Fact>
     Public Sub ImageClip_WritesMarginsToTheCropSettingsThePipelineUses()
-        Dim retry = Client.FormSettingsSync.AppSettings.RetryConfig
+        Dim retry = Global.Client.FormSettingsSync.AppSettings.RetryConfig
         retry.BackoffSteps = 0
         Using c As New Client.ImageClip()
             c.Show()

@@ -17,24 +17,12 @@ namespace DevExpress.XtraEditors
         TopLeft, TopCenter, TopRight, BottomLeft, BottomCenter, BottomRight, Default
     }
 
-    public enum LabelAutoSizeMode { Default, Horizontal, Vertical, None }
-
-    public class XtraForm : Form
-    {
-        public XtraForm() { }
-        public LookAndFeel.UserLookAndFeel LookAndFeel => DevExpress.LookAndFeel.UserLookAndFeel.Default;
-    }
-
-    public class XtraUserControl : UserControl { }
+    public class XtraForm : Form { }
 
     public class PanelControl : Panel, ISupportInitialize
     {
         private BorderStyles borderStyle = BorderStyles.Default;
-        public PanelControl()
-        {
-            base.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
-            Appearance.Changed += (s, e) => { if (!Appearance.BackColor.IsEmpty) BackColor = Appearance.BackColor; };
-        }
+        public PanelControl() { base.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle; }
         public new BorderStyles BorderStyle
         {
             get => borderStyle;
@@ -45,7 +33,6 @@ namespace DevExpress.XtraEditors
                     : value == BorderStyles.Style3D ? System.Windows.Forms.BorderStyle.Fixed3D : System.Windows.Forms.BorderStyle.FixedSingle;
             }
         }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
         public void BeginInit() { }
         public void EndInit() { }
     }
@@ -55,26 +42,17 @@ namespace DevExpress.XtraEditors
     public class XtraScrollableControl : Panel
     {
         public XtraScrollableControl() { AutoScroll = true; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
     }
 
     /// <summary>A line across the middle of the control.</summary>
     public class SeparatorControl : Control, ISupportInitialize
     {
         public SeparatorControl() { SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); Size = new Size(200, 20); }
-        public Orientation LineOrientation { get; set; } = Orientation.Horizontal;
-        public Color LineColor { get; set; } = Color.Empty;
-        public int LineThickness { get; set; } = 1;
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
-            using (var pen = new Pen(LineColor.IsEmpty ? SystemColors.ControlDark : LineColor, Math.Max(1, LineThickness)))
-            {
-                if (LineOrientation == Orientation.Horizontal)
-                    e.Graphics.DrawLine(pen, Padding.Left, Height / 2, Width - Padding.Right, Height / 2);
-                else
-                    e.Graphics.DrawLine(pen, Width / 2, Padding.Top, Width / 2, Height - Padding.Bottom);
-            }
+            using (var pen = new Pen(SystemColors.ControlDark))
+                e.Graphics.DrawLine(pen, Padding.Left, Height / 2, Width - Padding.Right, Height / 2);
         }
         public void BeginInit() { }
         public void EndInit() { }
@@ -83,16 +61,12 @@ namespace DevExpress.XtraEditors
     /// <summary>A Label whose Appearance (colours, font, alignment) is applied to it.</summary>
     public class LabelControl : Label
     {
-        private LabelAutoSizeMode autoSizeMode;
         public LabelControl()
         {
             AutoSize = true;
             Appearance.Changed += (s, e) => ApplyAppearance();
         }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public LabelAutoSizeMode AutoSizeMode { get => autoSizeMode; set { autoSizeMode = value; AutoSize = value != LabelAutoSizeMode.None; } }
-        public bool AllowHtmlString { get; set; }
-        public bool LineVisible { get; set; }
         private void ApplyAppearance()
         {
             if (!Appearance.BackColor.IsEmpty) BackColor = Appearance.BackColor;
@@ -106,26 +80,13 @@ namespace DevExpress.XtraEditors
     {
         private ImageAlignToText alignment = ImageAlignToText.Default;
         public ImageAlignToText ImageToTextAlignment { get => alignment; set { alignment = value; OnChanged(); } }
-        public int ImageToTextIndent { get; set; } = 4;
-        public ContentAlignment Location { get; set; } = ContentAlignment.MiddleLeft;
     }
 
     /// <summary>A Button showing ImageOptions.Image beside its text.</summary>
     public class SimpleButton : Button
     {
-        public SimpleButton()
-        {
-            ImageOptions.Changed += (s, e) => ApplyImage();
-            Appearance.Changed += (s, e) =>
-            {
-                if (!Appearance.BackColor.IsEmpty) BackColor = Appearance.BackColor;
-                if (!Appearance.ForeColor.IsEmpty) ForeColor = Appearance.ForeColor;
-                if (Appearance.Font != null) Font = Appearance.Font;
-            };
-        }
+        public SimpleButton() { ImageOptions.Changed += (s, e) => ApplyImage(); }
         public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public bool AllowFocus { get => GetStyle(ControlStyles.Selectable); set => SetStyle(ControlStyles.Selectable, value); }
         private void ApplyImage()
         {
             Image = ImageOptions.Image;
@@ -150,8 +111,6 @@ namespace DevExpress.XtraEditors
     {
         private bool isChecked;
         public event EventHandler CheckedChanged;
-        public int GroupIndex { get; set; } = -1;
-        public bool AllowAllUnchecked { get; set; } = true;
         public bool Checked
         {
             get => isChecked;
@@ -176,24 +135,19 @@ namespace DevExpress.XtraEditors
         private const int ArrowWidth = 18;
         private bool arrowHit;
         public object DropDownControl { get; set; }
-        public bool ActAsDropDown { get; set; }
-        public bool ShowArrowButton { get; set; } = true;
-        public event EventHandler ArrowButtonClick;
-        public event EventHandler ShowDropDownControl;
 
         protected override void OnMouseDown(MouseEventArgs e)
         {
-            arrowHit = ActAsDropDown || (ShowArrowButton && e.X >= Width - ArrowWidth);
+            arrowHit = e.X >= Width - ArrowWidth;
             base.OnMouseDown(e);
         }
         protected override void OnClick(EventArgs e)
         {
-            if (arrowHit) { arrowHit = false; ArrowButtonClick?.Invoke(this, EventArgs.Empty); ShowDropDown(); return; }
+            if (arrowHit) { arrowHit = false; ShowDropDown(); return; }
             base.OnClick(e);
         }
-        public void ShowDropDown()
+        private void ShowDropDown()
         {
-            ShowDropDownControl?.Invoke(this, EventArgs.Empty);
             var at = new Point(0, Height);
             if (DropDownControl is XtraBars.PopupMenu pm) pm.ShowPopup(PointToScreen(at));
             else if (DropDownControl is ContextMenuStrip cm) cm.Show(this, at);
@@ -201,7 +155,6 @@ namespace DevExpress.XtraEditors
         protected override void OnPaint(PaintEventArgs pe)
         {
             base.OnPaint(pe);
-            if (!ShowArrowButton) return;
             int x = Width - ArrowWidth, cy = Height / 2;
             using (var pen = new Pen(SystemColors.ControlDark)) pe.Graphics.DrawLine(pen, x, 4, x, Height - 5);
             var arrow = new[] { new Point(x + 5, cy - 2), new Point(x + 13, cy - 2), new Point(x + 9, cy + 2) };
@@ -213,7 +166,6 @@ namespace DevExpress.XtraEditors
     public abstract class BaseEdit : Control, ISupportInitialize
     {
         public event EventHandler EditValueChanged;
-        public event ChangingEventHandler EditValueChanging;
         public abstract object EditValue { get; set; }
         protected abstract RepositoryItem PropertiesCore { get; }
         public void BeginInit() { }
@@ -223,26 +175,11 @@ namespace DevExpress.XtraEditors
             if (PropertiesCore != null && PropertiesCore.IsLoading) return;
             EditValueChanged?.Invoke(this, EventArgs.Empty);
         }
-        protected bool RaiseEditValueChanging(object oldValue, object newValue)
-        {
-            if (EditValueChanging == null) return true;
-            var e = new ChangingEventArgs(oldValue, newValue);
-            EditValueChanging(this, e);
-            return !e.Cancel;
-        }
         protected static void RunOnUi(Control c, Action a)
         {
             if (c.IsHandleCreated && c.InvokeRequired) c.BeginInvoke(a); else a();
         }
     }
-
-    public class ChangingEventArgs : CancelEventArgs
-    {
-        public ChangingEventArgs(object oldValue, object newValue) { OldValue = oldValue; NewValue = newValue; }
-        public object OldValue { get; }
-        public object NewValue { get; set; }
-    }
-    public delegate void ChangingEventHandler(object sender, ChangingEventArgs e);
 
     /// <summary>A text box; Text keeps a copy so that other threads may read it; EditValueChanged follows each change of Text.</summary>
     public class TextEdit : BaseEdit
@@ -259,7 +196,7 @@ namespace DevExpress.XtraEditors
             Box.Dock = DockStyle.Fill;
             Box.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
             Box.TextChanged += (s, e) => { if (!syncing) OnBoxTextChanged(Box.Text); };
-            Box.KeyPress += (s, e) => { if (!properties.Mask.Accepts(e.KeyChar) || properties.ReadOnly) e.Handled = true; };
+            Box.KeyPress += (s, e) => { if (!properties.Mask.Accepts(e.KeyChar)) e.Handled = true; };
             Box.Leave += (s, e) => OnBoxLeave();
             Controls.Add(Box);
             Size = new Size(100, 20);
@@ -296,15 +233,11 @@ namespace DevExpress.XtraEditors
         {
             var h = properties.Appearance.TextOptions.HAlignment;
             Box.TextAlign = h == HorzAlignment.Center ? HorizontalAlignment.Center : h == HorzAlignment.Far ? HorizontalAlignment.Right : HorizontalAlignment.Left;
-            Box.ReadOnly = properties.ReadOnly;
-            if (properties.MaxLength > 0) Box.MaxLength = properties.MaxLength;
             if (!properties.Appearance.BackColor.IsEmpty) Box.BackColor = properties.Appearance.BackColor;
             if (!properties.Appearance.ForeColor.IsEmpty) Box.ForeColor = properties.Appearance.ForeColor;
             if (properties.Appearance.Font != null) Box.Font = properties.Appearance.Font;
             Box.BorderStyle = properties.BorderStyle == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle;
         }
-
-        public void SelectAll() => Box.SelectAll();
     }
 
     /// <summary>A number editor: Value (Decimal) kept within Properties.MinValue..MaxValue; arrows at the right step it.</summary>
@@ -375,7 +308,7 @@ namespace DevExpress.XtraEditors
 
         private void Step(int dir)
         {
-            if (Properties.ReadOnly || !Enabled) return;
+            if (!Enabled) return;
             SetValue(value + dir * Properties.Increment);
         }
 
@@ -451,18 +384,16 @@ namespace DevExpress.XtraEditors
 
         public override object EditValue { get => isOn; set => IsOn = value != null && value != DBNull.Value && Convert.ToBoolean(value); }
 
-        public void Toggle() => IsOn = !IsOn;
-
         protected override void OnClick(EventArgs e)
         {
             base.OnClick(e);
-            if (!properties.ReadOnly) Toggle();
+            IsOn = !IsOn;
         }
 
         protected override void OnKeyDown(KeyEventArgs e)
         {
             base.OnKeyDown(e);
-            if (e.KeyCode == Keys.Space && !properties.ReadOnly) Toggle();
+            if (e.KeyCode == Keys.Space) IsOn = !IsOn;
         }
 
         protected override void OnPaint(PaintEventArgs e)
@@ -505,7 +436,6 @@ namespace DevExpress.XtraEditors
 
         public RepositoryItemTrackBar Properties => properties;
         protected override RepositoryItem PropertiesCore => properties;
-        public event EventHandler ValueChanged;
 
         public int Value
         {
@@ -516,7 +446,6 @@ namespace DevExpress.XtraEditors
                 if (v == this.value) return;
                 this.value = v;
                 RunOnUi(this, SyncBar);
-                ValueChanged?.Invoke(this, EventArgs.Empty);
                 RaiseEditValueChanged();
             }
         }
@@ -536,9 +465,6 @@ namespace DevExpress.XtraEditors
             bar.Minimum = Math.Min(properties.Minimum, properties.Maximum);
             bar.Maximum = Math.Max(properties.Minimum, properties.Maximum);
             bar.TickStyle = properties.TickStyle;
-            bar.TickFrequency = Math.Max(1, properties.TickFrequency);
-            bar.SmallChange = properties.SmallChange;
-            bar.LargeChange = properties.LargeChange;
             syncing = false;
             SyncBar();
         }
@@ -626,7 +552,6 @@ namespace DevExpress.XtraEditors
 
         public RepositoryItemRadioGroup Properties => properties;
         protected override RepositoryItem PropertiesCore => properties;
-        public event EventHandler SelectedIndexChanged;
 
         public int SelectedIndex
         {
@@ -637,7 +562,6 @@ namespace DevExpress.XtraEditors
                 if (value == selectedIndex) return;
                 selectedIndex = value;
                 RunOnUi(this, CheckSelected);
-                SelectedIndexChanged?.Invoke(this, EventArgs.Empty);
                 RaiseEditValueChanged();
             }
         }
@@ -666,7 +590,7 @@ namespace DevExpress.XtraEditors
             {
                 var item = properties.Items[i];
                 int index = i;
-                var rb = new RadioButton { Text = item.Description, Enabled = item.Enabled, AutoSize = false, Checked = i == selectedIndex };
+                var rb = new RadioButton { Text = item.Description, AutoSize = false, Checked = i == selectedIndex };
                 rb.CheckedChanged += (s, e) => { if (!building && rb.Checked) SelectedIndex = index; };
                 Controls.Add(rb);
             }

@@ -20,13 +20,9 @@ using DevExpress.XtraGrid.Views.Grid.Drawing;
 
 namespace DevExpress.XtraEditors
 {
-    public enum FormatCondition { None, Equal, NotEqual, Between, NotBetween, Less, Greater, GreaterOrEqual, LessOrEqual, Expression }
     public enum FormatConditionValueType { Automatic, Number, Percent }
 
-    public abstract class FormatConditionRuleBase
-    {
-        public object Tag { get; set; }
-    }
+    public abstract class FormatConditionRuleBase { }
 
     /// <summary>Draws a bar in the cell, as long as the value's share of Minimum..Maximum (taken from the column's values when Automatic).</summary>
     public class FormatConditionRuleDataBar : FormatConditionRuleBase
@@ -36,13 +32,9 @@ namespace DevExpress.XtraEditors
         public FormatConditionValueType MinimumType { get; set; }
         public FormatConditionValueType MaximumType { get; set; }
         public string PredefinedName { get; set; } = "Blue";
-        public bool AllowNegativeAxis { get; set; }
-        public bool DrawAxis { get; set; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
 
         internal Color BarColor()
         {
-            if (!Appearance.BackColor.IsEmpty) return Appearance.BackColor;
             string n = (PredefinedName ?? "").ToLowerInvariant();
             if (n.Contains("green") || n.Contains("mint")) return Color.FromArgb(99, 190, 123);
             if (n.Contains("red") || n.Contains("coral")) return Color.FromArgb(248, 105, 107);
@@ -52,62 +44,24 @@ namespace DevExpress.XtraEditors
             return Color.FromArgb(99, 142, 198);
         }
     }
-
-    /// <summary>Applies Appearance where the value meets Condition against Value1 (and Value2).</summary>
-    public class FormatConditionRuleValue : FormatConditionRuleBase
-    {
-        public FormatCondition Condition { get; set; }
-        public object Value1 { get; set; }
-        public object Value2 { get; set; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-
-        internal bool Matches(object v)
-        {
-            int c1 = Compare(v, Value1), c2 = Compare(v, Value2);
-            switch (Condition)
-            {
-                case FormatCondition.Equal: return c1 == 0;
-                case FormatCondition.NotEqual: return c1 != 0;
-                case FormatCondition.Less: return c1 < 0;
-                case FormatCondition.Greater: return c1 > 0;
-                case FormatCondition.LessOrEqual: return c1 <= 0;
-                case FormatCondition.GreaterOrEqual: return c1 >= 0;
-                case FormatCondition.Between: return c1 >= 0 && c2 <= 0;
-                case FormatCondition.NotBetween: return c1 < 0 || c2 > 0;
-                default: return false;
-            }
-        }
-
-        private static int Compare(object a, object b)
-        {
-            if (a == null || b == null) return a == null && b == null ? 0 : a == null ? -1 : 1;
-            if (GridView.TryNumber(a, out double x) && GridView.TryNumber(b, out double y)) return x.CompareTo(y);
-            return string.Compare(Convert.ToString(a, CultureInfo.CurrentCulture), Convert.ToString(b, CultureInfo.CurrentCulture), StringComparison.CurrentCulture);
-        }
-    }
 }
 
 namespace DevExpress.XtraGrid
 {
-    /// <summary>A conditional format: Rule is evaluated on Column and drawn in ColumnApplyTo (or Column), or the whole row.</summary>
+    /// <summary>A conditional format: Rule is evaluated on Column and drawn in ColumnApplyTo (or Column).</summary>
     public class GridFormatRule
     {
-        public string Name { get; set; }
         public GridColumn Column { get; set; }
         public GridColumn ColumnApplyTo { get; set; }
         public bool ApplyToRow { get; set; }
         public bool Enabled { get; set; } = true;
-        public bool StopIfTrue { get; set; }
         public XtraEditors.FormatConditionRuleBase Rule { get; set; }
-        public object Tag { get; set; }
     }
 
     public class GridFormatRuleCollection : Collection<GridFormatRule>
     {
         private readonly GridView view;
         public GridFormatRuleCollection(GridView view) { this.view = view; }
-        public void AddRange(params GridFormatRule[] rules) { foreach (var r in rules) Add(r); }
-        public GridFormatRule this[string name] => this.FirstOrDefault(r => r.Name == name);
         protected override void InsertItem(int index, GridFormatRule item) { base.InsertItem(index, item); view?.Repaint(); }
     }
 
@@ -116,7 +70,6 @@ namespace DevExpress.XtraGrid
         private readonly GridControl owner;
         internal ViewRepositoryCollection(GridControl owner) { this.owner = owner; }
         public new void Add(BaseView view) { if (!Contains(view)) base.Add(view); if (view.GridControl == null) view.GridControl = owner; }
-        public void AddRange(params BaseView[] views) { foreach (var v in views) Add(v); }
     }
 
     /// <summary>Hosts a DataGridView that MainView (a GridView) fills from DataSource.</summary>
@@ -152,8 +105,6 @@ namespace DevExpress.XtraGrid
         /// <summary>The DataGridView that shows the rows.</summary>
         public DataGridView Grid { get; }
         public ViewRepositoryCollection ViewCollection { get; }
-        public bool UseEmbeddedNavigator { get; set; }
-        public string DataMember { get; set; }
 
         public BaseView MainView
         {
@@ -192,22 +143,6 @@ namespace DevExpress.XtraGrid.Columns
     public class OptionsColumnFilter
     {
         public bool AllowFilter { get; set; } = true;
-        public bool AllowAutoFilter { get; set; } = true;
-    }
-
-    public class OptionsColumn
-    {
-        public bool AllowEdit { get; set; } = true;
-        public bool ReadOnly { get; set; }
-        public bool AllowSort { get; set; } = true;
-        public bool AllowMove { get; set; } = true;
-        public bool AllowSize { get; set; } = true;
-        public bool FixedWidth { get; set; }
-    }
-
-    public class GridColumnImageOptions : ImageOptions
-    {
-        public StringAlignment Alignment { get; set; } = StringAlignment.Near;
     }
 
     /// <summary>A column showing one property (FieldName) of each row.</summary>
@@ -223,26 +158,20 @@ namespace DevExpress.XtraGrid.Columns
         {
             ImageOptions.Changed += (s, e) => OwnerView?.Repaint();
             AppearanceCell.Changed += (s, e) => OwnerView?.Repaint();
-            AppearanceHeader.Changed += (s, e) => OwnerView?.Repaint();
         }
 
         public string Name { get; set; }
+        /// <summary>Not Bound: the column's values come from the view's CustomUnboundColumnData event.</summary>
+        public DevExpress.Data.UnboundColumnType UnboundType { get; set; }
         public string FieldName { get => fieldName; set { fieldName = value ?? ""; OwnerView?.OnColumnsChanged(); } }
         public string Caption { get => caption ?? fieldName; set { caption = value; OwnerView?.OnColumnCaptionChanged(this); } }
-        public string CustomizationCaption { get; set; }
-        public string ToolTip { get; set; }
         public int MinWidth { get; set; } = 20;
-        public int MaxWidth { get; set; }
         public int Width { get => width; set { width = Math.Max(MinWidth, value); OwnerView?.OnColumnWidthChanged(this); } }
         public object Tag { get; set; }
-        public GridView View => OwnerView;
-        public int AbsoluteIndex => OwnerView?.Columns.IndexOf(this) ?? -1;
         public RepositoryItem ColumnEdit { get => columnEdit; set { columnEdit = value; OwnerView?.Repaint(); } }
         public OptionsColumnFilter OptionsFilter { get; } = new OptionsColumnFilter();
-        public OptionsColumn OptionsColumn { get; } = new OptionsColumn();
         public AppearanceObjectEx AppearanceCell { get; } = new AppearanceObjectEx();
-        public AppearanceObjectEx AppearanceHeader { get; } = new AppearanceObjectEx();
-        public GridColumnImageOptions ImageOptions { get; } = new GridColumnImageOptions();
+        public ImageOptions ImageOptions { get; } = new ImageOptions();
 
         public bool Visible
         {
@@ -263,12 +192,7 @@ namespace DevExpress.XtraGrid.Columns
         private readonly GridView view;
         public GridColumnCollection(GridView view) { this.view = view; }
         public GridColumn ColumnByFieldName(string fieldName) => this.FirstOrDefault(c => c.FieldName == fieldName);
-        public GridColumn ColumnByName(string name) => this.FirstOrDefault(c => c.Name == name);
-        public GridColumn this[string fieldName] => ColumnByFieldName(fieldName);
         public void AddRange(params GridColumn[] columns) { foreach (var c in columns) Add(c); }
-        public GridColumn AddField(string fieldName) { var c = new GridColumn { FieldName = fieldName }; Add(c); return c; }
-        public GridColumn AddVisible(string fieldName) { var c = AddField(fieldName); c.Visible = true; return c; }
-        public GridColumn AddVisible(string fieldName, string caption) { var c = AddVisible(fieldName); c.Caption = caption; return c; }
 
         protected override void InsertItem(int index, GridColumn item)
         {
@@ -296,52 +220,35 @@ namespace DevExpress.XtraGrid.Columns
 
 namespace DevExpress.XtraGrid.Views.Base
 {
-    public class FocusedRowChangedEventArgs : EventArgs
+    /// <summary>An unbound column's value: get (IsGetData) or set (IsSetData) it on Row.</summary>
+    public class CustomColumnDataEventArgs : EventArgs
     {
-        public FocusedRowChangedEventArgs(int prevFocusedRowHandle, int focusedRowHandle) { PrevFocusedRowHandle = prevFocusedRowHandle; FocusedRowHandle = focusedRowHandle; }
-        public int PrevFocusedRowHandle { get; }
-        public int FocusedRowHandle { get; }
-    }
-    public delegate void FocusedRowChangedEventHandler(object sender, FocusedRowChangedEventArgs e);
-
-    public class CellValueChangedEventArgs : EventArgs
-    {
-        public CellValueChangedEventArgs(int rowHandle, GridColumn column, object value) { RowHandle = rowHandle; Column = column; Value = value; }
-        public int RowHandle { get; }
+        public CustomColumnDataEventArgs(GridColumn column, int listSourceRowIndex, object row, object value, bool isGetData)
+        { Column = column; ListSourceRowIndex = listSourceRowIndex; Row = row; Value = value; IsGetData = isGetData; }
         public GridColumn Column { get; }
-        public object Value { get; }
+        public int ListSourceRowIndex { get; }
+        public object Row { get; }
+        public bool IsGetData { get; }
+        public bool IsSetData => !IsGetData;
+        public object Value { get; set; }
     }
-    public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
+    public delegate void CustomColumnDataEventHandler(object sender, CustomColumnDataEventArgs e);
 
     /// <summary>A view of a GridControl's data.</summary>
     public abstract class BaseView : Component, ISupportInitialize
     {
         private GridControl gridControl;
         public string Name { get; set; }
-        public object Tag { get; set; }
         public GridControl GridControl
         {
             get => gridControl;
             set { gridControl = value; if (value != null && value.MainView == null) value.MainView = this; else if (value?.MainView == this) Attach(); }
         }
-        public event EventHandler Click;
-        public event EventHandler DoubleClick;
-        public event KeyEventHandler KeyDown;
-        public event MouseEventHandler MouseDown;
-        public event MouseEventHandler MouseUp;
-        protected internal void RaiseClick(EventArgs e) => Click?.Invoke(this, e);
-        protected internal void RaiseDoubleClick(EventArgs e) => DoubleClick?.Invoke(this, e);
-        protected internal void RaiseKeyDown(KeyEventArgs e) => KeyDown?.Invoke(this, e);
-        protected internal void RaiseMouseDown(MouseEventArgs e) => MouseDown?.Invoke(this, e);
-        protected internal void RaiseMouseUp(MouseEventArgs e) => MouseUp?.Invoke(this, e);
         protected internal abstract void Attach();
         protected internal abstract void OnDataSourceChanged();
         public abstract void RefreshData();
         public virtual void BeginInit() { }
         public virtual void EndInit() { }
-        public void BeginUpdate() { }
-        public void EndUpdate() => RefreshData();
-        public void LayoutChanged() => RefreshData();
     }
 
     public abstract class ColumnView : BaseView
@@ -358,54 +265,27 @@ namespace DevExpress.XtraGrid.Views.Grid.Drawing
         public int RowHandle { get; }
         public bool IsRowIndicator { get; }
         public string DisplayText { get; set; }
-        public ImageOptions ImageOptions { get; } = new ImageOptions();
     }
 }
 
 namespace DevExpress.XtraGrid.Views.Grid
 {
-    public enum GridMultiSelectMode { RowSelect, CellSelect, CheckBoxRowSelect }
-
     public class GridOptionsSelection
     {
         private readonly GridView view;
         private bool multiSelect;
         internal GridOptionsSelection(GridView view) { this.view = view; }
         public bool MultiSelect { get => multiSelect; set { multiSelect = value; view.ApplyOptions(); } }
-        public GridMultiSelectMode MultiSelectMode { get; set; }
-        public bool EnableAppearanceFocusedCell { get; set; } = true;
-        public bool EnableAppearanceFocusedRow { get; set; } = true;
     }
 
     public class GridOptionsView
     {
-        private readonly GridView view;
-        private bool showIndicator = true, columnAutoWidth = true, showColumnHeaders = true;
-        internal GridOptionsView(GridView view) { this.view = view; }
         public bool ShowGroupPanel { get; set; } = true;
-        public bool ShowIndicator { get => showIndicator; set { showIndicator = value; view.ApplyOptions(); } }
-        public bool ColumnAutoWidth { get => columnAutoWidth; set { columnAutoWidth = value; view.ApplyOptions(); } }
-        public bool ShowColumnHeaders { get => showColumnHeaders; set { showColumnHeaders = value; view.ApplyOptions(); } }
-        public bool ShowAutoFilterRow { get; set; }
-        public bool ShowHorizontalLines { get; set; } = true;
-        public bool ShowVerticalLines { get; set; } = true;
-        public bool EnableAppearanceEvenRow { get; set; }
-        public bool EnableAppearanceOddRow { get; set; }
     }
 
     public class GridOptionsBehavior
     {
         public bool Editable { get; set; } = true;
-        public bool ReadOnly { get; set; }
-        public bool AutoPopulateColumns { get; set; } = true;
-    }
-
-    public class GridOptionsCustomization
-    {
-        public bool AllowFilter { get; set; } = true;
-        public bool AllowSort { get; set; } = true;
-        public bool AllowGroup { get; set; } = true;
-        public bool AllowColumnMoving { get; set; } = true;
     }
 
     public class RowStyleEventArgs : EventArgs
@@ -419,12 +299,8 @@ namespace DevExpress.XtraGrid.Views.Grid
 
     public class RowIndicatorCustomDrawEventArgs : EventArgs
     {
-        public RowIndicatorCustomDrawEventArgs(Graphics graphics, Rectangle bounds, IndicatorObjectInfoArgs info, AppearanceObject appearance)
-        { Graphics = graphics; Bounds = bounds; Info = info; Appearance = appearance; }
-        public Graphics Graphics { get; }
-        public Rectangle Bounds { get; }
+        public RowIndicatorCustomDrawEventArgs(IndicatorObjectInfoArgs info) { Info = info; }
         public IndicatorObjectInfoArgs Info { get; }
-        public AppearanceObject Appearance { get; }
         public int RowHandle => Info.RowHandle;
         public bool Handled { get; set; }
     }
@@ -440,29 +316,25 @@ namespace DevExpress.XtraGrid.Views.Grid
         private int indicatorWidth = -1;
         private bool rebuilding;
         private DataGridView attached;
+        private readonly Dictionary<GridColumn, double[]> autoRanges = new Dictionary<GridColumn, double[]>();
+        private int rangeRows = -1;
 
         public GridView()
         {
             Columns = new GridColumnCollection(this);
             FormatRules = new GridFormatRuleCollection(this);
             OptionsSelection = new GridOptionsSelection(this);
-            OptionsView = new GridOptionsView(this);
         }
-        public GridView(GridControl grid) : this() { GridControl = grid; }
 
         public GridColumnCollection Columns { get; }
         public GridFormatRuleCollection FormatRules { get; }
         public GridOptionsSelection OptionsSelection { get; }
-        public GridOptionsView OptionsView { get; }
+        public GridOptionsView OptionsView { get; } = new GridOptionsView();
         public GridOptionsBehavior OptionsBehavior { get; } = new GridOptionsBehavior();
-        public GridOptionsCustomization OptionsCustomization { get; } = new GridOptionsCustomization();
-        public string GroupPanelText { get; set; }
 
         public event RowStyleEventHandler RowStyle;
         public event RowIndicatorCustomDrawEventHandler CustomDrawRowIndicator;
-        public event FocusedRowChangedEventHandler FocusedRowChanged;
-        public event EventHandler SelectionChanged;
-        public event CellValueChangedEventHandler CellValueChanged;
+        public event CustomColumnDataEventHandler CustomUnboundColumnData;
 
         private DataGridView Grid => GridControl?.Grid;
         private IList List => GridControl?.DataList;
@@ -470,15 +342,20 @@ namespace DevExpress.XtraGrid.Views.Grid
         // ---- rows ----
 
         public int RowCount => List?.Count ?? 0;
-        public bool IsValidRowHandle(int rowHandle) => rowHandle >= 0 && rowHandle < RowCount;
+        private bool IsValidRowHandle(int rowHandle) => rowHandle >= 0 && rowHandle < RowCount;
         public object GetRow(int rowHandle) { var l = List; return l != null && rowHandle >= 0 && rowHandle < l.Count ? l[rowHandle] : null; }
         public bool IsGroupRow(int rowHandle) => false;
         public int GetVisibleRowHandle(int rowVisibleIndex) => IsValidRowHandle(rowVisibleIndex) ? rowVisibleIndex : InvalidRowHandle;
         public int GetVisibleIndex(int rowHandle) => IsValidRowHandle(rowHandle) ? rowHandle : -1;
-        public int GetDataSourceRowIndex(int rowHandle) => IsValidRowHandle(rowHandle) ? rowHandle : -1;
-        public int GetRowHandle(int dataSourceIndex) => IsValidRowHandle(dataSourceIndex) ? dataSourceIndex : InvalidRowHandle;
 
-        public object GetRowCellValue(int rowHandle, string fieldName) => ReadValue(GetRow(rowHandle), fieldName);
+        public object GetRowCellValue(int rowHandle, string fieldName)
+        {
+            var col = Columns.ColumnByFieldName(fieldName);
+            if (col == null || col.UnboundType == DevExpress.Data.UnboundColumnType.Bound) return ReadValue(GetRow(rowHandle), fieldName);
+            var e = new CustomColumnDataEventArgs(col, rowHandle, GetRow(rowHandle), null, true);
+            if (e.Row != null) CustomUnboundColumnData?.Invoke(this, e);
+            return e.Value;
+        }
         public object GetRowCellValue(int rowHandle, GridColumn column) => column == null ? null : GetRowCellValue(rowHandle, column.FieldName);
 
         public string GetRowCellDisplayText(int rowHandle, string fieldName)
@@ -493,21 +370,23 @@ namespace DevExpress.XtraGrid.Views.Grid
             return column.ColumnEdit != null ? column.ColumnEdit.GetDisplayText(v) : ToText(v);
         }
 
-        public void SetRowCellValue(int rowHandle, GridColumn column, object value)
-        {
-            if (column != null) SetRowCellValue(rowHandle, column.FieldName, value);
-        }
-
         /// <summary>Writes the value into the row object's FieldName property, converted to its type, and repaints the row.</summary>
         public void SetRowCellValue(int rowHandle, string fieldName, object value)
         {
             object row = GetRow(rowHandle);
             if (row == null) return;
-            var prop = TypeDescriptor.GetProperties(row)[fieldName];
-            if (prop == null || prop.IsReadOnly) return;
-            prop.SetValue(row, ConvertTo(value, prop.PropertyType));
-            CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(rowHandle, Columns.ColumnByFieldName(fieldName), value));
-            OnUi(g => { if (rowHandle < g.RowCount) g.InvalidateRow(rowHandle); });
+            var col = Columns.ColumnByFieldName(fieldName);
+            if (col != null && col.UnboundType != DevExpress.Data.UnboundColumnType.Bound)
+                CustomUnboundColumnData?.Invoke(this, new CustomColumnDataEventArgs(col, rowHandle, row, value, false));
+            else
+            {
+                var prop = TypeDescriptor.GetProperties(row)[fieldName];
+                if (prop == null || prop.IsReadOnly) return;
+                prop.SetValue(row, ConvertTo(value, prop.PropertyType));
+            }
+            var changed = Columns.ColumnByFieldName(fieldName);
+            // A changed value may move an automatic data-bar range: then every row repaints.
+            OnUi(g => { if (changed != null && autoRanges.Remove(changed)) g.Invalidate(); else if (rowHandle < g.RowCount) g.InvalidateRow(rowHandle); });
         }
 
         public int FocusedRowHandle
@@ -522,7 +401,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
 
         public object GetFocusedRow() => GetRow(FocusedRowHandle);
-        public object GetFocusedRowCellValue(string fieldName) => GetRowCellValue(FocusedRowHandle, fieldName);
 
         public int SelectedRowsCount => GetSelectedRows().Length;
 
@@ -537,10 +415,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             return rows.ToArray();
         }
 
-        public bool IsRowSelected(int rowHandle) => Array.IndexOf(GetSelectedRows(), rowHandle) >= 0;
         public void SelectRow(int rowHandle) => OnUi(g => { SyncRowCount(g); if (rowHandle >= 0 && rowHandle < g.RowCount) g.Rows[rowHandle].Selected = true; });
-        public void UnselectRow(int rowHandle) => OnUi(g => { if (rowHandle >= 0 && rowHandle < g.RowCount) g.Rows[rowHandle].Selected = false; });
-        public void SelectAll() => OnUi(g => g.SelectAll());
         public void ClearSelection() => OnUi(g => g.ClearSelection());
 
         /// <summary>Removes the selected rows' items (the focused one when none is selected) from the bound list.</summary>
@@ -552,14 +427,6 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (rows.Length == 0 && IsValidRowHandle(FocusedRowHandle)) rows = new[] { FocusedRowHandle };
             OnUi(g => g.ClearSelection());
             foreach (int h in rows.OrderByDescending(h => h)) if (h < l.Count) l.RemoveAt(h);
-            RefreshData();
-        }
-
-        public void DeleteRow(int rowHandle)
-        {
-            var l = List;
-            if (l == null || !IsValidRowHandle(rowHandle)) return;
-            l.RemoveAt(rowHandle);
             RefreshData();
         }
 
@@ -582,18 +449,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
 
         /// <summary>Re-reads the bound list: the row count follows it and every row repaints.</summary>
-        public override void RefreshData() => OnUi(g => { SyncRowCount(g); g.Invalidate(); });
-
-        public void RefreshRow(int rowHandle) => OnUi(g => { if (rowHandle >= 0 && rowHandle < g.RowCount) g.InvalidateRow(rowHandle); });
-
-        public void PopulateColumns()
-        {
-            Columns.Clear();
-            var ds = GridControl?.DataSource;
-            if (ds == null) return;
-            foreach (PropertyDescriptor p in ListBindingHelper.GetListItemProperties(ds))
-                Columns.AddVisible(p.Name);
-        }
+        public override void RefreshData() => OnUi(g => { autoRanges.Clear(); SyncRowCount(g); g.Invalidate(); });
 
         // ---- plumbing ----
 
@@ -622,8 +478,7 @@ namespace DevExpress.XtraGrid.Views.Grid
 
         protected internal override void OnDataSourceChanged()
         {
-            if (Columns.Count == 0 && OptionsBehavior.AutoPopulateColumns) PopulateColumns();
-            OnUi(g => { g.Rows.Clear(); SyncRowCount(g); g.Invalidate(); });
+            OnUi(g => { autoRanges.Clear(); g.Rows.Clear(); SyncRowCount(g); g.Invalidate(); });
         }
 
         internal int VisibleColumnIndex(GridColumn c) => visibleColumns.IndexOf(c);
@@ -660,8 +515,9 @@ namespace DevExpress.XtraGrid.Views.Grid
 
         private void SetWidth(DataGridViewColumn dc, GridColumn c)
         {
+            // Columns share the grid's width in proportion to their Width, as with DevExpress' ColumnAutoWidth.
             rebuilding = true;
-            if (OptionsView.ColumnAutoWidth) dc.FillWeight = Math.Max(1, c.Width); else dc.Width = c.Width;
+            dc.FillWeight = Math.Max(1, c.Width);
             rebuilding = false;
         }
 
@@ -692,10 +548,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         internal void ApplyOptions() => OnUi(g =>
         {
             g.MultiSelect = OptionsSelection.MultiSelect;
-            g.RowHeadersVisible = OptionsView.ShowIndicator;
             g.RowHeadersWidth = indicatorWidth > 4 ? indicatorWidth : 24;
-            g.ColumnHeadersVisible = OptionsView.ShowColumnHeaders;
-            g.AutoSizeColumnsMode = OptionsView.ColumnAutoWidth ? DataGridViewAutoSizeColumnsMode.Fill : DataGridViewAutoSizeColumnsMode.None;
+            g.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
         });
 
         protected internal override void Attach()
@@ -715,16 +569,6 @@ namespace DevExpress.XtraGrid.Views.Grid
                 c.Width = e.Column.Width;
                 rebuilding = false;
             };
-            int lastFocused = InvalidRowHandle;
-            g.CurrentCellChanged += (s, e) =>
-            {
-                int now = FocusedRowHandle;
-                if (now == lastFocused) return;
-                int prev = lastFocused;
-                lastFocused = now;
-                FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(prev, now));
-            };
-            g.SelectionChanged += (s, e) => SelectionChanged?.Invoke(this, EventArgs.Empty);
             g.CellMouseDown += (s, e) =>
             {
                 // A right click on a row that is not selected selects that row alone, so a context menu acts on it.
@@ -733,11 +577,6 @@ namespace DevExpress.XtraGrid.Views.Grid
                 g.CurrentCell = g.Rows[e.RowIndex].Cells[e.ColumnIndex >= 0 ? e.ColumnIndex : FirstVisibleColumn(g)];
                 g.Rows[e.RowIndex].Selected = true;
             };
-            g.Click += (s, e) => RaiseClick(e);
-            g.DoubleClick += (s, e) => RaiseDoubleClick(e);
-            g.KeyDown += (s, e) => RaiseKeyDown(e);
-            g.MouseDown += (s, e) => RaiseMouseDown(e);
-            g.MouseUp += (s, e) => RaiseMouseUp(e);
             OnColumnsChanged();
             OnUi(SyncRowCount);
         }
@@ -776,16 +615,6 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (selected && !(styled && style.HighPriority)) { back = g.DefaultCellStyle.SelectionBackColor; back2 = Color.Empty; fore = g.DefaultCellStyle.SelectionForeColor; }
             else if (selected) fore = Color.Black;
 
-            foreach (var rule in FormatRules)
-            {
-                if (!rule.Enabled || !(rule.Rule is XtraEditors.FormatConditionRuleValue rv)) continue;
-                var target = rule.ColumnApplyTo ?? rule.Column;
-                if (!rule.ApplyToRow && target != col) continue;
-                if (rule.Column == null || !rv.Matches(GetRowCellValue(e.RowIndex, rule.Column))) continue;
-                if (!rv.Appearance.BackColor.IsEmpty && !selected) back = rv.Appearance.BackColor;
-                if (!rv.Appearance.ForeColor.IsEmpty) fore = rv.Appearance.ForeColor;
-            }
-
             if (!back2.IsEmpty && back2 != back && b.Width > 0 && b.Height > 0)
                 using (var br = new LinearGradientBrush(b, back, back2, LinearGradientMode.Vertical)) gr.FillRectangle(br, b);
             else
@@ -822,11 +651,17 @@ namespace DevExpress.XtraGrid.Views.Grid
             double min = (double)bar.Minimum, max = (double)bar.Maximum;
             if (bar.MinimumType == XtraEditors.FormatConditionValueType.Automatic || bar.MaximumType == XtraEditors.FormatConditionValueType.Automatic)
             {
-                double lo = 0, hi = 0;
-                for (int i = 0; i < RowCount; i++)
-                    if (TryNumber(GetRowCellValue(i, valueColumn), out double x)) { lo = Math.Min(lo, x); hi = Math.Max(hi, x); }
-                if (bar.MinimumType == XtraEditors.FormatConditionValueType.Automatic) min = lo;
-                if (bar.MaximumType == XtraEditors.FormatConditionValueType.Automatic) max = hi;
+                // The column's range is read once per change of the data, not for every cell painted.
+                if (rangeRows != RowCount) { autoRanges.Clear(); rangeRows = RowCount; }
+                if (!autoRanges.TryGetValue(valueColumn, out var range))
+                {
+                    double lo = 0, hi = 0;
+                    for (int i = 0; i < RowCount; i++)
+                        if (TryNumber(GetRowCellValue(i, valueColumn), out double x)) { lo = Math.Min(lo, x); hi = Math.Max(hi, x); }
+                    autoRanges[valueColumn] = range = new[] { lo, hi };
+                }
+                if (bar.MinimumType == XtraEditors.FormatConditionValueType.Automatic) min = range[0];
+                if (bar.MaximumType == XtraEditors.FormatConditionValueType.Automatic) max = range[1];
             }
             if (max <= min) return;
             double share = Math.Max(0, Math.Min(1, (v - min) / (max - min)));
@@ -848,18 +683,15 @@ namespace DevExpress.XtraGrid.Views.Grid
                 try { e.Graphics.DrawImage(img, new Rectangle(r.X, r.Y + (r.Height - s) / 2, w, s)); } catch (ArgumentException) { }
                 r = new Rectangle(r.X + w + 3, r.Y, Math.Max(0, r.Width - w - 3), r.Height);
             }
-            var h = col.AppearanceHeader.TextOptions.HAlignment;
-            var flags = TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.SingleLine | TextFormatFlags.NoPrefix |
-                (h == HorzAlignment.Center ? TextFormatFlags.HorizontalCenter : h == HorzAlignment.Far ? TextFormatFlags.Right : TextFormatFlags.Left);
-            TextRenderer.DrawText(e.Graphics, col.Caption, col.AppearanceHeader.Font ?? e.CellStyle.Font,
-                r, col.AppearanceHeader.ForeColor.IsEmpty ? e.CellStyle.ForeColor : col.AppearanceHeader.ForeColor, flags);
+            TextRenderer.DrawText(e.Graphics, col.Caption, e.CellStyle.Font, r, e.CellStyle.ForeColor,
+                TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.SingleLine | TextFormatFlags.NoPrefix);
             e.Handled = true;
         }
 
         private void PaintIndicator(DataGridView g, DataGridViewCellPaintingEventArgs e)
         {
             var info = new IndicatorObjectInfoArgs(e.RowIndex, true);
-            var args = new RowIndicatorCustomDrawEventArgs(e.Graphics, e.CellBounds, info, new AppearanceObject());
+            var args = new RowIndicatorCustomDrawEventArgs(info);
             CustomDrawRowIndicator?.Invoke(this, args);
             if (args.Handled) { e.Handled = true; return; }
             e.PaintBackground(e.CellBounds, false);
@@ -869,7 +701,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                     e.Graphics.FillPolygon(br, new[] { new Point(r.Right - 10, r.Y + r.Height / 2 - 4), new Point(r.Right - 10, r.Y + r.Height / 2 + 4), new Point(r.Right - 5, r.Y + r.Height / 2) });
             if (!string.IsNullOrEmpty(info.DisplayText))
                 TextRenderer.DrawText(e.Graphics, info.DisplayText, e.CellStyle.Font, new Rectangle(r.X + 2, r.Y, Math.Max(0, r.Width - 12), r.Height),
-                    args.Appearance.ForeColor.IsEmpty ? SystemColors.ControlText : args.Appearance.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.Right | TextFormatFlags.SingleLine);
+                    SystemColors.ControlText, TextFormatFlags.VerticalCenter | TextFormatFlags.Right | TextFormatFlags.SingleLine);
             e.Handled = true;
         }
 
@@ -902,4 +734,9 @@ namespace DevExpress.XtraGrid.Views.Grid
             return double.TryParse(Convert.ToString(v, CultureInfo.CurrentCulture), NumberStyles.Float, CultureInfo.CurrentCulture, out d);
         }
     }
+}
+
+namespace DevExpress.Data
+{
+    public enum UnboundColumnType { Bound, Integer, Decimal, DateTime, String, Boolean, Object }
 }

@@ -14,7 +14,6 @@ namespace DevExpress.XtraEditors.Controls
     public enum BorderStyles { NoBorder, Simple, Flat, HotFlat, UltraFlat, Style3D, Office2003, Default }
     public enum CameraMenuItemVisibility { Auto, Always, Never }
     public enum PictureSizeMode { Clip, Stretch, Zoom, StretchHorizontal, StretchVertical, Squeeze }
-    public enum TextEditStyles { Standard, DisableTextEditor, HideTextEditor }
     public enum ButtonPredefines
     {
         Glyph, Close, Right, Left, Up, Down, Ellipsis, Combo, SpinUp, SpinDown, SpinRight, SpinLeft,
@@ -26,9 +25,6 @@ namespace DevExpress.XtraEditors.Controls
         public EditorButton() { }
         public EditorButton(ButtonPredefines kind) { Kind = kind; }
         public ButtonPredefines Kind { get; set; }
-        public string Caption { get; set; }
-        public bool Visible { get; set; } = true;
-        public bool Enabled { get; set; } = true;
     }
 
     public class EditorButtonCollection : List<EditorButton>
@@ -48,11 +44,8 @@ namespace DevExpress.XtraEditors.Controls
     {
         public RadioGroupItem() { }
         public RadioGroupItem(object value, string description) { Value = value; Description = description; }
-        public RadioGroupItem(object value, string description, bool enabled) : this(value, description) { Enabled = enabled; }
         public object Value { get; set; }
         public string Description { get; set; }
-        public bool Enabled { get; set; } = true;
-        public object Tag { get; set; }
     }
 
     public class RadioGroupItemCollection : System.Collections.ObjectModel.Collection<RadioGroupItem>
@@ -75,8 +68,6 @@ namespace DevExpress.XtraEditors.Mask
     {
         public string EditMask { get; set; } = "";
         public MaskType MaskType { get; set; }
-        public bool UseMaskAsDisplayFormat { get; set; }
-        public bool BeepOnError { get; set; }
 
         /// <summary>Whether a typed character may enter the text under this mask (numeric masks take digits, sign and, unless integral, a separator).</summary>
         public bool Accepts(char c)
@@ -102,18 +93,10 @@ namespace DevExpress.XtraEditors.Repository
             Appearance.Changed += (s, e) => OnPropertiesChanged();
         }
         public AppearanceObject Appearance { get; }
-        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceFocused { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceReadOnly { get; } = new AppearanceObject();
         private BorderStyles borderStyle = BorderStyles.Default;
         public BorderStyles BorderStyle { get => borderStyle; set { borderStyle = value; OnPropertiesChanged(); } }
-        public bool ReadOnly { get; set; }
-        public bool AutoHeight { get; set; } = true;
-        public string NullText { get; set; } = "";
-        public object Tag { get; set; }
         public bool IsLoading => initCount > 0;
         public event ConvertEditValueEventHandler FormatEditValue;
-        public event ConvertEditValueEventHandler ParseEditValue;
         public event EventHandler PropertiesChanged;
         public void BeginInit() => initCount++;
         public void EndInit() { if (initCount > 0) initCount--; OnPropertiesChanged(); }
@@ -124,13 +107,6 @@ namespace DevExpress.XtraEditors.Repository
         {
             var e = new ConvertEditValueEventArgs(value);
             FormatEditValue?.Invoke(this, e);
-            return e.Value;
-        }
-
-        public virtual object ParseValue(object value)
-        {
-            var e = new ConvertEditValueEventArgs(value);
-            ParseEditValue?.Invoke(this, e);
             return e.Value;
         }
 
@@ -145,15 +121,11 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemTextEdit : RepositoryItem
     {
         public MaskProperties Mask { get; } = new MaskProperties();
-        public int MaxLength { get; set; }
-        public char PasswordChar { get; set; }
-        public bool UseSystemPasswordChar { get; set; }
     }
 
     public class RepositoryItemButtonEdit : RepositoryItemTextEdit
     {
         public EditorButtonCollection Buttons { get; } = new EditorButtonCollection();
-        public TextEditStyles TextEditStyle { get; set; }
     }
 
     public class RepositoryItemSpinEdit : RepositoryItemButtonEdit
@@ -173,11 +145,7 @@ namespace DevExpress.XtraEditors.Repository
         }
     }
 
-    public class RepositoryItemTimeSpanEdit : RepositoryItemButtonEdit
-    {
-        public bool AllowEditDays { get; set; } = true;
-        public bool AllowEditSeconds { get; set; } = true;
-    }
+    public class RepositoryItemTimeSpanEdit : RepositoryItemButtonEdit { }
 
     public class RepositoryItemToggleSwitch : RepositoryItem
     {
@@ -190,17 +158,12 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemTrackBar : RepositoryItem
     {
-        private int minimum, maximum = 10, tickFrequency = 1, smallChange = 1, largeChange = 5;
+        private int minimum, maximum = 10;
         private TickStyle tickStyle = TickStyle.BottomRight;
         public RepositoryItemTrackBar() { LabelAppearance.Changed += (s, e) => OnPropertiesChanged(); }
         public int Minimum { get => minimum; set { minimum = value; OnPropertiesChanged(); } }
         public int Maximum { get => maximum; set { maximum = value; OnPropertiesChanged(); } }
-        public int TickFrequency { get => tickFrequency; set { tickFrequency = value; OnPropertiesChanged(); } }
-        public int SmallChange { get => smallChange; set { smallChange = value; OnPropertiesChanged(); } }
-        public int LargeChange { get => largeChange; set { largeChange = value; OnPropertiesChanged(); } }
         public TickStyle TickStyle { get => tickStyle; set { tickStyle = value; OnPropertiesChanged(); } }
-        public Orientation Orientation { get; set; }
-        public bool ShowLabels { get; set; }
         public AppearanceObject LabelAppearance { get; } = new AppearanceObject();
     }
 
@@ -210,9 +173,6 @@ namespace DevExpress.XtraEditors.Repository
         public PictureSizeMode SizeMode { get => sizeMode; set { sizeMode = value; OnPropertiesChanged(); } }
         public CameraMenuItemVisibility ShowCameraMenuItem { get; set; }
         public bool ShowMenu { get; set; } = true;
-        public ContentAlignment PictureAlignment { get; set; } = ContentAlignment.MiddleCenter;
-        public bool ShowZoomSubMenu { get; set; }
-        public float ZoomAccelerationFactor { get; set; } = 1;
     }
 
     public class RepositoryItemRadioGroup : RepositoryItem
