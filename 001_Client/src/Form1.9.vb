@@ -17,17 +17,6 @@ Partial Public Class Form1
         End If
     End Sub
 
-    ' GridView1's columns are looked up by hidden-string FieldNames; each column's Tag names the
-    ' VideoInfo property whose value it shows and SetRowCellValue writes.
-    Private Sub BindVideoInfoColumn(c As Object, e As DevExpress.XtraGrid.Views.Base.CustomColumnDataEventArgs)
-        Dim p As System.Reflection.PropertyInfo = GetType(VideoInfo).GetProperty(CStr(e.Column.Tag))
-        If e.IsGetData Then
-            e.Value = p.GetValue(e.Row, Nothing)
-        ElseIf e.IsSetData Then
-            p.SetValue(e.Row, Convert.ChangeType(e.Value, p.PropertyType), Nothing)
-        End If
-    End Sub
-
     ' The watermark page's position (the checked gallery caption) and its custom x (TextBox7) and
     ' y (TextBox8) go to ReportConfig, which QtGifHandler.WatermarkHandle reads.
     Private Sub ApplyWatermarkPosition(c As Object, e As EventArgs)

@@ -210,19 +210,18 @@ Partial Class Form1
         Me.GridView1.OptionsSelection.MultiSelect = True
         Me.GridView1.OptionsView.ShowGroupPanel = False
         Me.GridView1.IndicatorWidth = 40
-        ' Each column's FieldName is the string the code looks it up by; its Tag names the
-        ' VideoInfo property it shows (BindVideoInfoColumn).
+        ' Each column's FieldName is the string the code looks it up by.
         Me.GridView1.Columns.AddRange(New DevExpress.XtraGrid.Columns.GridColumn() { _
-            NewVideoColumn(ResolveObject(7216), "FileName", 1), _
-            NewVideoColumn(ResolveObject(7248), "Video_Format", 0), _
-            NewVideoColumn(ResolveObject(7288), "Video_TimerLong", 2), _
-            NewVideoColumn(ResolveObject(7334), "Video_Width", 3), _
-            NewVideoColumn(ResolveObject(7372), "Video_Height", 4), _
-            NewVideoColumn(ResolveObject(7412), "Video_FrameRate", 5), _
-            NewVideoColumn(ResolveObject(7458), "Video_CodeStreamSize", 6), _
-            NewVideoColumn(ResolveObject(7514), "State", 7), _
-            NewVideoColumn(ResolveObject(7540), "State_Progress", 8), _
-            NewVideoColumn(ResolveObject(7690), "FilePth", 9)})
+            NewVideoColumn(ResolveObject(7216), 1), _
+            NewVideoColumn(ResolveObject(7248), 0), _
+            NewVideoColumn(ResolveObject(7288), 2), _
+            NewVideoColumn(ResolveObject(7334), 3), _
+            NewVideoColumn(ResolveObject(7372), 4), _
+            NewVideoColumn(ResolveObject(7412), 5), _
+            NewVideoColumn(ResolveObject(7458), 6), _
+            NewVideoColumn(ResolveObject(7514), 7), _
+            NewVideoColumn(ResolveObject(7540), 8), _
+            NewVideoColumn(ResolveObject(7690), 9)})
         ' Rule 0 marks the duration column; rule 1 shows the progress as a bar in the state column
         ' (ConfigureHypertextColumn sets their columns).
         Dim durationRule As New DevExpress.XtraGrid.GridFormatRule()
@@ -411,7 +410,6 @@ Partial Class Form1
         AddHandler Me.Button1.Click, AddressOf OnGenerateClick
         AddHandler Me.GridView1.RowStyle, AddressOf ApplyRowStyle
         AddHandler Me.GridView1.CustomDrawRowIndicator, AddressOf DrawRowIndicator
-        AddHandler Me.GridView1.CustomUnboundColumnData, AddressOf BindVideoInfoColumn
         AddHandler Me.AddVideoMenuItem.Click, AddressOf HandleRefresh
         AddHandler Me.DeleteSelectedMenuItem.Click, AddressOf OnLoadCheck
         AddHandler Me.清空全部ToolStripMenuItem.Click, AddressOf RefreshVideoList
@@ -446,12 +444,10 @@ Partial Class Form1
         t.ItemSize = DevExpress.XtraBars.Navigation.TileBarItemSize.Wide
     End Sub
 
-    Private Function NewVideoColumn(field As String, videoInfoProperty As String, visibleIndex As Integer) As DevExpress.XtraGrid.Columns.GridColumn
+    Private Function NewVideoColumn(field As String, visibleIndex As Integer) As DevExpress.XtraGrid.Columns.GridColumn
         Dim col As New DevExpress.XtraGrid.Columns.GridColumn()
         col.FieldName = field
-        col.Caption = videoInfoProperty
-        col.Tag = videoInfoProperty
-        col.UnboundType = DevExpress.Data.UnboundColumnType.Object
+        col.Caption = field
         col.Visible = True
         col.VisibleIndex = visibleIndex
         Return col

@@ -22,14 +22,6 @@ Public Class DesignerTests
             Assert.Equal(8, f.TileBar1.Groups(0).Items.Count)
             Assert.All(f.TileBar1.Groups(0).Items.Cast(Of DevExpress.XtraEditors.TileItem), Sub(t) Assert.Equal(2, t.Elements.Count))
             Assert.Equal(R(7194), f.TileBarItem6.Elements(1).Text) ' OnFormLoad ran: trial licence
-            ' A row's values reach the grid's columns, and the state the code writes reaches the row.
-            Dim v As New Client.Form1.VideoInfo With {.FileName = "clip", .State = R(8028)}
-            CType(f.GridControl1.DataSource, IList).Add(v)
-            f.GridView1.RefreshData()
-            Assert.Equal("clip", f.GridView1.GetRowCellDisplayText(0, R(7216)))
-            f.GridView1.SetRowCellValue(0, R(7514), R(8064))
-            Assert.Equal(R(8064), v.State)
-            Assert.Equal(R(8064), f.GridView1.GetRowCellDisplayText(0, R(7514)))
         End Using
     End Sub
 

@@ -14,7 +14,7 @@ namespace DevExpress.XtraEditors
     public enum ImageAlignToText
     {
         None, LeftTop, LeftCenter, LeftBottom, RightTop, RightCenter, RightBottom,
-        TopLeft, TopCenter, TopRight, BottomLeft, BottomCenter, BottomRight, Default
+        TopLeft, TopCenter, TopRight, BottomLeft, BottomCenter, BottomRight
     }
 
     public class XtraForm : Form { }
@@ -78,7 +78,7 @@ namespace DevExpress.XtraEditors
 
     public class SimpleButtonImageOptions : ImageOptions
     {
-        private ImageAlignToText alignment = ImageAlignToText.Default;
+        private ImageAlignToText alignment;
         public ImageAlignToText ImageToTextAlignment { get => alignment; set { alignment = value; OnChanged(); } }
     }
 
@@ -94,7 +94,6 @@ namespace DevExpress.XtraEditors
             TextAlign = ContentAlignment.MiddleCenter;
             switch (ImageOptions.ImageToTextAlignment)
             {
-                case ImageAlignToText.None: TextImageRelation = TextImageRelation.Overlay; break;
                 case ImageAlignToText.RightTop: case ImageAlignToText.RightCenter: case ImageAlignToText.RightBottom:
                     TextImageRelation = TextImageRelation.TextBeforeImage; break;
                 case ImageAlignToText.TopLeft: case ImageAlignToText.TopCenter: case ImageAlignToText.TopRight:
@@ -221,11 +220,9 @@ namespace DevExpress.XtraEditors
             text = value;
             RunOnUi(this, () => { if (Box.Text != text) { syncing = true; Box.Text = text; syncing = false; } });
             OnTextChanged(EventArgs.Empty);
-            OnTextValueChanged();
             RaiseEditValueChanged();
         }
 
-        protected virtual void OnTextValueChanged() { }
         protected virtual void OnBoxTextChanged(string boxText) => SetText(boxText);
         protected virtual void OnBoxLeave() { }
 
