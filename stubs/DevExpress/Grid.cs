@@ -161,8 +161,6 @@ namespace DevExpress.XtraGrid.Columns
         }
 
         public string Name { get; set; }
-        /// <summary>Not Bound: the column's values come from the view's CustomUnboundColumnData event.</summary>
-        public DevExpress.Data.UnboundColumnType UnboundType { get; set; }
         public string FieldName { get => fieldName; set { fieldName = value ?? ""; OwnerView?.OnColumnsChanged(); } }
         public string Caption { get => caption ?? fieldName; set { caption = value; OwnerView?.OnColumnCaptionChanged(this); } }
         public int MinWidth { get; set; } = 20;
@@ -220,20 +218,6 @@ namespace DevExpress.XtraGrid.Columns
 
 namespace DevExpress.XtraGrid.Views.Base
 {
-    /// <summary>An unbound column's value: get (IsGetData) or set (IsSetData) it on Row.</summary>
-    public class CustomColumnDataEventArgs : EventArgs
-    {
-        public CustomColumnDataEventArgs(GridColumn column, int listSourceRowIndex, object row, object value, bool isGetData)
-        { Column = column; ListSourceRowIndex = listSourceRowIndex; Row = row; Value = value; IsGetData = isGetData; }
-        public GridColumn Column { get; }
-        public int ListSourceRowIndex { get; }
-        public object Row { get; }
-        public bool IsGetData { get; }
-        public bool IsSetData => !IsGetData;
-        public object Value { get; set; }
-    }
-    public delegate void CustomColumnDataEventHandler(object sender, CustomColumnDataEventArgs e);
-
     /// <summary>A view of a GridControl's data.</summary>
     public abstract class BaseView : Component, ISupportInitialize
     {
@@ -334,7 +318,6 @@ namespace DevExpress.XtraGrid.Views.Grid
 
         public event RowStyleEventHandler RowStyle;
         public event RowIndicatorCustomDrawEventHandler CustomDrawRowIndicator;
-        public event CustomColumnDataEventHandler CustomUnboundColumnData;
 
         private DataGridView Grid => GridControl?.Grid;
         private IList List => GridControl?.DataList;
@@ -348,14 +331,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public int GetVisibleRowHandle(int rowVisibleIndex) => IsValidRowHandle(rowVisibleIndex) ? rowVisibleIndex : InvalidRowHandle;
         public int GetVisibleIndex(int rowHandle) => IsValidRowHandle(rowHandle) ? rowHandle : -1;
 
-        public object GetRowCellValue(int rowHandle, string fieldName)
-        {
-            var col = Columns.ColumnByFieldName(fieldName);
-            if (col == null || col.UnboundType == DevExpress.Data.UnboundColumnType.Bound) return ReadValue(GetRow(rowHandle), fieldName);
-            var e = new CustomColumnDataEventArgs(col, rowHandle, GetRow(rowHandle), null, true);
-            if (e.Row != null) CustomUnboundColumnData?.Invoke(this, e);
-            return e.Value;
-        }
+        public object GetRowCellValue(int rowHandle, string fieldName) => ReadValue(GetRow(rowHandle), fieldName);
         public object GetRowCellValue(int rowHandle, GridColumn column) => column == null ? null : GetRowCellValue(rowHandle, column.FieldName);
 
         public string GetRowCellDisplayText(int rowHandle, string fieldName)
@@ -375,15 +351,9 @@ namespace DevExpress.XtraGrid.Views.Grid
         {
             object row = GetRow(rowHandle);
             if (row == null) return;
-            var col = Columns.ColumnByFieldName(fieldName);
-            if (col != null && col.UnboundType != DevExpress.Data.UnboundColumnType.Bound)
-                CustomUnboundColumnData?.Invoke(this, new CustomColumnDataEventArgs(col, rowHandle, row, value, false));
-            else
-            {
-                var prop = TypeDescriptor.GetProperties(row)[fieldName];
-                if (prop == null || prop.IsReadOnly) return;
-                prop.SetValue(row, ConvertTo(value, prop.PropertyType));
-            }
+            var prop = TypeDescriptor.GetProperties(row)[fieldName];
+            if (prop == null || prop.IsReadOnly) return;
+            prop.SetValue(row, ConvertTo(value, prop.PropertyType));
             var changed = Columns.ColumnByFieldName(fieldName);
             // A changed value may move an automatic data-bar range: then every row repaints.
             OnUi(g => { if (changed != null && autoRanges.Remove(changed)) g.Invalidate(); else if (rowHandle < g.RowCount) g.InvalidateRow(rowHandle); });
@@ -736,7 +706,3 @@ namespace DevExpress.XtraGrid.Views.Grid
     }
 }
 
-namespace DevExpress.Data
-{
-    public enum UnboundColumnType { Bound, Integer, Decimal, DateTime, String, Boolean, Object }
-}
