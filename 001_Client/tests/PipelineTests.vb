@@ -1,4 +1,4 @@
-' The GIF pipeline: ffmpeg frames, crop, colour, plug-in, watermark, AnimatedGif (QtGifHandler as Form1.4 joins it).
+' The GIF pipeline: Button1's run (Form1.3/4/5) through ffmpeg frames, crop, colour, plug-in, watermark, AnimatedGif; then QtGifHandler's rules.
 Public Class PipelineTests
     Implements IDisposable
 
@@ -30,47 +30,67 @@ Public Class PipelineTests
         Return p
     End Function
 
+    ' Button1 on a Form1 holding one 2 s video (added by AddVideos; its extension is the stand-in text of the
+    ' hidden pattern ResolveObject(9312)); a timer answers No to the end-of-run box offering the viewer.
     <Fact>
     Public Sub ShortVideoBecomesGif()
-        Dim video = IO.Path.Combine(Dir, "t.mp4")
-        Process.Start("ffmpeg", "-loglevel error -f lavfi -i testsrc=duration=2:size=320x240:rate=10 """ & video & """").WaitForExit()
-        Client.AppSettings.ScheduleConfig = New Client.AppSettings.ScheduleSettings With {.Mode5Index = 1, .Count1 = 160, .Count2 = 120, .Mode1Index = 1}
+        Dim video = IO.Path.Combine(Dir, "t." & HiddenStrings.ObjectResolver.ResolveObject(9312))
+        Process.Start(New ProcessStartInfo("ffmpeg", "-loglevel error -f lavfi -i testsrc=duration=2:size=320x240:rate=10 -f mp4 """ & video & """") With {.UseShellExecute = False}).WaitForExit()
         Client.AppSettings.RetryConfig = New Client.AppSettings.RetrySettings With {.IsRetryEnabled = True, .BackoffSteps = 10, .TimeoutSeconds = 10, .MinDelay = 5, .MaxDelay = 5}
         Client.AppSettings.FeatureConfig = New Client.AppSettings.FeatureSettings With {.UseCache = True, .UseCompression = True, .UseLogging = True, .UseTelemetry = True, .UseSync = True,
-            .UseStrictMode = True, .Notes = IO.Path.Combine(Application.StartupPath, "Plugins", "ImageDll.dll")}
+            .UseStrictMode = True, .Notes = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(PipelineTests).Assembly.Location), "Plugins", "ImageDll.dll")}
         Client.AppSettings.ReportConfig = New Client.AppSettings.ReportSettings With {.IsReportEnabled = True, .ReportFooter = Mark(20, 10), .ReportTitle = "右下"}
-        Dim info As New Client.Form1.VVideoHandeInfo With {.GeneratevImageCount = "5", .GenerateTimeLong = 2, .GenerateInterval = 200,
-            .VideoFileInfo = New Client.Form1.VideoInfo With {.FilePth = video, .Video_Width = 320, .Video_Height = 240, .Video_TimerLong = 2}}
-        Dim gif = IO.Path.Combine(Dir, "t.gif")
-        Client.AppSettings.TextLogSink = New Client.Qt.Config.TextLog(IO.Path.Combine(Dir, "Log"))
-
-        Dim frames As New List(Of String)
-        Client.QtGifHandler.FfmpedGetImage(frames, info)
-        Assert.Equal(10, frames.Count)
-        Using creator As New AnimatedGif.AnimatedGifCreator(gif, 10, 0)
-            For Each f In frames
-                Dim img As Image = Image.FromFile(f)
-                Client.QtGifHandler.ClipHandle(img)
-                Client.QtGifHandler.ColorHandle(img)
-                Client.QtGifHandler.WatermarkHandle(img)
-                If f Is frames(0) Then
-                    Assert.Equal(Color.Red.ToArgb(), DirectCast(img, Bitmap).GetPixel(130, 103).ToArgb())
-                End If
-                creator.AddFrame(img, info.GenerateInterval, AnimatedGif.GifQuality.Bit8)
-                img.Dispose()
-            Next
+        Using f As New Client.Form1()
+            f.Show()
+            Client.AppSettings.TextLogSink = New Client.Qt.Config.TextLog(IO.Path.Combine(Dir, "Log"))
+            GetType(Client.Form1).GetMethod("AddVideos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Client.Form1.DisplayMode.FileList, New String() {video}, ""})
+            Pump(Function() f.GridView1.RowCount = 1)
+            ' Basis page: 5 images a second over the whole video, 160x120, output in a folder, 8-bit quality.
+            f.RadioGroup1.SelectedIndex = 1
+            f.NumericUpDown2.Value = 5
+            f.RadioGroup5.SelectedIndex = 1
+            f.TextBox1.Value = 160
+            f.TextBox2.Value = 120
+            f.RadioGroup3.SelectedIndex = 1
+            f.TextBox5.Text = IO.Path.Combine(Dir, "out")
+            f.TrackBarControl1.Value = 1
+            Dim answered = 0 ' buttons on the box answered No
+            Dim t As New Timer With {.Interval = 200}
+            AddHandler t.Tick, Sub()
+                                   For Each w As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If w Is f OrElse Not w.Visible OrElse Not w.Modal Then Continue For
+                                       answered = w.Controls.OfType(Of Button)().Count()
+                                       w.DialogResult = DialogResult.No
+                                   Next
+                               End Sub
+            t.Start()
+            f.Button1.PerformClick()
+            Pump(Function() answered > 0, 60000)
+            t.Stop()
+            Assert.Equal(2, answered)
+            Assert.Equal(HiddenStrings.ObjectResolver.ResolveObject(8292), f.Button1.Tag)
         End Using
-        Client.QtGifHandler.DeleteImgFile(frames)
 
-        ' Every step ran without a logged error, and SetQuality loaded the plug-in from the Notes path.
+        ' No step logged an error, SetQuality loaded the plug-in from the Notes path, and the one new file is the GIF
+        ' (its name joins the folder and the video's name with the hidden pieces 3628 and 8368, so it lies beside "out").
         Assert.Empty(IO.Directory.GetFiles(IO.Path.Combine(Dir, "Log")))
         Assert.Contains(AppDomain.CurrentDomain.GetAssemblies(), Function(a) a.GetType("QualityPlugin.Quality") IsNot Nothing)
-
-        Assert.False(IO.File.Exists(frames(0)))
+        Dim gif = Assert.Single(IO.Directory.GetFiles(Dir, "*", IO.SearchOption.AllDirectories), Function(p) p <> video AndAlso Not p.EndsWith("mark.png"))
         Using g = Image.FromFile(gif)
             Assert.Equal(New Size(140, 110), g.Size)
             Assert.Equal(10, g.GetFrameCount(Imaging.FrameDimension.Time))
+            ' The watermark's red survives the 8-bit palette nearly unchanged.
+            Dim px = DirectCast(g, Bitmap).GetPixel(130, 103)
+            Assert.True(px.R > 200 AndAlso px.G < 40 AndAlso px.B < 40, px.ToString())
         End Using
+    End Sub
+
+    Private Shared Sub Pump(done As Func(Of Boolean), Optional ms As Integer = 20000)
+        Dim sw = Stopwatch.StartNew()
+        Do Until done() OrElse sw.ElapsedMilliseconds > ms
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
     End Sub
 
     <Fact>

@@ -624,7 +624,7 @@ namespace UpdateFile
                 {
                     Thread.Sleep(100);
 
-                    if (Module1.MAppSetFrist.IsDeleteUpdateFile && a != null)
+                    if (Module1.MAppSetFrist.IsDeleteUpdateFile)
                         File.Delete(a);//删除下载文件
                 }
             }

@@ -32,23 +32,16 @@ namespace AnimatedGif
     public class AnimatedGifCreator : IDisposable
     {
         private Stream _stream;
+        // Loop count of the NETSCAPE2.0 block: 0 loops forever; below 0 writes no block (plays once).
         private readonly int _repeat;
+        // Delay in milliseconds for frames added without their own delay.
+        private readonly int _delay;
         private Size _size;
         private int _frames;
 
-        /// <summary>The file being written.</summary>
-        public string FilePath { get; }
-
-        /// <summary>Delay in milliseconds for frames added without their own delay.</summary>
-        public int FrameDelay { get; }
-
-        /// <summary>Loop count of the NETSCAPE2.0 block: 0 loops forever; below 0 writes no block (plays once).</summary>
-        public int Repeat => _repeat;
-
         public AnimatedGifCreator(string filePath, int delay, int repeat = 0)
         {
-            FilePath = filePath;
-            FrameDelay = delay;
+            _delay = delay;
             _repeat = repeat;
             _stream = new FileStream(filePath, FileMode.Create, FileAccess.Write, FileShare.Read);
         }
@@ -68,7 +61,7 @@ namespace AnimatedGif
             byte[] encoded = EncodeFrame(img, quality);
             GifImageBlock block = GifImageBlock.Read(encoded);
 
-            int ms = delay < 0 ? FrameDelay : delay;
+            int ms = delay < 0 ? _delay : delay;
             WriteGraphicControl(Math.Max(0, Math.Min(ushort.MaxValue, ms / 10)));
             block.WriteTo(_stream);
             _frames++;

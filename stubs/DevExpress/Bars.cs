@@ -256,12 +256,7 @@ namespace DevExpress.XtraBars.Navigation
 
 namespace DevExpress.XtraBars
 {
-    public class ItemClickEventArgs : EventArgs
-    {
-        public ItemClickEventArgs(BarItem item, BarItemLink link) { Item = item; Link = link; }
-        public BarItem Item { get; }
-        public BarItemLink Link { get; }
-    }
+    public class ItemClickEventArgs : EventArgs { }
     public delegate void ItemClickEventHandler(object sender, ItemClickEventArgs e);
 
     /// <summary>A command shown as a menu entry; ItemClick follows a click.</summary>
@@ -270,11 +265,9 @@ namespace DevExpress.XtraBars
         public string Caption { get; set; } = "";
         public string Name { get; set; }
         public int Id { get; set; }
-        public bool Enabled { get; set; } = true;
         public BarManager Manager { get; set; }
-        public ImageOptions ImageOptions { get; } = new ImageOptions();
         public event ItemClickEventHandler ItemClick;
-        public void PerformClick() => ItemClick?.Invoke(this, new ItemClickEventArgs(this, null));
+        public void PerformClick() => ItemClick?.Invoke(this, new ItemClickEventArgs());
     }
 
     public class BarButtonItem : BarItem { }
@@ -309,7 +302,6 @@ namespace DevExpress.XtraBars
     public class BarDockControl : Control
     {
         public BarDockControl() { Size = Size.Empty; }
-        public BarManager Manager { get; set; }
     }
 
     /// <summary>A popup menu of bar items, shown as a ContextMenuStrip.</summary>
@@ -327,7 +319,7 @@ namespace DevExpress.XtraBars
             foreach (var link in ItemLinks)
             {
                 var item = link.Item;
-                var mi = new ToolStripMenuItem(item.Caption, item.ImageOptions.Image) { Enabled = item.Enabled };
+                var mi = new ToolStripMenuItem(item.Caption);
                 mi.Click += (s, e) => item.PerformClick();
                 strip.Items.Add(mi);
             }
@@ -341,7 +333,6 @@ namespace DevExpress.XtraBars
     {
         public FormAssistant() { }
         public FormAssistant(IContainer container) { container?.Add(this); }
-        public Control ParentControl { get; set; }
     }
 }
 
@@ -351,20 +342,16 @@ namespace DevExpress.XtraBars.Ribbon
     public partial class GalleryControl : Control, ISupportInitialize
     {
         public GalleryControl() { Size = new Size(200, 150); Gallery = new GalleryControlGallery(this); }
-        public GalleryControlClient GalleryControlClient { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
         protected override void OnControlAdded(ControlEventArgs e)
         {
             base.OnControlAdded(e);
-            if (e.Control is GalleryControlClient c) { GalleryControlClient = c; c.Dock = DockStyle.Fill; }
+            if (e.Control is GalleryControlClient c) c.Dock = DockStyle.Fill;
         }
     }
 
-    public class GalleryControlClient : Control
-    {
-        public GalleryControl GalleryControl { get; set; }
-    }
+    public class GalleryControlClient : Control { }
 }
 
 namespace DevExpress.XtraWaitForm
@@ -404,7 +391,7 @@ namespace DevExpress.XtraWaitForm
                 g.DrawArc(pen, x, y, d, d, 0, 270);
             int tx = x + d + 8;
             if (captionFont == null) captionFont = new Font(Font.FontFamily, Font.Size + 2);
-            var capFont = AppearanceCaption.Font ?? captionFont;
+            var capFont = captionFont;
             int capH = TextRenderer.MeasureText("Ag", capFont).Height, descH = TextRenderer.MeasureText("Ag", Font).Height;
             int ty = (Height - capH - descH) / 2;
             var flags = TextFormatFlags.Left | TextFormatFlags.EndEllipsis | TextFormatFlags.SingleLine;

@@ -71,7 +71,6 @@ namespace DevExpress.XtraEditors
         {
             if (!Appearance.BackColor.IsEmpty) BackColor = Appearance.BackColor;
             if (!Appearance.ForeColor.IsEmpty) ForeColor = Appearance.ForeColor;
-            if (Appearance.Font != null) Font = Appearance.Font;
             TextAlign = Appearance.TextOptions.ToContentAlignment();
         }
     }
@@ -232,7 +231,6 @@ namespace DevExpress.XtraEditors
             Box.TextAlign = h == HorzAlignment.Center ? HorizontalAlignment.Center : h == HorzAlignment.Far ? HorizontalAlignment.Right : HorizontalAlignment.Left;
             if (!properties.Appearance.BackColor.IsEmpty) Box.BackColor = properties.Appearance.BackColor;
             if (!properties.Appearance.ForeColor.IsEmpty) Box.ForeColor = properties.Appearance.ForeColor;
-            if (properties.Appearance.Font != null) Box.Font = properties.Appearance.Font;
             Box.BorderStyle = properties.BorderStyle == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle;
         }
     }

@@ -42,28 +42,21 @@ namespace DevExpress.XtraBars.Ribbon
         }
     }
 
-    public class GalleryItemEventArgs : EventArgs
-    {
-        public GalleryItemEventArgs(BaseGallery gallery, GalleryItem item) { Gallery = gallery; Item = item; }
-        public BaseGallery Gallery { get; }
-        public GalleryItem Item { get; }
-    }
+    public class GalleryItemEventArgs : EventArgs { }
     public delegate void GalleryItemEventHandler(object sender, GalleryItemEventArgs e);
 
     public class BaseGallery
     {
         public GalleryItemGroupCollection Groups { get; }
         public ItemCheckMode ItemCheckMode { get; set; }
-        public event GalleryItemEventHandler ItemClick;
         public event GalleryItemEventHandler ItemCheckedChanged;
         internal BaseGallery() { Groups = new GalleryItemGroupCollection(this); }
 
         public GalleryItem GetCheckedItem() => Groups.SelectMany(g => g.Items).FirstOrDefault(i => i.Checked);
 
-        /// <summary>A click raises ItemClick, then checks the item as ItemCheckMode says.</summary>
+        /// <summary>A click checks the item as ItemCheckMode says.</summary>
         internal void OnItemClick(GalleryItem item)
         {
-            ItemClick?.Invoke(this, new GalleryItemEventArgs(this, item));
             switch (ItemCheckMode)
             {
                 case ItemCheckMode.None: break;
@@ -90,7 +83,7 @@ namespace DevExpress.XtraBars.Ribbon
                     foreach (var other in g.Items) if (other != item) other.Checked = false;
         }
 
-        internal void OnItemCheckedChanged(GalleryItem item) => ItemCheckedChanged?.Invoke(this, new GalleryItemEventArgs(this, item));
+        internal void OnItemCheckedChanged(GalleryItem item) => ItemCheckedChanged?.Invoke(this, new GalleryItemEventArgs());
         internal virtual void Changed() { }
     }
 
@@ -104,7 +97,6 @@ namespace DevExpress.XtraBars.Ribbon
     public class GalleryItemGroup
     {
         public GalleryItemGroup() { Items = new GalleryItemCollection(this); }
-        public string Caption { get; set; }
         public GalleryItemCollection Items { get; }
         internal BaseGallery Gallery;
     }
@@ -113,7 +105,6 @@ namespace DevExpress.XtraBars.Ribbon
     {
         private readonly BaseGallery gallery;
         internal GalleryItemGroupCollection(BaseGallery gallery) { this.gallery = gallery; }
-        public void AddRange(GalleryItemGroup[] groups) { foreach (var g in groups) Add(g); }
         protected override void InsertItem(int index, GalleryItemGroup item) { item.Gallery = gallery; base.InsertItem(index, item); gallery.Changed(); }
     }
 
@@ -121,12 +112,8 @@ namespace DevExpress.XtraBars.Ribbon
     {
         private bool isChecked;
         public GalleryItem() { }
-        public GalleryItem(System.Drawing.Image image, string caption, string description) { Image = image; Caption = caption; Description = description; }
+        public GalleryItem(System.Drawing.Image image, string caption, string description) { Caption = caption; }
         public string Caption { get; set; }
-        public string Description { get; set; }
-        public System.Drawing.Image Image { get; set; }
-        public object Value { get; set; }
-        public object Tag { get; set; }
         internal GalleryItemGroup Group;
         public bool Checked
         {
@@ -145,7 +132,6 @@ namespace DevExpress.XtraBars.Ribbon
     {
         private readonly GalleryItemGroup group;
         internal GalleryItemCollection(GalleryItemGroup group) { this.group = group; }
-        public void AddRange(GalleryItem[] items) { foreach (var i in items) Add(i); }
         protected override void InsertItem(int index, GalleryItem item) { item.Group = group; base.InsertItem(index, item); group.Gallery?.Changed(); }
     }
 }

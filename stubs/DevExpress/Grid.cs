@@ -160,7 +160,6 @@ namespace DevExpress.XtraGrid.Columns
             AppearanceCell.Changed += (s, e) => OwnerView?.Repaint();
         }
 
-        public string Name { get; set; }
         public string FieldName { get => fieldName; set { fieldName = value ?? ""; OwnerView?.OnColumnsChanged(); } }
         public string Caption { get => caption ?? fieldName; set { caption = value; OwnerView?.OnColumnCaptionChanged(this); } }
         public int MinWidth { get; set; } = 20;
@@ -500,7 +499,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             {
                 var dc = new DataGridViewTextBoxColumn
                 {
-                    Name = string.IsNullOrEmpty(c.Name) ? c.FieldName : c.Name,
+                    Name = c.FieldName,
                     HeaderText = c.Caption,
                     Tag = c,
                     SortMode = DataGridViewColumnSortMode.NotSortable,
@@ -610,7 +609,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             var h = col.AppearanceCell.TextOptions.HAlignment;
             var flags = TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.SingleLine | TextFormatFlags.NoPrefix |
                 (h == HorzAlignment.Center ? TextFormatFlags.HorizontalCenter : h == HorzAlignment.Far ? TextFormatFlags.Right : TextFormatFlags.Left);
-            TextRenderer.DrawText(gr, text, col.AppearanceCell.Font ?? e.CellStyle.Font, content, fore, flags);
+            TextRenderer.DrawText(gr, text, e.CellStyle.Font, content, fore, flags);
             e.Paint(b, DataGridViewPaintParts.Border);
             e.Handled = true;
         }

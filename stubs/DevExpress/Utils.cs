@@ -31,11 +31,10 @@ namespace DevExpress.Utils
             hAlignment == HorzAlignment.Center ? ContentAlignment.MiddleCenter : hAlignment == HorzAlignment.Far ? ContentAlignment.MiddleRight : ContentAlignment.MiddleLeft;
     }
 
-    /// <summary>Colours, font and text options of an element; Changed tells the owner to repaint.</summary>
+    /// <summary>Colours and text options of an element; Changed tells the owner to repaint.</summary>
     public class AppearanceObject
     {
         private Color backColor = Color.Empty, backColor2 = Color.Empty, foreColor = Color.Empty;
-        private Font font;
         public AppearanceObject() { Options = new AppearanceOptions(); TextOptions = new TextOptions(this); }
         public event EventHandler Changed;
         public AppearanceOptions Options { get; }
@@ -43,7 +42,6 @@ namespace DevExpress.Utils
         public Color BackColor { get => backColor; set { backColor = value; Options.UseBackColor = !value.IsEmpty; OnChanged(); } }
         public Color BackColor2 { get => backColor2; set { backColor2 = value; OnChanged(); } }
         public Color ForeColor { get => foreColor; set { foreColor = value; Options.UseForeColor = !value.IsEmpty; OnChanged(); } }
-        public Font Font { get => font; set { font = value; Options.UseFont = value != null; OnChanged(); } }
         internal protected void OnChanged() => Changed?.Invoke(this, EventArgs.Empty);
     }
 
@@ -124,8 +122,6 @@ namespace DevExpress.LookAndFeel
     {
         public static UserLookAndFeel Default { get; } = new UserLookAndFeel();
         private string skinName = "DevExpress Style";
-        public string SkinName { get => skinName; set => skinName = value; }
         public string ActiveSkinName => skinName;
-        public void SetSkinStyle(string name) => SkinName = name;
     }
 }

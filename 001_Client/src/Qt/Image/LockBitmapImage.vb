@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 
 Namespace Qt.Image
     ''' <summary>
-    ''' 图片特效（灰度、浮雕、柔化、锐化、雾化），逐像素读写经 LockBits 完成。
+    ''' 图片特效（灰度、浮雕、柔化、锐化、雾化）。柔化、锐化、雾化逐像素读写经 LockBits 完成，灰度和浮雕用 ImageClass 的 BWPic 和 FD。
     ''' Each function returns a new 32-bit bitmap and leaves the source unchanged.
     ''' </summary>
     Public Class LockBitmapImage
