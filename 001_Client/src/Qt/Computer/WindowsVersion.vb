@@ -58,8 +58,6 @@ Namespace Qt.Computer
         ''' </summary>
         ''' <returns>A constant that represents the current Windows version.</returns>
         Public Shared Function GetCurrentVersion() As WindowsVersionInfo
-            ' Off Windows (Mono on Linux) OSVersion holds the kernel's version, not a Windows one.
-            If System.Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return WindowsVersionInfo.WindowsNewVersion
             Dim ver As Integer = System.Environment.OSVersion.Version.Major
             ' Builds the same "major.minor" form as GetVersionValue, e.g. major 6 and minor 3 give
             ' "6.3", so the strings below must match those values.
