@@ -163,6 +163,8 @@ Partial Public Class Form1
                 '截图开始时间
                 .GenerateStartTimer = secondEnd.Add(firstStart)
                 .GenerateTimeLong = CInt(RoundValue(secondStart.Add(firstStart).Subtract(.GenerateStartTimer).TotalSeconds))
+                ' A capture shorter than half a second rounds to 0; it still captures one second.
+                If .GenerateTimeLong = 0 Then .GenerateTimeLong = 1
 
                 '计算生成的视频帧
                 If DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Mode1Index = 0 Then
@@ -198,10 +200,10 @@ Partial Public Class Form1
                         End If
                     Else
                         ' The per-second step is the smaller of ImageCount and the rounded frame
-                        ' rate. Example: 25 fps and 40 images gives 1000/25 = 40.
+                        ' rate, at least 1. Example: 25 fps and 40 images gives 1000/25 = 40.
                         Dim frameStep As Integer = 0
                         If DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount >= GetVideoFrameRate(.VideoFileInfo) Then
-                            frameStep = CInt(RoundValue(GetVideoFrameRate(.VideoFileInfo)))
+                            frameStep = CInt(System.Math.Max(1, RoundValue(GetVideoFrameRate(.VideoFileInfo))))
                         Else
                             frameStep = DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount
                         End If

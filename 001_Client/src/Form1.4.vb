@@ -15,8 +15,8 @@ Partial Public Class Form1
         Dim proc As Process
         Dim hasNext As Boolean
 
-        ' The catch is outside the loop, so an exception from any one process, such as reading its
-        ' Modules, ends the whole scan silently.
+        ' A process that cannot be read, such as one whose Modules are denied, is skipped and the
+        ' scan goes on.
         Try
             Dim processes As Process() = Process.GetProcesses()
 
@@ -24,13 +24,16 @@ Partial Public Class Form1
             hasNext = index < processes.Length
             While hasNext
                 proc = processes(index)
-                Console.WriteLine(proc.ProcessName.ToLower() & CStr(ResolveObject(8380)) & proc.StartInfo.FileName.ToLower())
+                Try
+                    Console.WriteLine(proc.ProcessName.ToLower() & CStr(ResolveObject(8380)) & proc.StartInfo.FileName.ToLower())
 
-                ' Only ffmpeg instances whose main module is the one under this application's
-                ' folder are killed. The name compare ignores case, but the path compare does not.
-                If proc.ProcessName.ToLower() = "ffmpeg" AndAlso proc.Modules(0).FileName = Application.StartupPath & CStr(ResolveObject(4876)) Then
-                    proc.Kill()
-                End If
+                    ' Only ffmpeg instances whose main module is the one under this application's
+                    ' folder are killed. The name compare ignores case, but the path compare does not.
+                    If proc.ProcessName.ToLower() = "ffmpeg" AndAlso proc.Modules(0).FileName = Application.StartupPath & CStr(ResolveObject(4876)) Then
+                        proc.Kill()
+                    End If
+                Catch ex As Exception
+                End Try
 
                 index = index + 1
                 hasNext = index < processes.Length

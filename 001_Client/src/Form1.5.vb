@@ -188,13 +188,14 @@ Partial Public Class Form1
 
     Private Sub BrowseFolder(c As Object, _
                              e As EventArgs)
-        Dim ThumbnailFolder As New FolderBrowserDialog
-        ThumbnailFolder.ShowNewFolderButton = True
-        If ThumbnailFolder.ShowDialog() <> DialogResult.OK Then
-            Exit Sub
+        Using ThumbnailFolder As New FolderBrowserDialog
+            ThumbnailFolder.ShowNewFolderButton = True
+            If ThumbnailFolder.ShowDialog() <> DialogResult.OK Then
+                Exit Sub
 
-        End If
-        SetTextEditText(GetTextBox5(Me), ThumbnailFolder.SelectedPath)
+            End If
+            SetTextEditText(GetTextBox5(Me), ThumbnailFolder.SelectedPath)
+        End Using
 
     End Sub
 

@@ -87,6 +87,9 @@ Partial Public Class Form1
                 AddVideos(DisplayMode.FileCheck, OpenFileDialog.FileNames, "")
             End If
         Catch ex As Exception
+            ' A failure after the panel was disabled gives it back and says why.
+            PanelControl1.Enabled = True
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "")
         End Try
     End Sub
 

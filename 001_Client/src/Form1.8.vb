@@ -167,6 +167,7 @@ ShowList:
             WriteConfig(FormSettingsSync.AppSettings.XmlConfig, ResolveObject(9824), GetDirectoryName(GetSelectedFileName(ofnFile)))
             CType(FormSettingsSync.AppSettings.ReportConfig, FormSettingsSync.AppSettings.ReportSettings).ReportFooter = GetSelectedFileName(ofnFile)
         End If
+        ofnFile.Dispose()
     End Sub
 
     ''' <summary>

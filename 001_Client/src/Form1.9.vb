@@ -8,11 +8,12 @@ Partial Public Class Form1
         ' Estimates the stacked height of group 0's items only. For example, 5 items × (80 size +
         ' 10 indent) = 450, which exceeds a 400-high frame, so it counts as overflowing.
         Dim isOverflowing As Boolean = TileBar1.Groups.Item(0).Items.Count * TileBar1.ItemSize + TileBar1.Groups.Item(0).Items.Count * TileBar1.IndentBetweenItems > NavigationFrame1.Height
+        ' Overflowing tiles scroll; tiles that fit do not.
         If isOverflowing Then
-            TileBar1.ScrollMode = DevExpress.XtraEditors.TileControlScrollMode.None
+            TileBar1.ScrollMode = DevExpress.XtraEditors.TileControlScrollMode.Touch
             TileBar1.WideTileWidth = 226
         Else
-            TileBar1.ScrollMode = DevExpress.XtraEditors.TileControlScrollMode.Touch
+            TileBar1.ScrollMode = DevExpress.XtraEditors.TileControlScrollMode.None
             TileBar1.WideTileWidth = 244
         End If
     End Sub

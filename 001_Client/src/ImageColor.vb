@@ -175,6 +175,12 @@ Partial Public Class ImageColor
             Dim ex1 As Exception
             ex1 = ex
             AppSettings.TextLogSink.WriteLog("Tab 5 LoadDemo", ex1)
+            ' A failed render still ends, so the controls come back and the progress panel hides;
+            ' the preview keeps its picture. A form closed meanwhile has nothing to give back.
+            Try
+                Me.Invoke(New DemoInfo(AddressOf DemoInfoReturn), New Object() {10, "", PictureEdit1.Image})
+            Catch
+            End Try
         End Try
 
     End Sub
@@ -199,6 +205,7 @@ Partial Public Class ImageColor
                 Me.SimpleButton3.Enabled = True
                 Me.SimpleButton2.Enabled = True
                 Me.CheckButton1.Enabled = True
+                If PictureEdit1.Image IsNot Nothing AndAlso PictureEdit1.Image IsNot Vimage Then PictureEdit1.Image.Dispose()
                 PictureEdit1.Image = Vimage
 
 

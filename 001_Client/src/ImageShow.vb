@@ -61,10 +61,12 @@ Public Class ImageShow
             FlowLayoutPanel1.Visible = False
 
             ' Every child is cast to PictureBox. This works only because Initail cleared the
-            ' designer's controls and moved ProgressPanel1 onto the form.
-            For Each p As PictureBox In FlowLayoutPanel1.Controls
+            ' designer's controls and moved ProgressPanel1 onto the form. The boxes of the old page
+            ' are disposed, so their window handles go with them.
+            For Each p As PictureBox In FlowLayoutPanel1.Controls.Cast(Of PictureBox)().ToArray()
                 If p.Image IsNot Nothing Then p.Image.Dispose()
                 p.Image = Nothing
+                p.Dispose()
                 p = Nothing
             Next
             FlowLayoutPanel1.Controls.Clear()

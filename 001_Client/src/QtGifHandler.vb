@@ -30,11 +30,11 @@ Public Class QtGifHandler
                     '抓取当前帧
                     img1.SelectActiveFrame(fd, j)
                     '我们使用定时器，就不把gif分解图片到本地，直接载入内存了
-                    Using MemoryStream As New MemoryStream
-                        ' Each frame is re-encoded as JPEG in memory, which loses transparency.
-                        img1.Save(MemoryStream, Imaging.ImageFormat.Jpeg)
-                        GifImage.Add(Image.FromStream(MemoryStream, True))
-                    End Using
+                    ' Each frame is re-encoded as JPEG in memory, which loses transparency. The
+                    ' stream is left open, since the frame's image reads from it.
+                    Dim MemoryStream As New MemoryStream
+                    img1.Save(MemoryStream, Imaging.ImageFormat.Jpeg)
+                    GifImage.Add(Image.FromStream(MemoryStream, True))
 
                     Dim n As Int32
                     For n = 0 To img1.PropertyIdList.Length - 1
@@ -56,10 +56,15 @@ Public Class QtGifHandler
                         End If
                     Next
                 Next
-                '逐个处理图片颜色
-                For Each imgitem In GifImage
-                    ColorHandle(imgitem)
-                Next
+                img1.Dispose()
+                '逐个处理图片颜色，按原帧时长（1/100秒）写入新的gif
+                Using AnimatedGifCreator = AnimatedGif.AnimatedGif.Create(NewGifSavePath, 6, 0)
+                    For j As Int32 = 0 To GifImage.Count - 1
+                        ColorHandle(GifImage(j))
+                        AnimatedGifCreator.AddFrame(GifImage(j), ImageTimer(j) * 10, AnimatedGif.GifQuality.Bit8)
+                        GifImage(j).Dispose()
+                    Next
+                End Using
 
             Catch ex As Exception
                 Dim etextLog As Exception = ex
@@ -85,7 +90,7 @@ Public Class QtGifHandler
             End If
 
 
-            Dim fs As New FileStream(VGifFilePath, FileMode.Open)
+            Dim fs As New FileStream(VGifFilePath, FileMode.Open, FileAccess.Read)
             ' The stream stays open for the whole loop because an image read from a stream needs
             ' it while frames are selected and saved.
             Using (fs)
@@ -249,9 +254,10 @@ Public Class QtGifHandler
     Public Shared Function GetImage(ByVal VImagePath As String) As System.Drawing.Image
         Try
             Dim img1 As Image
-            Dim fs As New FileStream(VImagePath, FileMode.Open)
+            ' The file is read into memory, so it is not held open, and the stream lives on with
+            ' the image, whose frames read from it.
+            Dim fs As New MemoryStream(File.ReadAllBytes(VImagePath))
             img1 = Image.FromStream(fs)
-            fs.Close()
             Return img1
         Catch ex As Exception
             Dim etextLog As Exception = ex
@@ -351,7 +357,8 @@ Public Class QtGifHandler
             If AppSettings.FeatureConfig.UseStrictMode Then
                 SetQuality(AppSettings.FeatureConfig.Notes, bitMap)
             End If
-            '赋“VImagePath”值
+            '赋“VImagePath”值，释放被替换的原图
+            VImagePath.Dispose()
             VImagePath = bitMap
         Catch ex As Exception
             Dim etextLog As Exception = ex
@@ -420,6 +427,7 @@ Public Class QtGifHandler
                 Using g As Graphics = Graphics.FromImage(VImagePath)
                     g.DrawImage(img, New Rectangle(x, y, img.Width, img.Height))
                 End Using
+                img.Dispose()
 
             Catch expreCustomDic As Exception
                 Dim etextLog As Exception = expreCustomDic
@@ -460,7 +468,8 @@ Public Class QtGifHandler
 
             Using bmp As Bitmap = New Bitmap(VImage)
                 ' For example, a 640x480 image with left 20, top 10, right 30 and bottom 40 gives
-                ' a 590x430 region at (20,10).
+                ' a 590x430 region at (20,10). The replaced image is released.
+                VImage.Dispose()
                 VImage = bmp.Clone(New RectangleF(ClipWidth, ClipHeight, ToWidth, ToHeight), bmp.PixelFormat)
             End Using
         Catch ex As Exception

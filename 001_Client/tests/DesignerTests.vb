@@ -22,6 +22,11 @@ Public Class DesignerTests
             Assert.Equal(8, f.TileBar1.Groups(0).Items.Count)
             Assert.All(f.TileBar1.Groups(0).Items.Cast(Of DevExpress.XtraEditors.TileItem), Sub(t) Assert.Equal(2, t.Elements.Count))
             Assert.Equal(R(7194), f.TileBarItem6.Elements(1).Text) ' OnFormLoad ran: trial licence
+            ' The tiles scroll only when the window is too low to show them all.
+            f.Height = 300
+            Assert.Equal(DevExpress.XtraEditors.TileControlScrollMode.Touch, f.TileBar1.ScrollMode)
+            f.Height = 900
+            Assert.Equal(DevExpress.XtraEditors.TileControlScrollMode.None, f.TileBar1.ScrollMode)
         End Using
     End Sub
 

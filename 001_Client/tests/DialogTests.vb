@@ -47,6 +47,28 @@ Public Class DialogTests
         Assert.Equal("On", Client.My.MyProject.Forms.Form1.TileBarItem3.Elements(1).Text)
     End Sub
 
+    ' A plug-in file that is no assembly makes the render fail: the controls still come back.
+    <Fact>
+    Public Sub ImageColorFailedRenderGivesTheControlsBack()
+        Dim junk = IO.Path.GetTempFileName()
+        Dim logDir = junk & "-log"
+        Client.AppSettings.TextLogSink = New Client.Qt.Config.TextLog(logDir)
+        Using f As New Client.ImageColor()
+            f.Show()
+            Assert.True(PumpUntil(Function() f.PictureEdit3.Image IsNot Nothing), "shown")
+            f.ToggleSwitch1.IsOn = True
+            f.TextEdit1.Text = junk
+            f.ToggleSwitchDll.IsOn = True
+            f.SimpleButton3.PerformClick()
+            Assert.True(PumpUntil(Function() IO.Directory.Exists(logDir) AndAlso IO.Directory.GetFiles(logDir).Length > 0), "render failed")
+            Assert.True(PumpUntil(Function() f.SimpleButton3.Enabled AndAlso Not f.ProgressPanel1.Visible AndAlso f.PanelControl3.Enabled), "controls back")
+            f.Close()
+        End Using
+        Client.AppSettings.TextLogSink = New Client.Qt.Config.TextLog()
+        IO.File.Delete(junk)
+        IO.Directory.Delete(logDir, True)
+    End Sub
+
     <Fact>
     Public Sub VideoFilterWritesWhatIsFileFilterReads()
         Using f As New Client.VideoFilter()

@@ -95,6 +95,26 @@ Public Class ListTests
         Assert.Equal(FormSettingsSync.AppSettings.FirstConfigValue, F.Text)
     End Sub
 
+    ' The add-files dialog's filter is the stand-in text of the hidden ResolveObject(9028), no valid filter, so
+    ' the add fails before the dialog shows: a message box tells it and the list panel stays usable.
+    <Fact>
+    Public Sub AddVideos_DialogFailureIsToldAndLeavesThePanelOn()
+        Dim answered As New List(Of String)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each w As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If w Is F OrElse Not w.Visible OrElse Not w.Modal Then Continue For
+                                   answered.Add(w.GetType().Name)
+                                   w.DialogResult = DialogResult.OK
+                               Next
+                           End Sub
+        t.Start()
+        CallPrivate("BrowseAndLoadFile", Nothing, EventArgs.Empty)
+        t.Stop()
+        Assert.Equal({"MessageBoxForm"}, answered)
+        Assert.True(F.PanelControl1.Enabled)
+    End Sub
+
     <Fact>
     Public Sub ManageList_DeleteSelectedThenClearAll()
         Dim a = MakeVideo("a")
@@ -170,6 +190,13 @@ Public Class ListTests
         Assert.Equal("x", again.Read("a/c", "x"))
         Assert.Equal("secret", again.ConnectionString("db"))
         Assert.NotEqual("secret", again.Read("db"))
+        ' A top-level key is its own element even where a deeper one has its name, and a nested
+        ' remove takes only its node and is saved.
+        again.Write("b", "2")
+        again.Remove("a/b")
+        Dim third As New Lh.Config.Xml_Config(p)
+        Assert.Equal("2", third.Read("b"))
+        Assert.Equal("x", third.Read("a/b", "x"))
     End Sub
 
     <Fact>

@@ -54,20 +54,7 @@ Public Class PipelineTests
             f.RadioGroup3.SelectedIndex = 1
             f.TextBox5.Text = IO.Path.Combine(Dir, "out")
             f.TrackBarControl1.Value = 1
-            Dim answered = 0 ' buttons on the box answered No
-            Dim t As New Timer With {.Interval = 200}
-            AddHandler t.Tick, Sub()
-                                   For Each w As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If w Is f OrElse Not w.Visible OrElse Not w.Modal Then Continue For
-                                       answered = w.Controls.OfType(Of Button)().Count()
-                                       w.DialogResult = DialogResult.No
-                                   Next
-                               End Sub
-            t.Start()
-            f.Button1.PerformClick()
-            Pump(Function() answered > 0, 60000)
-            t.Stop()
-            Assert.Equal(2, answered)
+            Assert.Equal(2, RunAndAnswerNo(f))
             Assert.Equal(HiddenStrings.ObjectResolver.ResolveObject(8292), f.Button1.Tag)
         End Using
 
@@ -82,6 +69,72 @@ Public Class PipelineTests
             ' The watermark's red survives the 8-bit palette nearly unchanged.
             Dim px = DirectCast(g, Bitmap).GetPixel(130, 103)
             Assert.True(px.R > 200 AndAlso px.G < 40 AndAlso px.B < 40, px.ToString())
+        End Using
+    End Sub
+
+    ' Clicks Button1; a timer answers No to the end-of-run box offering the viewer. Returns that box's button count.
+    Private Shared Function RunAndAnswerNo(f As Client.Form1) As Integer
+        Dim answered = 0
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each w As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If w Is f OrElse Not w.Visible OrElse Not w.Modal Then Continue For
+                                   answered = w.Controls.OfType(Of Button)().Count()
+                                   w.DialogResult = DialogResult.No
+                               Next
+                           End Sub
+        t.Start()
+        f.Button1.PerformClick()
+        Pump(Function() answered > 0, 60000)
+        t.Stop()
+        Return answered
+    End Function
+
+    ' Values that round to zero: a capture shorter than half a second (1 s to 2 s of a 1.4 s video, images per
+    ' capture length), and a video of 0.4 frames a second (frame-step interval). Each run still makes its GIF.
+    <Fact>
+    Public Sub CaptureValuesThatRoundToZeroStillMakeAGif()
+        For Each run In {New With {.Name = "short", .Source = "testsrc=duration=1.4:size=80x60:rate=10", .Mode1 = 0, .From = 1},
+                         New With {.Name = "slow", .Source = "testsrc=duration=5:size=80x60:rate=2/5", .Mode1 = 1, .From = 0}}
+            Dim video = IO.Path.Combine(Dir, run.Name & "." & HiddenStrings.ObjectResolver.ResolveObject(9312))
+            Process.Start(New ProcessStartInfo("ffmpeg", "-loglevel error -f lavfi -i " & run.Source & " -f mp4 """ & video & """") With {.UseShellExecute = False}).WaitForExit()
+            Using f As New Client.Form1()
+                f.Show()
+                GetType(Client.Form1).GetMethod("AddVideos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Client.Form1.DisplayMode.FileList, New String() {video}, ""})
+                Pump(Function() f.GridView1.RowCount = 1 AndAlso f.PanelControl1.Enabled)
+                f.RadioGroup1.SelectedIndex = run.Mode1
+                f.TextBox3.TimeSpan = TimeSpan.FromSeconds(run.From)
+                f.TextBox4.TimeSpan = TimeSpan.FromSeconds(2)
+                f.RadioGroup3.SelectedIndex = 1
+                f.TextBox5.Text = IO.Path.Combine(Dir, run.Name)
+                Assert.Equal(2, RunAndAnswerNo(f))
+            End Using
+            Assert.Single(IO.Directory.GetFiles(Dir, run.Name & "*", IO.SearchOption.AllDirectories), Function(p) p <> video)
+        Next
+    End Sub
+
+    ' The progress percentage and negative values both round half away from zero.
+    <Fact>
+    Public Sub RoundingGoesHalfAwayFromZero()
+        Assert.Equal(-1.3, Client.Qt.Math.Math.ChinaRound(-1.26, 1))
+        Assert.Equal(-1.2, Client.Qt.Math.Math.ChinaRound(-1.24, 1))
+        Assert.Equal(63, Client.Qt.Math.Math.Percentage(5, 8))
+    End Sub
+
+    ' A one-frame GIF recoloured (grey) into a new GIF at the given path.
+    <Fact>
+    Public Sub ImageColorHandleWritesTheRecolouredGif()
+        Dim source = IO.Path.Combine(Dir, "red.gif")
+        Using g = AnimatedGif.AnimatedGif.Create(source, 50), b As New Bitmap(20, 10)
+            Graphics.FromImage(b).Clear(Color.Red)
+            g.AddFrame(b)
+        End Using
+        Client.AppSettings.FeatureConfig = New Client.AppSettings.FeatureSettings With {.UseLogging = True}
+        Dim target = IO.Path.Combine(Dir, "grey.gif")
+        Client.QtGifHandler.ImageColorHandle(source, target)
+        Using img = Image.FromFile(target)
+            Dim px = DirectCast(img, Bitmap).GetPixel(10, 5)
+            Assert.True(px.R = px.G AndAlso px.G = px.B, px.ToString())
         End Using
     End Sub
 

@@ -63,9 +63,12 @@ Public Class ViewerTests
         Using v = OpenViewer(2)
             Assert.Equal("1/3页", v.LabelControl3.Text)
             Assert.Equal(2, v.FlowLayoutPanel1.Controls.Count)
+            Dim firstPage = v.FlowLayoutPanel1.Controls.Cast(Of Control).ToList()
             v.SimpleButton3.PerformClick() ' >|
             Assert.Equal("3/3页", v.LabelControl3.Text)
             Assert.Equal(1, v.FlowLayoutPanel1.Controls.Count)
+            ' The old page's boxes are disposed, not only removed.
+            Assert.All(firstPage, Sub(p) Assert.True(p.IsDisposed))
             v.SimpleButton5.PerformClick() ' <-
             Assert.Equal("2/3页", v.LabelControl3.Text)
             v.SimpleButton6.PerformClick() ' |<

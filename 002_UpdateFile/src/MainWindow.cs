@@ -297,6 +297,7 @@ namespace UpdateFile
             {
                 ProjectData.SetProjectError(ex);
                 var ex2 = ex;
+                Module1.MLog.WriteLog("Update |InitSevenZipLibrary", ref ex2);
                 ProjectData.ClearProjectError();
             }
         }
@@ -441,9 +442,15 @@ namespace UpdateFile
                 oo = 0L;
                 hasRead = 0;
 
-                while (oo < fileSize)
+                // 没有内容长度 (-1) 时读到流结束为止；连接中断则按下载失败处理
+                while (oo < fileSize || fileSize < 0)
                 {
                     hasRead = st.Read(nbytes, 0, nbytes.Length);
+                    if (hasRead <= 0)
+                    {
+                        if (fileSize < 0) break;
+                        throw new IOException("下载中断：" + oo + "/" + fileSize);
+                    }
 
                     Writer.Write(nbytes, 0, hasRead);
                     oo += hasRead;
@@ -464,6 +471,9 @@ namespace UpdateFile
                 ProjectData.SetProjectError(ex);
                 Exception ex2 = ex;
                 Module1.MLog.WriteLog("Update |下载文件", ref ex2);
+                st?.Close();
+                Writer?.Close();
+                res?.Close();
                 Dispatcher.Invoke(vSetUI, new object[] { 4, VData });
 
                 ProjectData.ClearProjectError();

@@ -88,11 +88,11 @@ namespace UpdateFile
             if (viewflg == true)
             {
                 windows.Visibility = System.Windows.Visibility.Visible;
+                windows.Activate();
                 return;
             }
 
             windows.Visibility = System.Windows.Visibility.Hidden;
-            windows.Activate();
           
             return;
         }

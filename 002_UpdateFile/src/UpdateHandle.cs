@@ -96,6 +96,7 @@ namespace UpdateFile
                         && process.Modules[0].FileName.ToLower() == VSourcesFilePath.ToLower())
                     {
                         process.Kill();
+                        process.WaitForExit();
                     }
                 }
                 File.Delete(VSourcesFilePath);
@@ -130,6 +131,7 @@ namespace UpdateFile
                         && process.Modules[0].FileName.ToLower() == VNewPath.ToLower())
                     {
                         process.Kill();
+                        process.WaitForExit();
                         break;
                     }
                 }
@@ -161,6 +163,7 @@ namespace UpdateFile
                         && process.Modules[0].FileName.ToLower() == VFilePath.ToLower())
                     {
                         process.Kill();
+                        process.WaitForExit();
                         break;
                     }
                 }

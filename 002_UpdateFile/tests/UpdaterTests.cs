@@ -145,4 +145,19 @@ public class UpdaterTests : IDisposable
         Assert.Equal("abc", new Xml_Config(file).Read("UpdateToke", ""));
         Assert.StartsWith("<?xml version=\"1.0\" encoding=\"utf-8\"?>", File.ReadAllText(file));
     }
+
+    [Fact]
+    public void XmlConfigPathsGoThroughDirectChildrenAndARemoveIsSaved()
+    {
+        string file = dir + "Config.xml";
+        var config = new Xml_Config(file);
+        config.Write("Client/Version", "1.0");
+        config.Write("Client/Name", "a");
+        config.Write("Version", "2.0");
+        config.Remove("Client/Version");
+        var again = new Xml_Config(file);
+        Assert.Equal("2.0", again.Read("Version"));
+        Assert.Equal("", again.Read("Client/Version"));
+        Assert.Equal("a", again.Read("Client/Name"));
+    }
 }

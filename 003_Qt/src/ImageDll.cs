@@ -18,9 +18,10 @@ namespace Qt
                     // Next excludes 9999999, so numbers run 1111111–9999998; the millisecond seed
                     // allows only 1000 sequences.
                     using (Graphics g = Graphics.FromImage(VImage))
+                    using (Font font = new Font("微软雅黑", 24, FontStyle.Bold | FontStyle.Italic))
                     {
                         //Hander 自定义字符串
-                        g.DrawString("插件演示:" + new Random(DateTime.Now.Millisecond).Next(1111111, 9999999).ToString(), new Font("微软雅黑", 24, FontStyle.Bold | FontStyle.Italic), Brushes.White, new PointF(10, 10));
+                        g.DrawString("插件演示:" + new Random(DateTime.Now.Millisecond).Next(1111111, 9999999).ToString(), font, Brushes.White, new PointF(10, 10));
                     }
                 }
                 //出错处理

@@ -43,18 +43,15 @@ Public Class Xml_Config
         Dim rootelement As XmlElement = _Xml.DocumentElement
         Dim groupstring As String
         For Each groupstring In groupz
-            ' GetElementsByTagName searches all descendants, not just direct children, so a
-            ' segment binds to the first element of that name at any depth below the current one.
-            Dim subgroups As XmlNodeList = rootelement.GetElementsByTagName(groupstring)
-            ' The indexer yields Nothing past the end, so this branch runs exactly when no such
-            ' element exists, and the segment is created as a child.
-            If subgroups.Count = 0 AndAlso IsNothing(subgroups(0)) Then
+            ' Each segment binds to a direct child of that name; a missing one is created as a
+            ' child.
+            Dim subgroup As XmlElement = rootelement(groupstring)
+            If IsNothing(subgroup) Then
                 Dim et As XmlElement = _Xml.CreateElement(groupstring)
                 rootelement.AppendChild(et)
                 rootelement = et
             Else
-                Dim element0 As XmlElement = CType(subgroups(0), XmlElement)
-                rootelement = element0
+                rootelement = subgroup
             End If
         Next
         ' Setting InnerText replaces any child elements of the target with a single text node.
@@ -67,14 +64,13 @@ Public Class Xml_Config
         Dim rootelement As XmlElement = _Xml.DocumentElement
         Dim groupstring As String
         For Each groupstring In groupz
-            Dim subgroups As XmlNodeList = rootelement.GetElementsByTagName(groupstring)
-            If subgroups.Count = 0 AndAlso IsNothing(subgroups(0)) Then
+            Dim subgroup As XmlElement = rootelement(groupstring)
+            If IsNothing(subgroup) Then
                 Dim et As XmlElement = _Xml.CreateElement(groupstring)
                 rootelement.AppendChild(et)
                 rootelement = et
             Else
-                Dim element0 As XmlElement = CType(subgroups(0), XmlElement)
-                rootelement = element0
+                rootelement = subgroup
             End If
         Next
         If Not IsNothing(rootelement.Attributes(AttributeName)) Then
@@ -93,11 +89,11 @@ Public Class Xml_Config
         Dim rootelement As XmlElement = _Xml.DocumentElement
         Dim groupstring As String
         For Each groupstring In groupz
-            Dim subgroups As XmlNodeList = rootelement.GetElementsByTagName(groupstring)
+            Dim subgroup As XmlElement = rootelement(groupstring)
             ' The first missing segment ends the lookup with the default; reading never creates
             ' elements.
-            If subgroups.Count > 0 AndAlso Not IsNothing(subgroups(0)) Then
-                rootelement = CType(subgroups(0), XmlElement)
+            If Not IsNothing(subgroup) Then
+                rootelement = subgroup
             Else
                 Return defaultvales
             End If
@@ -117,9 +113,9 @@ Public Class Xml_Config
         Dim rootelement As XmlElement = _Xml.DocumentElement
         Dim groupstring As String
         For Each groupstring In groupz
-            Dim subgroups As XmlNodeList = rootelement.GetElementsByTagName(groupstring)
-            If subgroups.Count > 0 AndAlso Not IsNothing(subgroups(0)) Then
-                rootelement = CType(subgroups(0), XmlElement)
+            Dim subgroup As XmlElement = rootelement(groupstring)
+            If Not IsNothing(subgroup) Then
+                rootelement = subgroup
             Else
                 Return defaultvales
             End If
@@ -172,15 +168,15 @@ Public Class Xml_Config
         Dim groupz As String() = VParaName.Split("/"c)
         Dim rootelement As XmlElement = _Xml.DocumentElement
         Dim groupstring As String
-        ' Every segment is searched from the root element, and the first match at any depth is
-        ' removed, so "a/b" removes the first "a" and the first "b" separately. Nothing is saved
-        ' to disk here.
+        ' The path is followed through direct children as in Read, so "a/b" removes only the "b"
+        ' under "a"; a missing segment removes nothing. The change is saved like a write.
         For Each groupstring In groupz
-            Dim groups As XmlNodeList = rootelement.GetElementsByTagName(groupstring)
-            If groups.Count > 0 AndAlso Not IsNothing(groups(0)) Then
-                groups(0).ParentNode.RemoveChild(groups(0))
-            End If
+            Dim group As XmlElement = rootelement(groupstring)
+            If IsNothing(group) Then Return
+            rootelement = group
         Next
+        rootelement.ParentNode.RemoveChild(rootelement)
+        _Xml.Save(XmlPath)
     End Sub
 #End Region
 End Class

@@ -188,7 +188,7 @@ Public Class ImageClass
             g.DrawImage(waterimg, New Rectangle(Integer.Parse(pix(0).ToString()), Integer.Parse(pix(1).ToString()), waterimg.Width, waterimg.Height))
             waterimg.Dispose()
             g.Dispose()
-            FilePath = Convert.ToString(System.IO.Path.GetDirectoryName(path) & DateString) & FileExt
+            FilePath = Convert.ToString(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(path), DateString)) & FileExt
             ' The result is saved to a second file because Image.FromFile keeps path locked until
             ' img is disposed; the copy over the original only happens after Dispose.
             img.Save(FilePath)
@@ -212,7 +212,7 @@ Public Class ImageClass
             x = 10
         ElseIf (location = "RT1") Then
             y = CInt(img.Width / 2 - waterimg.Width / 2)
-            x = img.Height - waterimg.Height
+            x = 10
         ElseIf (location = "TR1") Then
             y = img.Width - waterimg.Width
             x = 10
@@ -255,6 +255,8 @@ Public Class ImageClass
         Dim b As System.Drawing.Brush = New System.Drawing.SolidBrush(color)
         g.DrawString(letter, fot, b, Single.Parse(pix(0).ToString()), Single.Parse(pix(1).ToString()))
         g.Dispose()
+        fot.Dispose()
+        b.Dispose()
         Dim bitmap As System.Drawing.Bitmap = img
         Return bitmap
     End Function
@@ -274,7 +276,9 @@ Public Class ImageClass
             Dim b As System.Drawing.Brush = New System.Drawing.SolidBrush(color)
             g.DrawString(letter, fot, b, Single.Parse(pix(0).ToString()), Single.Parse(pix(1).ToString()))
             g.Dispose()
-            FilePath = Convert.ToString(System.IO.Path.GetDirectoryName(path) & DateString) & FileExt
+            fot.Dispose()
+            b.Dispose()
+            FilePath = Convert.ToString(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(path), DateString)) & FileExt
             ' Same save, dispose and copy order as the image watermark, for the same file lock.
             img.Save(FilePath)
             img.Dispose()
@@ -619,7 +623,7 @@ Public Class ImageClass
             ' only means an exception occurred.
             If ICIinfo IsNot Nothing Then
                 '保存图片
-                targetBmp.Save(newfile, System.Drawing.Imaging.ImageFormat.Jpeg)
+                targetBmp.Save(newfile, ICIinfo, ICIParams)
             End If
             '释放资源 
             targetBmp.Dispose()
@@ -680,6 +684,7 @@ Public Class ImageClass
                 ' existing file with the same name is replaced.
                 gifImg.Save(pSavePath & "\" & VExit & i & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
             Next
+            gifImg.Dispose()
         Catch ex As Exception
             ' Errors are logged and not rethrown, and frames saved before the failure remain.
             FormSettingsSync.AppSettings.TextLogSink.WriteLog("提取廣告动态图片,[ImageClass.GetFrames]", ex)
@@ -691,7 +696,7 @@ Public Class ImageClass
             If Not Directory.Exists(pSavePath) Then Directory.CreateDirectory(pSavePath)
             ' FromStream needs the stream open for the image's lifetime, so every use of gifImg
             ' and its Dispose stay inside this Using block.
-            Using fs As New FileStream(pPath, FileMode.Open)
+            Using fs As New FileStream(pPath, FileMode.Open, FileAccess.Read)
                 Dim gifImg As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
                 Dim WorkingGif As New FrameDimension(gifImg.FrameDimensionsList(0))
                 Dim frameNum As Integer = gifImg.GetFrameCount(WorkingGif)    '获取帧数(gif图片可能包含多帧，其它格式图片一般仅一帧)

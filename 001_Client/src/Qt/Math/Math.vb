@@ -1,18 +1,18 @@
 Namespace Qt.Math
     Public Class Math
         Public Shared Function ChinaRound(ByVal value As Double, ByVal decimals As Integer) As Double
-            ' Negative values are shifted first, for example by 0.05 when decimals is 1.
+            ' Both signs round half away from zero, so -1.25 gives -1.3 and -1.26 gives -1.3.
             If value < 0 Then
-                Return System.Math.Round(value + 5 / (10 ^ (decimals + 1)), decimals, MidpointRounding.AwayFromZero) '如果想四舍六入五成双，可以改MidpointRounding成ToEven
+                Return System.Math.Round(value, decimals, MidpointRounding.AwayFromZero) '如果想四舍六入五成双，可以改MidpointRounding成ToEven
             Else
                 Return System.Math.Round(value, decimals, MidpointRounding.AwayFromZero)
             End If
         End Function
 
         Public Shared Function Percentage(ByVal values As Integer, ByVal maxvalues As Integer) As Integer
-            ' One-third gives 33.3, which is stored as 33. Zero maxvalues throws
-            ' OverflowException.
-            Return Math.ChinaRound(values / maxvalues * 100, 1)
+            ' Rounded half away from zero to a whole percent: one-third gives 33 and five of
+            ' eight 63. Zero maxvalues throws OverflowException.
+            Return Math.ChinaRound(values / maxvalues * 100, 0)
         End Function
     End Class
 End Namespace

@@ -46,13 +46,13 @@ namespace UpdateFile.Lh.Config {
             XmlElement element = xmlDocument.DocumentElement;
             for (int i = 0; i < names.Length; i++) {
                 string name = names[i];
-                XmlNodeList nodes = element.GetElementsByTagName(name);
-                if (nodes.Count <= 0 || nodes[0] == null) {
+                XmlElement node = element[name];
+                if (node == null) {
                     XmlElement child = xmlDocument.CreateElement(name);
                     element.AppendChild(child);
                     element = child;
                 } else {
-                    element = (XmlElement)nodes[0];
+                    element = node;
                 }
             }
             element.InnerText = content;
@@ -64,13 +64,13 @@ namespace UpdateFile.Lh.Config {
             XmlElement element = xmlDocument.DocumentElement;
             for (int i = 0; i < names.Length; i++) {
                 string name = names[i];
-                XmlNodeList nodes = element.GetElementsByTagName(name);
-                if (nodes.Count <= 0 || nodes[0] == null) {
+                XmlElement node = element[name];
+                if (node == null) {
                     XmlElement child = xmlDocument.CreateElement(name);
                     element.AppendChild(child);
                     element = child;
                 } else {
-                    element = (XmlElement)nodes[0];
+                    element = node;
                 }
             }
 
@@ -86,9 +86,9 @@ namespace UpdateFile.Lh.Config {
             string[] names = groupby.Split(new char[] { '/' });
             XmlElement element = xmlDocument.DocumentElement;
             for (int i = 0; i < names.Length; i++) {
-                XmlNodeList nodes = element.GetElementsByTagName(names[i]);
-                if (nodes.Count > 0 && nodes[0] != null) {
-                    element = (XmlElement)nodes[0];
+                XmlElement node = element[names[i]];
+                if (node != null) {
+                    element = node;
                 } else {
                     return defaultvales;
                 }
@@ -105,9 +105,9 @@ namespace UpdateFile.Lh.Config {
             string[] names = groupby.Split(new char[] { '/' });
             XmlElement element = xmlDocument.DocumentElement;
             for (int i = 0; i < names.Length; i++) {
-                XmlNodeList nodes = element.GetElementsByTagName(names[i]);
-                if (nodes.Count > 0 && nodes[0] != null) {
-                    element = (XmlElement)nodes[0];
+                XmlElement node = element[names[i]];
+                if (node != null) {
+                    element = node;
                 } else {
                     return defaultvales;
                 }
@@ -155,11 +155,14 @@ namespace UpdateFile.Lh.Config {
             string[] names = VParaName.Split(new char[] { '/' });
             XmlElement element = xmlDocument.DocumentElement;
             for (int i = 0; i < names.Length; i++) {
-                XmlNodeList nodes = element.GetElementsByTagName(names[i]);
-                if (nodes.Count > 0 && nodes[0] != null) {
-                    nodes[0].ParentNode.RemoveChild(nodes[0]);
+                XmlElement node = element[names[i]];
+                if (node == null) {
+                    return;
                 }
+                element = node;
             }
+            element.ParentNode.RemoveChild(element);
+            xmlDocument.Save(xmlFilePath);
         }
     }
 }
