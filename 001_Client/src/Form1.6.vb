@@ -87,7 +87,7 @@ Partial Public Class Form1
                 AddVideos(DisplayMode.FileCheck, OpenFileDialog.FileNames, "")
             End If
         Catch ex As Exception
-            ' A failure after the panel was disabled gives it back and says why.
+            ' A failure says why, and gives back the panel if it was already disabled.
             PanelControl1.Enabled = True
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "")
         End Try
