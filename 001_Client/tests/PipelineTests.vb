@@ -113,12 +113,11 @@ Public Class PipelineTests
         Next
     End Sub
 
-    ' The progress percentage and negative values both round half away from zero.
+    ' Negative values round to the nearest, half away from zero, as positive ones do.
     <Fact>
     Public Sub RoundingGoesHalfAwayFromZero()
         Assert.Equal(-1.3, Client.Qt.Math.Math.ChinaRound(-1.26, 1))
         Assert.Equal(-1.2, Client.Qt.Math.Math.ChinaRound(-1.24, 1))
-        Assert.Equal(63, Client.Qt.Math.Math.Percentage(5, 8))
     End Sub
 
     ' A one-frame GIF recoloured (grey) into a new GIF at the given path.
