@@ -2,11 +2,7 @@ Namespace Qt.Math
     Public Class Math
         Public Shared Function ChinaRound(ByVal value As Double, ByVal decimals As Integer) As Double
             ' Both signs round half away from zero, so -1.25 gives -1.3 and -1.26 gives -1.3.
-            If value < 0 Then
-                Return System.Math.Round(value, decimals, MidpointRounding.AwayFromZero) '如果想四舍六入五成双，可以改MidpointRounding成ToEven
-            Else
-                Return System.Math.Round(value, decimals, MidpointRounding.AwayFromZero)
-            End If
+            Return System.Math.Round(value, decimals, MidpointRounding.AwayFromZero) '如果想四舍六入五成双，可以改MidpointRounding成ToEven
         End Function
 
         Public Shared Function Percentage(ByVal values As Integer, ByVal maxvalues As Integer) As Integer
