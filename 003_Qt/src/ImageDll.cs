@@ -2,7 +2,6 @@ namespace Qt
 {
     using System;
     using System.Drawing;
-    using ImageDll;
 
     namespace ImageDll
     {
