@@ -94,9 +94,9 @@ public class CommandHandle_
 
 		public Help_()
 		{
-			Version = 1.1f.ToString();
+			Version = Module1.MUpdateApplicationVerison.ToString();
 			Help = "";
-			Short_ = 1.1f.ToString();
+			Short_ = Module1.MUpdateApplicationVerison.ToString();
 			Full = "";
 		}
 	}
@@ -114,41 +114,31 @@ public class CommandHandle_
 				// Each nested class is chosen by its Verb name, and MapResult runs the delegate
 				// matching the parsed type. Any exception is logged and swallowed, so the method
 				// then returns 0.
-				return CommandLine.ParserExtensions.ParseArguments<SelfUpdate, Config, Delete, Old, Help_>(global::CommandLine.Parser.Default, args).MapResult(delegate(SelfUpdate o)
+				return Parser.Default.ParseArguments<SelfUpdate, Config, Delete, Old, Help_>(args).MapResult(delegate(SelfUpdate o)
 				{
-					int result = SelfUpdate(o);
-					return result;
+					return SelfUpdate(o);
 				}, delegate(Config o)
 				{
-					int result = Config_(o);
-					return result;
+					return Config_(o);
 				}, delegate(Delete o)
 				{
-					int result = Del_(o);
-					return result;
+					return Del_(o);
 				}, delegate(Old o)
 				{
-					int result = Old_(o);
-					return result;
+					return Old_(o);
 				}, delegate(Help_ o)
 				{
-					int result = Help__(o);
-					return result;
+					return Help__(o);
 				}, delegate
 				{
 					// Only a parse error or an unknown verb yields 1; every handler returns 0,
 					// even after a logged failure.
-					int result = 1;
-					return result;
+					return 1;
 				});
 			}
 			catch (Exception ex)
 			{
-				Exception e = ex;
-				Module1.MLog.WriteLog("CommandFile Cantral Func Initial Error", ref e);
-				// Resets the Visual Basic Err state after logging so the handled error is not left
-				// set.
-				ProjectData.ClearProjectError();
+				Module1.MLog.WriteLog("CommandFile Cantral Func Initial Error", ref ex);
 			}
 			return 0;
 		}
@@ -161,9 +151,7 @@ public class CommandHandle_
 			}
 			catch (Exception ex)
 			{
-				Exception e = ex;
-				Module1.MLog.WriteLog("CommandFile Cantral Func SelfUpdate Error", ref e);
-				ProjectData.ClearProjectError();
+				Module1.MLog.WriteLog("CommandFile Cantral Func SelfUpdate Error", ref ex);
 			}
 			return 0;
 		}
@@ -178,16 +166,12 @@ public class CommandHandle_
 				Module1.MUpdateConfig = Content;
 				if (Module1.MUpdateConfig.BassUri.Length > 0 && Module1.MUpdateConfig.BassUri.Substring(Module1.MUpdateConfig.BassUri.Length - 1, 1) != "/")
 				{
-					CommandHandle_.Config mUpdateConfig = Module1.MUpdateConfig;
-					CommandHandle_.Config obj = mUpdateConfig;
-					mUpdateConfig.BassUri = obj.BassUri + "/";
+					Module1.MUpdateConfig.BassUri += "/";
 				}
 			}
 			catch (Exception ex)
 			{
-				Exception e = ex;
-				Module1.MLog.WriteLog("CommandFile Cantral Func Config_ Error", ref e);
-				ProjectData.ClearProjectError();
+				Module1.MLog.WriteLog("CommandFile Cantral Func Config_ Error", ref ex);
 			}
 			return 0;
 		}
@@ -200,9 +184,7 @@ public class CommandHandle_
 			}
 			catch (Exception ex)
 			{
-				Exception e = ex;
-				Module1.MLog.WriteLog("CommandFile Cantral Func Del_ Error", ref e);
-				ProjectData.ClearProjectError();
+				Module1.MLog.WriteLog("CommandFile Cantral Func Del_ Error", ref ex);
 			}
 			return 0;
 		}
@@ -211,18 +193,15 @@ public class CommandHandle_
 		{
 			try
 			{
-				int version = Content.Version;
 				// Only version 1 runs the migration; 0 and any other value do nothing.
-				if (version != 0 && version == 1)
+				if (Content.Version == 1)
 				{
 					UpdateHandle.OldV10();
 				}
 			}
 			catch (Exception ex)
 			{
-				Exception e = ex;
-				Module1.MLog.WriteLog("CommandFile Cantral Func Old_ Error", ref e);
-				ProjectData.ClearProjectError();
+				Module1.MLog.WriteLog("CommandFile Cantral Func Old_ Error", ref ex);
 			}
 			return 0;
 		}
@@ -231,17 +210,15 @@ public class CommandHandle_
 		{
 			try
 			{
-				Interaction.MsgBox("this is 1.1" + 1.1f.ToString(), MsgBoxStyle.Information, "");
-				Console.WriteLine("this is 1.1" + 1.1f.ToString());
+				Interaction.MsgBox("this is 1.1" + Module1.MUpdateApplicationVerison.ToString(), MsgBoxStyle.Information, "");
+				Console.WriteLine("this is 1.1" + Module1.MUpdateApplicationVerison.ToString());
 				// EndApp terminates the process, so the return below is reached only when an
 				// exception was caught.
 				ProjectData.EndApp();
 			}
 			catch (Exception ex)
 			{
-				Exception e = ex;
-				Module1.MLog.WriteLog("CommandFile Cantral Func Help__ Error", ref e);
-				ProjectData.ClearProjectError();
+				Module1.MLog.WriteLog("CommandFile Cantral Func Help__ Error", ref ex);
 			}
 			return 0;
 		}

@@ -87,7 +87,7 @@ namespace UpdateFile
         #region Init UpdateHandle_ 更新程序
 
 
-        private void MainWindow_Loaded(object a, RoutedEventArgs b)
+        private void MainWindow_Loaded(object sender, RoutedEventArgs e)
         {
             this.Hide();
             try
@@ -117,16 +117,16 @@ namespace UpdateFile
                     return;
                 }
 
-                if (tWi18sNTI())
+                if (IsNetworkUnavailable())
                 {
                     Close();
                     return;
                 }
 
                 /////////////////////////读取url
-                string aa = VK6UVpkdo(Module1.MUpdateConfig.BassUri + Module1.MUpdateConfig.UpdateToke + "/" + Module1.MUpdateConfig.UpdateConfigFileName);
+                string vConfigText = DownloadConfigText(Module1.MUpdateConfig.BassUri + Module1.MUpdateConfig.UpdateToke + "/" + Module1.MUpdateConfig.UpdateConfigFileName);
 
-                if (string.IsNullOrWhiteSpace(aa))
+                if (string.IsNullOrWhiteSpace(vConfigText))
                 {
                     vMsg = "下载配置文件是空[string.IsNullOrWhiteSpace(a)==true]";
                     Module1.MLog.WriteLog("Update", ref vMsg);
@@ -135,16 +135,16 @@ namespace UpdateFile
                 }
 
 
-                Module1.MAppSet = (AppConfigSet.Update)UpdateFile.Qt.Serialization.Serialization.XmlDeSerialization(aa, typeof(AppConfigSet.Update));
+                Module1.MAppSet = (AppConfigSet.Update)UpdateFile.Qt.Serialization.Serialization.XmlDeSerialization(vConfigText, typeof(AppConfigSet.Update));
 
-                if (Information.IsNothing(Module1.MAppSet))
+                if (Module1.MAppSet == null)
                 {
-                    vMsg = "下载，或反序列化出错的对象是Nothing：" + aa + "\n";
+                    vMsg = "下载，或反序列化出错的对象是Nothing：" + vConfigText + "\n";
                     Module1.MLog.WriteLog("Update", ref vMsg);
                     Close();
                     return;
                 }
-                if (1.1f < Module1.MAppSet.UpdateSetConfigVersion)
+                if (Module1.MUpdateApplicationVerison < Module1.MAppSet.UpdateSetConfigVersion)
                 {
                     global::UpdateFile.UpdateHandle.UpdateSelfHandle();
                     Close();
@@ -171,7 +171,7 @@ namespace UpdateFile
                     }
                 }
 
-                if (Information.IsNothing(Module1.MAppSetFrist))
+                if (Module1.MAppSetFrist == null)
                 {
                     Close();
                     return;
@@ -233,11 +233,7 @@ namespace UpdateFile
                 }
                 catch (Exception ex)
                 {
-                    ProjectData.SetProjectError(ex);
-                    var ex2 = ex;
-                    Module1.MLog.WriteLog("Update |UpdateShowInfo", ref ex2);
-
-                    ProjectData.ClearProjectError();
+                    Module1.MLog.WriteLog("Update |UpdateShowInfo", ref ex);
                 }
 
 
@@ -269,13 +265,8 @@ namespace UpdateFile
 
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                Module1.MLog.WriteLog("Update |UpdateShowInfo", ref ex2);
+                Module1.MLog.WriteLog("Update |UpdateShowInfo", ref ex);
                 Close();
-
-                ProjectData.ClearProjectError();
-
             }
         }
 
@@ -295,17 +286,14 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                Module1.MLog.WriteLog("Update |InitSevenZipLibrary", ref ex2);
-                ProjectData.ClearProjectError();
+                Module1.MLog.WriteLog("Update |InitSevenZipLibrary", ref ex);
             }
         }
 
         /// <summary>
         /// 检查网络：没有可用的网络时不下载配置文件，返回 true 后窗口直接关闭
         /// </summary>
-        private bool tWi18sNTI()
+        private bool IsNetworkUnavailable()
         {
             if (My.MyWpfExtension.Computer.Network.IsAvailable)
                 return false;
@@ -318,22 +306,19 @@ namespace UpdateFile
         /// <summary>
         /// 下载配置文件的文本，失败时返回 null
         /// </summary>
-        private string VK6UVpkdo(string a)
+        private string DownloadConfigText(string VUrl)
         {
             try
             {
                 using (WebClient vClient = new WebClient())
                 {
                     vClient.Encoding = System.Text.Encoding.UTF8;
-                    return vClient.DownloadString(a);
+                    return vClient.DownloadString(VUrl);
                 }
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                Module1.MLog.WriteLog("Update |下载配置文件", ref ex2);
-                ProjectData.ClearProjectError();
+                Module1.MLog.WriteLog("Update |下载配置文件", ref ex);
                 return null;
             }
         }
@@ -343,7 +328,7 @@ namespace UpdateFile
         #region AddUpdate 添加更新
 
 
-        private void AddUpdateItem(int a)
+        private void AddUpdateItem(int VIndex)
         {
             ProgressBar Progress = null;
             FileInfo vInfo = null;
@@ -352,14 +337,14 @@ namespace UpdateFile
             try
             {
 
-                AppConfigSet.Update.UpdateInfo vCurrent = Module1.MAppSet.UpdateItem[a];
+                AppConfigSet.Update.UpdateInfo vCurrent = Module1.MAppSet.UpdateItem[VIndex];
 
                 if (string.IsNullOrWhiteSpace(vCurrent.UpdateFile))
                     return;
 
                 Progress = new ProgressBar();
 
-                Progress.Name = "Progressbar" + DateAndTime.Now.ToString("hhmmss") + new Random(DateAndTime.Now.Millisecond + a).Next(111, 999).ToString();
+                Progress.Name = "Progressbar" + DateAndTime.Now.ToString("hhmmss") + new Random(DateAndTime.Now.Millisecond + VIndex).Next(111, 999).ToString();
                 Progress.Minimum = 0;
                 Progress.Maximum = 100;
                 Progress.Height = 25;
@@ -375,7 +360,7 @@ namespace UpdateFile
                 vInfo.ProgressName = Progress.Name;
                 vInfo.DownUrl = global::UpdateFile.UpdateHandle.GetDownFileAddress(vCurrent.UpdateFile);
                 vInfo.SavePath = Application.StartupPath + @"\Start_UpdateProgram_Server_DownApp\" + Progress.Name;
-                vInfo.ItemId = a;
+                vInfo.ItemId = VIndex;
 
                 if (!(Module1.MAppSetFrist.UpdateFileIsCompression))
                     vInfo.SavePath = Application.StartupPath + @"\" + Path.GetFileName(vInfo.DownUrl);
@@ -385,12 +370,7 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                Module1.MLog.WriteLog("Update |AddUpdateItem", ref ex2);
-
-                ProjectData.ClearProjectError();
-
+                Module1.MLog.WriteLog("Update |AddUpdateItem", ref ex);
             }
 
 
@@ -414,7 +394,7 @@ namespace UpdateFile
             long fileSize;
             byte[] nbytes;
             int hasRead;
-            long oo = 0L;
+            long totalRead = 0L;
 
             UpdateHandle_ vSetUI = new UpdateHandle_(SetUI);
 
@@ -439,23 +419,23 @@ namespace UpdateFile
 
                 nbytes = new byte[102401];
 
-                oo = 0L;
+                totalRead = 0L;
                 hasRead = 0;
 
                 // 没有内容长度 (-1) 时读到流结束为止；连接中断则按下载失败处理
-                while (oo < fileSize || fileSize < 0)
+                while (totalRead < fileSize || fileSize < 0)
                 {
                     hasRead = st.Read(nbytes, 0, nbytes.Length);
                     if (hasRead <= 0)
                     {
                         if (fileSize < 0) break;
-                        throw new IOException("下载中断：" + oo + "/" + fileSize);
+                        throw new IOException("下载中断：" + totalRead + "/" + fileSize);
                     }
 
                     Writer.Write(nbytes, 0, hasRead);
-                    oo += hasRead;
-                    VData.ProgressStr = "已经下载：" + Math.Round(oo / (double)fileSize * 100).ToString() + "%";
-                    VData.CurrentMax = oo;
+                    totalRead += hasRead;
+                    VData.ProgressStr = "已经下载：" + Math.Round(totalRead / (double)fileSize * 100).ToString() + "%";
+                    VData.CurrentMax = totalRead;
                     Dispatcher.Invoke(vSetUI, new object[] { 2, VData });
                 }
 
@@ -468,16 +448,11 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                Module1.MLog.WriteLog("Update |下载文件", ref ex2);
+                Module1.MLog.WriteLog("Update |下载文件", ref ex);
                 st?.Close();
                 Writer?.Close();
                 res?.Close();
                 Dispatcher.Invoke(vSetUI, new object[] { 4, VData });
-
-                ProjectData.ClearProjectError();
-
             }
 
         }
@@ -520,13 +495,8 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                Module1.MLog.WriteLog("Update |SetUI", ref ex2);
+                Module1.MLog.WriteLog("Update |SetUI", ref ex);
                 Close();
-
-                ProjectData.ClearProjectError();
-
             }
 
         }
@@ -538,52 +508,42 @@ namespace UpdateFile
         #region ZipFileHandle  解包
 
 
-        private void ZipFileHandle(FileInfo a)
+        private void ZipFileHandle(FileInfo VInfo)
         {
-            SevenZipExtractor vFileInfo = null;
+            SevenZipExtractor vExtractor = null;
 
             try
             {
                 SevenZipBase.SetLibraryPath(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + @"\UpdateFile\7z.dll");
 
-                vFileInfo = new SevenZipExtractor(a.SavePath, "", "", a.ItemId, a.ProgressName);
-                vFileInfo.EventSynchronization = EventSynchronizationStrategy.AlwaysAsynchronous;
-                vFileInfo.Extracting += Extractor_Extracting;
-                vFileInfo.ExtractionFinished += Extractor_ExtractionFinished;
-                vFileInfo.ExtractArchive(Application.StartupPath);
+                vExtractor = new SevenZipExtractor(VInfo.SavePath, "", "", VInfo.ItemId, VInfo.ProgressName);
+                vExtractor.EventSynchronization = EventSynchronizationStrategy.AlwaysAsynchronous;
+                vExtractor.Extracting += Extractor_Extracting;
+                vExtractor.ExtractionFinished += Extractor_ExtractionFinished;
+                vExtractor.ExtractArchive(Application.StartupPath);
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                Module1.MLog.WriteLog("Update |ZipData", ref ex2);
+                Module1.MLog.WriteLog("Update |ZipData", ref ex);
                 Dispatcher.BeginInvoke(new Action(Close));
-
-                ProjectData.ClearProjectError();
-
             }
         }
 
 
-        private void Extractor_Extracting(object a, ProgressEventArgs b)
+        private void Extractor_Extracting(object sender, ProgressEventArgs e)
         {
-            byte vPercent;
-
             try
             {
                 Dispatcher.BeginInvoke(new Action(() =>
                 {
-                    ProgressBar vProgress = (ProgressBar)StackPanel1.FindName(b.vtoke);
-                    vProgress.Tag = "正在解压：" + b.PercentDone.ToString() + "%";
+                    ProgressBar vProgress = (ProgressBar)StackPanel1.FindName(e.vtoke);
+                    vProgress.Tag = "正在解压：" + e.PercentDone.ToString() + "%";
                     Application.DoEvents();
                 }));
 
-                vPercent = b.PercentDone;
-                Console.WriteLine(vPercent.ToString());
+                Console.WriteLine(e.PercentDone.ToString());
 
-                bool vClostAppIsvalue = b.PercentDone == 100;
-
-                if (!(vClostAppIsvalue))
+                if (e.PercentDone != 100)
                 {
                     return;
                 }
@@ -592,41 +552,32 @@ namespace UpdateFile
                 {
                     try
                     {
-                        StackPanel1.Children.Remove((UIElement)StackPanel1.FindName(b.vtoke));
-                        StackPanel1.UnregisterName(b.vtoke);
+                        StackPanel1.Children.Remove((UIElement)StackPanel1.FindName(e.vtoke));
+                        StackPanel1.UnregisterName(e.vtoke);
                     }
                     catch (Exception ex)
                     {
-                        ProjectData.SetProjectError(ex);
-                        Exception ex2 = ex;
-                        Module1.MLog.WriteLog("Update|ZipProgress", ref ex2);
-                        ProjectData.ClearProjectError();
+                        Module1.MLog.WriteLog("Update|ZipProgress", ref ex);
                     }
                 }));
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                Module1.MLog.WriteLog("Update|ZipData", ref ex2);
+                Module1.MLog.WriteLog("Update|ZipData", ref ex);
                 Dispatcher.BeginInvoke(new Action(Close));
-
-                ProjectData.ClearProjectError();
-
             }
         }
 
 
 
 
-        private void Extractor_ExtractionFinished(object a, EndProgressEventArgs b)
+        private void Extractor_ExtractionFinished(object sender, EndProgressEventArgs e)
         {
-            string c = b?.FileName;
-            ThreadPool.QueueUserWorkItem(o => UpdateFinished(Conversions.ToString(o)), c);
+            ThreadPool.QueueUserWorkItem(o => UpdateFinished(Conversions.ToString(o)), e?.FileName);
         }
 
 
-        private void UpdateFinished(string a)
+        private void UpdateFinished(string VFilePath)
         {
             try
             {
@@ -635,15 +586,12 @@ namespace UpdateFile
                     Thread.Sleep(100);
 
                     if (Module1.MAppSetFrist.IsDeleteUpdateFile)
-                        File.Delete(a);//删除下载文件
+                        File.Delete(VFilePath);//删除下载文件
                 }
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                Module1.MLog.WriteLog("Update|下载结束动作 " + a, ref ex2);
-                ProjectData.ClearProjectError();
+                Module1.MLog.WriteLog("Update|下载结束动作 " + VFilePath, ref ex);
             }
 
             lock (mLock)
@@ -668,10 +616,7 @@ namespace UpdateFile
                 }
                 catch (Exception ex)
                 {
-                    ProjectData.SetProjectError(ex);
-                    var ex2 = ex;
-                    Module1.MLog.WriteLog("Update|IsRunFile", ref ex2);
-                    ProjectData.ClearProjectError();
+                    Module1.MLog.WriteLog("Update|IsRunFile", ref ex);
                 }
             }
 
@@ -681,69 +626,62 @@ namespace UpdateFile
 
 
 
-        private void RunFile(string a, string b = "")
+        private void RunFile(string VFile, string VArguments = "")
         {
             try
             {
 
-                if (string.IsNullOrWhiteSpace(a)) return;
+                if (string.IsNullOrWhiteSpace(VFile)) return;
 
-                if (a.Length > 8 && (string.CompareOrdinal(a.Substring(0, 5).ToLower(), "http:") == 0 || string.CompareOrdinal(a.Substring(0, 6).ToLower(), "https:") == 0))
+                if (VFile.Length > 8 && (string.CompareOrdinal(VFile.Substring(0, 5).ToLower(), "http:") == 0 || string.CompareOrdinal(VFile.Substring(0, 6).ToLower(), "https:") == 0))
                 {
-                    Process.Start(a, b);//绝对路径网络
+                    Process.Start(VFile, VArguments);//绝对路径网络
                     return;
                 }
 
-                switch (a.Substring(0, 1))
+                switch (VFile.Substring(0, 1))
                 {
                     case @"\":
-                        Process.Start(Application.StartupPath + a, b);
+                        Process.Start(Application.StartupPath + VFile, VArguments);
                         break;
 
                     case "'":
-                        a = a.Substring(1, a.Length - 1);
+                        VFile = VFile.Substring(1, VFile.Length - 1);
 
-                        MatchCollection vForArr = Regex.Matches(a, @"\$\d+\$");
+                        MatchCollection vForArr = Regex.Matches(VFile, @"\$\d+\$");
 
                         foreach (Match m in vForArr)
                         {
                             int vFolder = Conversions.ToInteger(Regex.Match(m.Value, @"\d+").Value);
-                            a = a.Replace(m.Value, Environment.GetFolderPath((Environment.SpecialFolder)vFolder));
+                            VFile = VFile.Replace(m.Value, Environment.GetFolderPath((Environment.SpecialFolder)vFolder));
                         }
 
-                        Process.Start(a, b);
+                        Process.Start(VFile, VArguments);
                         break;
 
                     default:
-                        Process.Start(a, b);
+                        Process.Start(VFile, VArguments);
                         break;
                 }
 
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                Module1.MLog.WriteLog("Update|RunFile", ref ex2);
-
-                ProjectData.ClearProjectError();
+                Module1.MLog.WriteLog("Update|RunFile", ref ex);
             }
         }
 
         #endregion
 
         #region TitleBar Move 标题栏拖动
-        private void TitleBar_MouseLeftButtonDown(object a, MouseButtonEventArgs b)
+        private void TitleBar_MouseLeftButtonDown(object sender, MouseButtonEventArgs e)
         {
             try
             {
                 DragMove();
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                ProjectData.ClearProjectError();
             }
         }
         #endregion
@@ -790,11 +728,7 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                Module1.MLog.WriteLog("Update|马去强制关闭客户端程序检查", ref ex2);
-                ProjectData.ClearProjectError();
-
+                Module1.MLog.WriteLog("Update|马去强制关闭客户端程序检查", ref ex);
             }
         }
 
@@ -804,22 +738,19 @@ namespace UpdateFile
 
         #region XY
 
-        private void MainWindow_Closed(object a, EventArgs b)
+        private void MainWindow_Closed(object sender, EventArgs e)
         {
         }
 
-        private void MainWindow_Closing(object a, System.ComponentModel.CancelEventArgs b)
+        private void MainWindow_Closing(object sender, System.ComponentModel.CancelEventArgs e)
         {
             try
             {
-                if (!Information.IsNothing(mNotifyIcon))
+                if (mNotifyIcon != null)
                     mNotifyIcon.WindowClose();
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                ProjectData.ClearProjectError();
             }
         }
         #endregion
@@ -831,11 +762,11 @@ namespace UpdateFile
         {
             try
             {
-                string msApppath = Application.StartupPath + @"\UpdateConfig" + DateAndTime.Now.ToString("yyyyMMddHHmmss");
+                string vBackupDir = Application.StartupPath + @"\UpdateConfig" + DateAndTime.Now.ToString("yyyyMMddHHmmss");
 
 
-                if (!Directory.Exists(msApppath))
-                    Directory.CreateDirectory(msApppath);
+                if (!Directory.Exists(vBackupDir))
+                    Directory.CreateDirectory(vBackupDir);
 
                 ProgressBar vProgressBar = new ProgressBar();
                 vProgressBar.Name = "Progressbar" + DateAndTime.Now.ToString("hhmmss") + new Random(DateAndTime.Now.Millisecond).Next(111, 999).ToString();
@@ -864,27 +795,24 @@ namespace UpdateFile
                 {
                     vfileList = new List<string>();
 
-                    foreach (var strFrist in Module1.MAppSetFrist.IsClientBak_BakOnlyBakCutsomDirFileContext.Split(new string[] { @"\", "/", "\n" }, StringSplitOptions.RemoveEmptyEntries))
+                    foreach (var vEntry in Module1.MAppSetFrist.IsClientBak_BakOnlyBakCutsomDirFileContext.Split(new string[] { @"\", "/", "\n" }, StringSplitOptions.RemoveEmptyEntries))
                     {
                         try
                         {
-                            if (Directory.Exists(Application.StartupPath + @"\" + strFrist))
+                            if (Directory.Exists(Application.StartupPath + @"\" + vEntry))
                             {
-                                foreach (var vFile in Directory.GetFiles(Application.StartupPath + @"\" + strFrist, "*.*", SearchOption.AllDirectories))
+                                foreach (var vFile in Directory.GetFiles(Application.StartupPath + @"\" + vEntry, "*.*", SearchOption.AllDirectories))
                                     vfileList.Add(vFile);
 
                                 Application.DoEvents();
                             }
-                            else if (File.Exists(Application.StartupPath + @"\" + strFrist))
+                            else if (File.Exists(Application.StartupPath + @"\" + vEntry))
                             {
-                                vfileList.Add(Application.StartupPath + @"\" + strFrist);
+                                vfileList.Add(Application.StartupPath + @"\" + vEntry);
                             }
                         }
-                        catch (Exception ex)
+                        catch (Exception)
                         {
-                            ProjectData.SetProjectError(ex);
-                            var ex2 = ex;
-                            ProjectData.ClearProjectError();
                         }
                     }
                 }
@@ -913,9 +841,9 @@ namespace UpdateFile
 
                     if (!vRemoved && Module1.MAppSetFrist.IsClientBak_BakFilterEnbaled)
                     {
-                        foreach (var strSecond in vBakFilter)
+                        foreach (var vFilter in vBakFilter)
                         {
-                            if (vfileList[i].ToLower().IndexOf((vRoot + @"\" + strSecond.Trim()).ToLower()) > -1)
+                            if (vfileList[i].ToLower().IndexOf((vRoot + @"\" + vFilter.Trim()).ToLower()) > -1)
                             {
                                 vfileList.RemoveAt(i);
                                 vRemoved = true;
@@ -944,18 +872,15 @@ namespace UpdateFile
                     try
                     {
                         var vfileName = vfileList[j];
-                        vfileName = vfileName.Replace(Application.StartupPath, msApppath);
+                        vfileName = vfileName.Replace(Application.StartupPath, vBackupDir);
 
                         if (!Directory.Exists(Path.GetDirectoryName(vfileName)))
                             Directory.CreateDirectory(Path.GetDirectoryName(vfileName));
 
                         File.Copy(vfileList[j], vfileName);
                     }
-                    catch (Exception ex)
+                    catch (Exception)
                     {
-                        ProjectData.SetProjectError(ex);
-                        var ex2 = ex;
-                        ProjectData.ClearProjectError();
                     }
 
                     vProgressBar.Value = j;
@@ -968,10 +893,7 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                ProjectData.SetProjectError(ex);
-                var ex2 = ex;
-                Module1.MLog.WriteLog("Update|控件加载", ref ex2);
-                ProjectData.ClearProjectError();
+                Module1.MLog.WriteLog("Update|控件加载", ref ex);
             }
         }
         #endregion

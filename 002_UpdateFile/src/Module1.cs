@@ -150,7 +150,7 @@ namespace UpdateFile
 
                 // A launch with no arguments next to a signed updater gets a fixed instruction
                 // list. Otherwise the caller's arguments are passed on unchanged.
-                if (eventArgs.CommandLine.ToArray().Count() == 0 && OldVersionVersionHandle())
+                if (eventArgs.CommandLine.Count == 0 && OldVersionVersionHandle())
                 {
                     CommandHand.Initial(new string[] { "-File", "写入文件到指定目录", "-HandProtocol" });
                 }

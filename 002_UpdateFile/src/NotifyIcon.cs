@@ -14,7 +14,6 @@ namespace UpdateFile
         private Forms.NotifyIcon notifyIcon = null;
         private System.Windows.Window windows;
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public NotifyIcon(Icon Vico, ref Window VWindows)
         {
             notifyIcon = new Forms.NotifyIcon();
@@ -25,24 +24,24 @@ namespace UpdateFile
 
             // マウスクリック時にメニューを表示させたい場合はここに記述
 
-            notifyIcon.MouseDoubleClick += new Forms.MouseEventHandler(this.MentDould);
+            notifyIcon.MouseDoubleClick += new Forms.MouseEventHandler(this.ToggleWindow);
 
             // コンテキストメニュー
 
             Forms.ContextMenuStrip contextMenu = new Forms.ContextMenuStrip();
             notifyIcon.ContextMenuStrip = contextMenu;
 
-            // This single entry calls MentDould just as a double-click does, so both toggle the
+            // This single entry calls ToggleWindow just as a double-click does, so both toggle the
             // window the same way.
-            Forms.ToolStripMenuItem closeMenuItem = new Forms.ToolStripMenuItem();
-            closeMenuItem.Text = StgRes.LoadString(2514);
-            closeMenuItem.ToolTipText = StgRes.LoadString(2522);
+            Forms.ToolStripMenuItem toggleMenuItem = new Forms.ToolStripMenuItem();
+            toggleMenuItem.Text = StgRes.LoadString(2514);
+            toggleMenuItem.ToolTipText = StgRes.LoadString(2522);
 
             // クリックされた時
-            closeMenuItem.Click += new EventHandler(this.MentDould);
+            toggleMenuItem.Click += new EventHandler(this.ToggleWindow);
 
             // コンテキストメニューに項目を追加
-            contextMenu.Items.Add(closeMenuItem);
+            contextMenu.Items.Add(toggleMenuItem);
 
             // タスクトレイに表示させるアイコン
             notifyIcon.Icon = Vico;
@@ -53,39 +52,28 @@ namespace UpdateFile
             notifyIcon.Text = null;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public void Hide()
         {
             notifyIcon.Visible = false;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public void Show()
         {
             notifyIcon.Visible = true;
             windows.Activate();
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public void WindowClose()
         {
             // Removes the icon for good; this instance has no way to build a new one.
             notifyIcon.Dispose();
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        public void MentDould(object sender, EventArgs e)
+        public void ToggleWindow(object sender, EventArgs e)
         {
-            bool viewflg = false;
-
             // Collapsed counts as not visible too, so a collapsed window is brought back rather
             // than hidden.
             if (windows.Visibility != System.Windows.Visibility.Visible)
-            {
-                viewflg = true;
-            }
- 
-            if (viewflg == true)
             {
                 windows.Visibility = System.Windows.Visibility.Visible;
                 windows.Activate();

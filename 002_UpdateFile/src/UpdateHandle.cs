@@ -5,7 +5,6 @@ using System.Diagnostics;
 using System.IO;
 using System.Threading;
 using System.Windows.Forms;
-using System.Runtime.CompilerServices;
 using static UpdateFile.AppConfigSet;
 using Microsoft.VisualBasic.CompilerServices;
 using SevenZip;
@@ -17,13 +16,6 @@ namespace UpdateFile
 {
     public class UpdateHandle
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        public UpdateHandle()
-            : base()
-        {
-        }
-
-        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
         private static void ExtractFinishedHandle(object sender, EndProgressEventArgs e)
         {
             try
@@ -36,7 +28,7 @@ namespace UpdateFile
             try
             {
                 string VUpdataFileOrginPath = e.VDir + GetText(678);
-                if (!File.Exists(e.VDir + GetText(678)))
+                if (!File.Exists(VUpdataFileOrginPath))
                 {
                     string[] strFiles = Directory.GetFiles(e.VDir, GetText(718));
                     if (strFiles.Count() > 0)
@@ -47,8 +39,7 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                Exception fileError = ex;
-                Module1.MLog.WriteLog(GetText(772), ref fileError);
+                Module1.MLog.WriteLog(GetText(772), ref ex);
                 ProjectData.EndApp();
             }
         }
@@ -57,7 +48,6 @@ namespace UpdateFile
         /// 自我更新第一步：下载更新程序自己的压缩包并同步解压，解压完成后由 ExtractFinishedHandle
         /// 启动新的更新程序（第二步 SelfUpdate -s）并结束本程序
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
         public static void UpdateSelfHandle()
         {
             try
@@ -78,12 +68,10 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                Exception selfError = ex;
-                Module1.MLog.WriteLog("UpdateHandle UpdateSelfHandle Error", ref selfError);
+                Module1.MLog.WriteLog("UpdateHandle UpdateSelfHandle Error", ref ex);
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
         public static void UpdateSelfHandle_(string VSourcesFilePath)
         {
             try
@@ -106,8 +94,7 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                Exception fileError = ex;
-                Module1.MLog.WriteLog(GetText(830), ref fileError);
+                Module1.MLog.WriteLog(GetText(830), ref ex);
             }
         }
 
@@ -115,7 +102,6 @@ namespace UpdateFile
         /// 删除对应文件
         /// </summary>
         /// <param name="VFilePath">文件全路径</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void DeleteUpdateFile(string VFilePath)
         {
             string VNewPath = VFilePath == null ? null : VFilePath.Trim();
@@ -138,8 +124,7 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                Exception updateError = ex;
-                Module1.MLog.WriteLog(GetText(862), ref updateError);
+                Module1.MLog.WriteLog(GetText(862), ref ex);
             }
             // A failed process scan (under Mono a process that ends mid-scan throws) must not keep the file.
             Thread.Sleep(200);
@@ -150,7 +135,6 @@ namespace UpdateFile
         /// 结束占用对应文件的进程
         /// </summary>
         /// <param name="VFilePath">文件全路径</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void KillFileProcess(string VFilePath)
         {
             try
@@ -170,15 +154,13 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                Exception updateError = ex;
-                Module1.MLog.WriteLog(GetText(862), ref updateError);
+                Module1.MLog.WriteLog(GetText(862), ref ex);
             }
         }
 
         /// <summary>
         /// 获取对应的下载文件地址
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string GetDownFileAddress(string VUrl)
         {
             string downUrl = VUrl;
@@ -193,7 +175,6 @@ namespace UpdateFile
         /// <summary>
         /// 老版本更新方式
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
         public static void OldV10()
         {
             string VUrl = System.Windows.Forms.Application.StartupPath + GetText(932);
@@ -208,15 +189,13 @@ namespace UpdateFile
             }
             catch (Exception ex)
             {
-                Exception oldError = ex;
-                Module1.MLog.WriteLog(GetText(958), ref oldError);
+                Module1.MLog.WriteLog(GetText(958), ref ex);
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static string GetText(int index)
         {
-            return (string)vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(index);
+            return vJiGl01UUJfXfNWas3.DyyVDbaRvM1YfIq9il.KX0HrYNeb(index);
         }
     }
 }

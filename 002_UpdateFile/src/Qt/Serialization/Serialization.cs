@@ -6,7 +6,6 @@ using System.Runtime.Serialization.Formatters.Binary;
 using System.Runtime.Serialization.Json;
 using System.Text;
 using System.Xml.Serialization;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace UpdateFile.Qt.Serialization
 {
@@ -15,49 +14,38 @@ namespace UpdateFile.Qt.Serialization
         //序列化对象为String
         public static string JsionSerialization(object VObject)
         {
-            string JsionSerialization = default;
             DataContractJsonSerializer VJsion;
             MemoryStream VMStream;
             VJsion = new DataContractJsonSerializer(VObject.GetType());
             VMStream = new MemoryStream();
             VJsion.WriteObject(VMStream, VObject);
-            {
-                var withBlock = VMStream;
-                withBlock.Position = 0;
-                byte[] VBytes = new byte[Conversions.ToInteger(withBlock.Length - 1L) + 1];
-                withBlock.Read(VBytes,0,Conversions.ToInteger(withBlock.Length));
-                string VString = Encoding.UTF8.GetString(VBytes);
-                JsionSerialization = VString;
-                withBlock.Close();
-            }
+            VMStream.Position = 0;
+            byte[] VBytes = new byte[VMStream.Length];
+            VMStream.Read(VBytes, 0, VBytes.Length);
+            VMStream.Close();
 
-            return JsionSerialization;
+            return Encoding.UTF8.GetString(VBytes);
         }
         //反序列化对象
         public static object JsionDeSerialization(string Context, Type VObject)
         {
-            object JsionDeSerialization = default;
+            object VBack;
             DataContractJsonSerializer VJsion;
             MemoryStream VMStream;
             byte[] VBytes;
             VJsion = new DataContractJsonSerializer(VObject);
             VMStream = new MemoryStream();
-            VBytes = (byte[])Encoding.UTF8.GetBytes(Context);
-            {
-                var withBlock = VMStream;
-                withBlock.Write(VBytes, 0, VBytes.Length);
-                withBlock.Position = 0;
-                object VBack = VJsion.ReadObject(withBlock);
-                JsionDeSerialization = VBack;
-                withBlock.Close();
-            }
+            VBytes = Encoding.UTF8.GetBytes(Context);
+            VMStream.Write(VBytes, 0, VBytes.Length);
+            VMStream.Position = 0;
+            VBack = VJsion.ReadObject(VMStream);
+            VMStream.Close();
 
-            return JsionDeSerialization;
+            return VBack;
         }
         // 序列化
         public static string BinarySerialization(object Vobject)
         {
-            string BinarySerialization = default;
             BinaryFormatter Binary;
             MemoryStream VMStream;
             byte[] VBytes;
@@ -65,18 +53,15 @@ namespace UpdateFile.Qt.Serialization
             VMStream = new MemoryStream();
             Binary.Serialize(VMStream, Vobject);
             VMStream.Position = 0;
-            VBytes = new byte[Conversions.ToInteger(VMStream.Length - 1L) + 1];
-            VMStream.Read(VBytes,0,Conversions.ToInteger(VMStream.Length));
-            string VString = Convert.ToBase64String(VBytes);
-            BinarySerialization = VString;
+            VBytes = new byte[VMStream.Length];
+            VMStream.Read(VBytes, 0, VBytes.Length);
 
-            return BinarySerialization;
+            return Convert.ToBase64String(VBytes);
         }
 
         // 反序列化
         public static object BinaryDeSerialization(string VContent)
         {
-            object BinaryDeSerialization = default;
             BinaryFormatter VFormatter;
             MemoryStream VMstream;
             byte[] VBytes;
@@ -85,98 +70,70 @@ namespace UpdateFile.Qt.Serialization
             VFormatter.AssemblyFormat = FormatterAssemblyStyle.Full;
             VFormatter.FilterLevel = TypeFilterLevel.Full;
             VFormatter.Binder = new UBinder();
-            {
-                var withBlock = VMstream;
-                VBytes = (byte[])Convert.FromBase64String(VContent);
-                withBlock.Write(VBytes, 0, VBytes.Length);
-                withBlock.Position = 0;
-                object VBack = VFormatter.Deserialize(withBlock);
-                BinaryDeSerialization = VBack;
-            }
+            VBytes = Convert.FromBase64String(VContent);
+            VMstream.Write(VBytes, 0, VBytes.Length);
+            VMstream.Position = 0;
 
-            return BinaryDeSerialization;
+            return VFormatter.Deserialize(VMstream);
         }
 
         //序列化为Xml String
         public static string XmlSerialization(object VObject)
         {
-            string XmlSerialization = default;
             XmlSerializer VXS;
             MemoryStream VMStream;
             VXS = new XmlSerializer(VObject.GetType());
             VMStream = new MemoryStream();
             VXS.Serialize(VMStream, VObject);
             VMStream.Position = 0;
-            byte[] VBytes;
-            {
-                var withBlock = VMStream;
-                VBytes = new byte[Conversions.ToInteger(withBlock.Length - 1L) + 1];
-                withBlock.Read(VBytes, 0, VBytes.Length);
-            }
+            byte[] VBytes = new byte[VMStream.Length];
+            VMStream.Read(VBytes, 0, VBytes.Length);
 
-            string VString = Encoding.UTF8.GetString(VBytes);
-            XmlSerialization = VString;
-            return XmlSerialization;
+            return Encoding.UTF8.GetString(VBytes);
         }
 
         //反序列化xmlObject
         public static object XmlDeSerialization(string VContent, Type VType)
         {
-            object XmlDeSerialization = default;
             XmlSerializer VXS;
             byte[] VBytes;
             MemoryStream VMStream;
             VXS = new XmlSerializer(VType);
-            VBytes = (byte[])Encoding.UTF8.GetBytes(VContent);
+            VBytes = Encoding.UTF8.GetBytes(VContent);
             VMStream = new MemoryStream();
-            {
-                var withBlock = VMStream;
-                withBlock.Write(VBytes, 0, VBytes.Length);
-                withBlock.Position = 0;
-                object VBack = VXS.Deserialize(withBlock);
-                XmlDeSerialization = VBack;
-            }
+            VMStream.Write(VBytes, 0, VBytes.Length);
+            VMStream.Position = 0;
 
-            return XmlDeSerialization;
+            return VXS.Deserialize(VMStream);
         }
 
         //dotnet序列化为string
         public static string DataSerialization(object VObject)
         {
-            string DataSerialization = default;
             DataContractSerializer VDCS;
             MemoryStream VMS;
             VDCS = new DataContractSerializer(VObject.GetType());
             VMS = new MemoryStream();
             VDCS.WriteObject(VMS, VObject);
             VMS.Position = 0;
-            byte[] VBytes;
-            {
-                var withBlock = VMS;
-                VBytes = new byte[Conversions.ToInteger(withBlock.Length - 1L) + 1];
-                withBlock.Read(VBytes, 0, VBytes.Length);
-            }
+            byte[] VBytes = new byte[VMS.Length];
+            VMS.Read(VBytes, 0, VBytes.Length);
 
-            string VString = Encoding.UTF8.GetString(VBytes);
-            DataSerialization = VString;
-            return DataSerialization;
+            return Encoding.UTF8.GetString(VBytes);
         }
 
         //反序列化
         public static object DataDeSerialization(string VContent, Type VType)
         {
-            object DataDeSerialization = default;
             DataContractSerializer VDCS;
             byte[] VBytes;
             MemoryStream VMS;
             VDCS = new DataContractSerializer(VType);
-            VBytes = (byte[])Encoding.UTF8.GetBytes(VContent);
+            VBytes = Encoding.UTF8.GetBytes(VContent);
             VMS = new MemoryStream();
             VMS.Write(VBytes, 0, VBytes.Length);
             VMS.Position = 0;
-            object Vback = VDCS.ReadObject(VMS);
-            DataDeSerialization = Vback;
-            return DataDeSerialization;
+            return VDCS.ReadObject(VMS);
         }
         public class UBinder : SerializationBinder
         {
