@@ -1,4 +1,4 @@
-' The GIF pipeline: Button1's run (Form1.3/4/5) through ffmpeg frames, crop, colour, plug-in, watermark, AnimatedGif; then QtGifHandler's rules.
+' The GIF pipeline: Button1's run (Form1.Generate, GifConversion, RunStatusAndListMenu) through ffmpeg frames, crop, colour, plug-in, watermark, AnimatedGif; then QtGifHandler's rules.
 Public Class PipelineTests
     Implements IDisposable
 

@@ -1,4 +1,0 @@
-Partial Class Form1
-    Inherits DevExpress.XtraEditors.XtraForm
-
-End Class
