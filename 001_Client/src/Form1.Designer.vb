@@ -371,7 +371,7 @@ Partial Class Form1
         Me.GalleryControl1.Location = New System.Drawing.Point(100, 216)
         Me.GalleryControl1.Name = "GalleryControl1"
         Me.GalleryControl1.Size = New System.Drawing.Size(440, 36)
-        ' The positions QtGifHandler.WatermarkHandle matches ReportTitle against; 自定义 uses x and y below.
+        ' The positions QtGifHandler.WatermarkHandle matches Position against; 自定义 uses x and y below.
         Dim positions As New DevExpress.XtraBars.Ribbon.GalleryItemGroup()
         For Each position As String In New String() {"左上", "右上", "左下", "右下", "自定义"}
             positions.Items.Add(New DevExpress.XtraBars.Ribbon.GalleryItem(Nothing, position, ""))

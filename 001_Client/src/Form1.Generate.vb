@@ -54,7 +54,7 @@ Partial Public Class Form1
         End If
 
         SetSelectedPageIndex(GetNavigationFrame(Me), 0)
-        StartWorker(AppSettings.ScheduleConfig)
+        StartWorker(AppSettings.BasisConfig)
         ProcessPendingEvents()
 
         ' The button tag works as a toggle. With tag 8292 the jobs are queued below. Any other tag
@@ -128,58 +128,57 @@ Partial Public Class Form1
                 '总时长
                 Dim videoSeconds As Double = GetVideoTimerLong(.VideoFileInfo)
 
-                Dim firstStart As TimeSpan = DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).FirstStartTime
+                Dim skipStart As TimeSpan = AppSettings.BasisConfig.SkipStart
                 ' Head and tail trims are each dropped if the video is not longer than them.
                 ' Example: 100 s video, start 30, end 80: end alone fits, but 30+80 > 100, so end
                 ' becomes 0 and 70 s remain.
-                If videoSeconds - firstStart.TotalSeconds <= 0 Then
-                    firstStart = New TimeSpan(0)
+                If videoSeconds - skipStart.TotalSeconds <= 0 Then
+                    skipStart = New TimeSpan(0)
                 End If
 
-                Dim firstEnd As TimeSpan = DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).FirstEndTime
-                If videoSeconds - firstEnd.TotalSeconds <= 0 Then
-                    firstEnd = New TimeSpan(0)
+                Dim skipEnd As TimeSpan = AppSettings.BasisConfig.SkipEnd
+                If videoSeconds - skipEnd.TotalSeconds <= 0 Then
+                    skipEnd = New TimeSpan(0)
                 End If
-                If firstEnd.TotalSeconds + firstStart.TotalSeconds > videoSeconds Then
-                    firstEnd = New TimeSpan(0)
-                End If
-
-                videoSeconds = videoSeconds - firstStart.TotalSeconds - firstEnd.TotalSeconds
-
-                Dim secondEnd As TimeSpan = DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).SecondEndTime
-                ' Within the trimmed span, secondEnd is where capture begins and secondStart where
-                ' it ends. An overlong secondEnd falls back to 0, and an overlong secondStart is
-                ' clamped to the span. Example: span 70, secondEnd 10, secondStart 90 gives start
-                ' 30+10 = 40 s and length 60 s.
-                If secondEnd.TotalSeconds > videoSeconds Then
-                    secondEnd = New TimeSpan(0)
+                If skipEnd.TotalSeconds + skipStart.TotalSeconds > videoSeconds Then
+                    skipEnd = New TimeSpan(0)
                 End If
 
-                Dim secondStart As TimeSpan = DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).SecondStartTime
-                If secondStart.TotalSeconds > videoSeconds Then
-                    secondStart = New TimeSpan(0, 0, CInt(RoundValue(videoSeconds)))
+                videoSeconds = videoSeconds - skipStart.TotalSeconds - skipEnd.TotalSeconds
+
+                Dim captureStart As TimeSpan = AppSettings.BasisConfig.CaptureStart
+                ' Within the trimmed span, an overlong captureStart falls back to 0, and an overlong
+                ' captureEnd is clamped to the span. Example: span 70, captureStart 10, captureEnd 90
+                ' gives start 30+10 = 40 s and length 60 s.
+                If captureStart.TotalSeconds > videoSeconds Then
+                    captureStart = New TimeSpan(0)
+                End If
+
+                Dim captureEnd As TimeSpan = AppSettings.BasisConfig.CaptureEnd
+                If captureEnd.TotalSeconds > videoSeconds Then
+                    captureEnd = New TimeSpan(0, 0, CInt(RoundValue(videoSeconds)))
                 End If
 
                 '截图开始时间
-                .GenerateStartTimer = secondEnd.Add(firstStart)
-                .GenerateTimeLong = CInt(RoundValue(secondStart.Add(firstStart).Subtract(.GenerateStartTimer).TotalSeconds))
+                .GenerateStartTimer = captureStart.Add(skipStart)
+                .GenerateTimeLong = CInt(RoundValue(captureEnd.Add(skipStart).Subtract(.GenerateStartTimer).TotalSeconds))
                 ' A capture shorter than half a second rounds to 0; it still captures one second.
                 If .GenerateTimeLong = 0 Then .GenerateTimeLong = 1
 
                 '计算生成的视频帧
-                If DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Mode1Index = 0 Then
-                    If .GenerateTimeLong >= DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount Then
-                        .GeneratevframesCount = CInt(FloorValue(.GenerateTimeLong / DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount))
+                If AppSettings.BasisConfig.ImageCountMode = 0 Then
+                    If .GenerateTimeLong >= AppSettings.BasisConfig.ImageCount Then
+                        .GeneratevframesCount = CInt(FloorValue(.GenerateTimeLong / AppSettings.BasisConfig.ImageCount))
                         .GeneratevImageCount = ConcatTwo(ResolveObject(8308), .GeneratevframesCount.ToString())
                     Else
-                        .GeneratevframesCount = CInt(FloorValue(DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount / .GenerateTimeLong))
+                        .GeneratevframesCount = CInt(FloorValue(AppSettings.BasisConfig.ImageCount / .GenerateTimeLong))
                         If .GeneratevframesCount > CeilingValue(GetVideoFrameRate(.VideoFileInfo)) Then
                             .GeneratevframesCount = CInt(CeilingValue(GetVideoFrameRate(.VideoFileInfo)))
                         End If
                         .GeneratevImageCount = .GeneratevframesCount.ToString()
                     End If
                 Else
-                    .GeneratevframesCount = DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount
+                    .GeneratevframesCount = AppSettings.BasisConfig.ImageCount
                     .GeneratevImageCount = .GeneratevframesCount.ToString()
                 End If
 
@@ -187,41 +186,41 @@ Partial Public Class Form1
                 PrintLine(ConcatFour(ResolveObject(8340), .GenerateStartTimer.ToString(), ResolveObject(8354), .GenerateTimeLong.ToString()))
 
                 '计算生成间隔时间
-                If DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Mode4Index = 0 Then
-                    If DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Mode1Index = 0 Then
-                        If .GenerateTimeLong >= DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount Then
-                            .GenerateInterval = CInt(RoundValue(.GenerateTimeLong / DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount * 1000))
+                If AppSettings.BasisConfig.IntervalMode = 0 Then
+                    If AppSettings.BasisConfig.ImageCountMode = 0 Then
+                        If .GenerateTimeLong >= AppSettings.BasisConfig.ImageCount Then
+                            .GenerateInterval = CInt(RoundValue(.GenerateTimeLong / AppSettings.BasisConfig.ImageCount * 1000))
                             If .GenerateInterval > 4000 Then
                                 .GenerateInterval = 4000
                             End If
                         Else
-                            .GenerateInterval = CInt(CeilingValue(DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount / .GenerateTimeLong))
+                            .GenerateInterval = CInt(CeilingValue(AppSettings.BasisConfig.ImageCount / .GenerateTimeLong))
                             .GenerateInterval = CInt(RoundValue(1000 / .GenerateInterval))
                         End If
                     Else
                         ' The per-second step is the smaller of ImageCount and the rounded frame
                         ' rate, at least 1. Example: 25 fps and 40 images gives 1000/25 = 40.
                         Dim frameStep As Integer = 0
-                        If DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount >= GetVideoFrameRate(.VideoFileInfo) Then
+                        If AppSettings.BasisConfig.ImageCount >= GetVideoFrameRate(.VideoFileInfo) Then
                             frameStep = CInt(System.Math.Max(1, RoundValue(GetVideoFrameRate(.VideoFileInfo))))
                         Else
-                            frameStep = DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).ImageCount
+                            frameStep = AppSettings.BasisConfig.ImageCount
                         End If
                         .GenerateInterval = CInt(FloorValue(1000 / frameStep))
                     End If
                 Else
-                    .GenerateInterval = DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Count4
+                    .GenerateInterval = AppSettings.BasisConfig.Interval
                 End If
 
-                ' Mode3Index 0 saves beside the video. Otherwise output goes under Label. With
-                ' Mode6Index nonzero, the source folder path minus its root is kept below Label,
+                ' SaveMode 0 saves beside the video. Otherwise output goes under OutputFolder. With
+                ' FolderLayout nonzero, the source folder path minus its root is kept below OutputFolder,
                 ' mirroring the source tree.
-                If DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Mode3Index = 0 Then
+                If AppSettings.BasisConfig.SaveMode = 0 Then
                     .ImageSavePath = ConcatFour(GetDirectoryName(GetVideoFilePath(.VideoFileInfo)), ResolveObject(3628), GetFileNameWithoutExtension(GetVideoFilePath(.VideoFileInfo)), ResolveObject(8368))
-                ElseIf DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Mode6Index = 0 Then
-                    .ImageSavePath = ConcatFour(DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Label, ResolveObject(3628), GetFileNameWithoutExtension(GetVideoFilePath(.VideoFileInfo)), ResolveObject(8368))
+                ElseIf AppSettings.BasisConfig.FolderLayout = 0 Then
+                    .ImageSavePath = ConcatFour(AppSettings.BasisConfig.OutputFolder, ResolveObject(3628), GetFileNameWithoutExtension(GetVideoFilePath(.VideoFileInfo)), ResolveObject(8368))
                 Else
-                    .ImageSavePath = ConcatStrings(New String() {DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Label, ResolveObject(3628), ReplaceText(GetDirectoryName(GetVideoFilePath(.VideoFileInfo)), GetPathRoot(GetVideoFilePath(.VideoFileInfo)), ""), ResolveObject(3628), GetFileNameWithoutExtension(GetVideoFilePath(.VideoFileInfo)), ResolveObject(8368)})
+                    .ImageSavePath = ConcatStrings(New String() {AppSettings.BasisConfig.OutputFolder, ResolveObject(3628), ReplaceText(GetDirectoryName(GetVideoFilePath(.VideoFileInfo)), GetPathRoot(GetVideoFilePath(.VideoFileInfo)), ""), ResolveObject(3628), GetFileNameWithoutExtension(GetVideoFilePath(.VideoFileInfo)), ResolveObject(8368)})
                 End If
             End With
 

@@ -97,7 +97,7 @@ Partial Public Class Form1
             If Not (videoImgList.Count > 0) Then Throw New Exception("生成gif的过程截取视频帧失败: " & VideoHandeInfo.VideoFileInfo.FilePth)
             Console.WriteLine("视频截图的帧间隔为:" & VideoHandeInfo.GenerateInterval.ToString)
 
-            Using AnimatedGifCreator As AnimatedGifCreator = New AnimatedGifCreator(VideoHandeInfo.ImageSavePath, 10, AppSettings.ScheduleConfig.Mode2Index)
+            Using AnimatedGifCreator As AnimatedGifCreator = New AnimatedGifCreator(VideoHandeInfo.ImageSavePath, 10, AppSettings.BasisConfig.RepeatMode)
                 Dim scunt As Integer = 0
 
                 For Each ImgFilePath As String In videoImgList
@@ -121,14 +121,14 @@ Partial Public Class Form1
                         ' continue.
                         Dim img As Image = Image.FromFile(ImgFilePath)
 
-                        If AppSettings.RetryConfig.IsRetryEnabled Then QtGifHandler.ClipHandle(img)
+                        If AppSettings.CropConfig.IsCropEnabled Then QtGifHandler.ClipHandle(img)
 
-                        If AppSettings.FeatureConfig.UseCache Then QtGifHandler.ColorHandle(img)
+                        If AppSettings.ColorConfig.IsColorEnabled Then QtGifHandler.ColorHandle(img)
 
                         ' The watermark goes on last, so it is neither cropped nor recoloured.
-                        If AppSettings.ReportConfig.IsReportEnabled Then QtGifHandler.WatermarkHandle(img)
+                        If AppSettings.WatermarkConfig.IsWatermarkEnabled Then QtGifHandler.WatermarkHandle(img)
 
-                        AnimatedGifCreator.AddFrame(img, VideoHandeInfo.GenerateInterval, CType(AppSettings.ScheduleConfig.Level, GifQuality))
+                        AnimatedGifCreator.AddFrame(img, VideoHandeInfo.GenerateInterval, CType(AppSettings.BasisConfig.Quality, GifQuality))
                         img.Dispose()
                         scunt += 1
                         Me.Invoke(ThreadReturnInfo, New Object() {4, GetPercentage(scunt, videoImgList.Count).ToString, VideoHandeInfo.GridViewRowIndex})
@@ -150,7 +150,7 @@ Partial Public Class Form1
                 ' Case 0 moves next to the source video, 1 beside the GIF, and 2 to the configured
                 ' folder, or the startup folder if it is missing. Other values leave the path
                 ' empty.
-                Select Case FClass.ExportVersion
+                Select Case FClass.TargetMode
                     Case 0
                         MoveToPath = Path.GetDirectoryName(VideoHandeInfo.VideoFileInfo.FilePth) & "\" & Path.GetFileNameWithoutExtension(VideoHandeInfo.ImageSavePath)
                     Case 1
@@ -159,7 +159,7 @@ Partial Public Class Form1
                         MoveToPath = FClass.ExportFolder
                         If Not Directory.Exists(FClass.ExportFolder) Then MoveToPath = Application.StartupPath
 
-                        Select Case FClass.ExportCount
+                        Select Case FClass.FolderLayout
                             Case 0
                                 MoveToPath = MoveToPath & "\" & Path.GetFileNameWithoutExtension(VideoHandeInfo.ImageSavePath)
                             Case 1

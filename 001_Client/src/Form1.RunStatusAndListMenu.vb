@@ -86,9 +86,9 @@ Partial Public Class Form1
             SetCollectionImage(GetButtonImageOptions(GetFirstButton(Me)), GetSecondaryStore())
             MsgBox(ResolveObject(8562), MsgBoxStyle.OkOnly, "")
             If MsgBox(ResolveObject(8594), MsgBoxStyle.YesNo, "") = MsgBoxResult.Yes Then
-                ' Mode3Index 0 previews the processed file list. Any other value previews from the
-                ' configured Label string.
-                If DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Mode3Index = 0 Then
+                ' SaveMode 0 previews the processed file list. Any other value previews from the
+                ' configured OutputFolder string.
+                If AppSettings.BasisConfig.SaveMode = 0 Then
                     Dim viewer As New ImageShow(_fileNames, _
                                                 30)
                     viewer.ShowDialog(Me)
@@ -97,7 +97,7 @@ Partial Public Class Form1
                     viewer.Dispose()
                     viewer = Nothing
                 Else
-                    Dim viewer As New ImageShow(CStr(DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Label), _
+                    Dim viewer As New ImageShow(AppSettings.BasisConfig.OutputFolder, _
                                                 30)
                     viewer.ShowDialog(Me)
                     viewer.Dispose()
@@ -127,14 +127,14 @@ Partial Public Class Form1
             SetTaskbarProgressValue(GetFormState(Me), 0)
             SetCollectionImage(GetButtonImageOptions(GetFirstButton(Me)), GetSecondaryStore())
             If MsgBox(ResolveObject(8594), MsgBoxStyle.YesNo, "") = MsgBoxResult.Yes Then
-                If DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Mode3Index = 0 Then
+                If AppSettings.BasisConfig.SaveMode = 0 Then
                     Dim viewer As New ImageShow(_fileNames, _
                                                 30)
                     viewer.ShowDialog(Me)
                     viewer.Dispose()
                     viewer = Nothing
                 Else
-                    Dim viewer As New ImageShow(CStr(DirectCast(AppSettings.ScheduleConfig, AppSettings.ScheduleSettings).Label), _
+                    Dim viewer As New ImageShow(AppSettings.BasisConfig.OutputFolder, _
                                                 30)
                     viewer.ShowDialog(Me)
                     viewer.Dispose()

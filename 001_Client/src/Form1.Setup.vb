@@ -28,26 +28,26 @@ Partial Public Class Form1
         _syncRoot = New Object
         _hostLock = New Object
 
-        With AppSettings.ScheduleConfig
-            TextBox1.EditValue = .Count1
-            TextBox2.EditValue = .Count2
-            TextBox3.TimeSpan = .SecondEndTime
-            TextBox4.TimeSpan = .SecondStartTime
-            TextEdit1.TimeSpan = .FirstStartTime
-            TextEdit2.TimeSpan = .FirstEndTime
-            TextBox5.Text = .Label
+        With AppSettings.BasisConfig
+            TextBox1.EditValue = .Width
+            TextBox2.EditValue = .Height
+            TextBox3.TimeSpan = .CaptureStart
+            TextBox4.TimeSpan = .CaptureEnd
+            TextEdit1.TimeSpan = .SkipStart
+            TextEdit2.TimeSpan = .SkipEnd
+            TextBox5.Text = .OutputFolder
             NumericUpDown2.EditValue = .ImageCount
-            SpinEdit1.EditValue = .Count4
-            TrackBarControl1.Value = .Level
-            RadioGroup1.SelectedIndex = .Mode1Index
-            RadioGroup2.SelectedIndex = .Mode2Index
-            RadioGroup3.SelectedIndex = .Mode3Index
-            RadioGroup4.SelectedIndex = .Mode4Index
-            RadioGroup5.SelectedIndex = .Mode5Index
-            RadioGroup6.SelectedIndex = .Mode6Index
+            SpinEdit1.EditValue = .Interval
+            TrackBarControl1.Value = .Quality
+            RadioGroup1.SelectedIndex = .ImageCountMode
+            RadioGroup2.SelectedIndex = .RepeatMode
+            RadioGroup3.SelectedIndex = .SaveMode
+            RadioGroup4.SelectedIndex = .IntervalMode
+            RadioGroup5.SelectedIndex = .SizeMode
+            RadioGroup6.SelectedIndex = .FolderLayout
         End With
-        ToggleSwitch1.IsOn = AppSettings.ReportConfig.IsReportEnabled
-        TextBox6.Text = AppSettings.ReportConfig.ReportFooter
+        ToggleSwitch1.IsOn = AppSettings.WatermarkConfig.IsWatermarkEnabled
+        TextBox6.Text = AppSettings.WatermarkConfig.ImagePath
 
         LoadConfig()
     End Sub
@@ -57,22 +57,22 @@ Partial Public Class Form1
     ''' Initail's restore).
     ''' </summary>
     Private Sub StartWorker(s As AppSettings.ScheduleSettings)
-        s.Count1 = CInt(TextBox1.Value)
-        s.Count2 = CInt(TextBox2.Value)
-        s.SecondEndTime = TextBox3.TimeSpan
-        s.SecondStartTime = TextBox4.TimeSpan
-        s.FirstStartTime = TextEdit1.TimeSpan
-        s.FirstEndTime = TextEdit2.TimeSpan
-        s.Label = TextBox5.Text
+        s.Width = CInt(TextBox1.Value)
+        s.Height = CInt(TextBox2.Value)
+        s.CaptureStart = TextBox3.TimeSpan
+        s.CaptureEnd = TextBox4.TimeSpan
+        s.SkipStart = TextEdit1.TimeSpan
+        s.SkipEnd = TextEdit2.TimeSpan
+        s.OutputFolder = TextBox5.Text
         s.ImageCount = CInt(NumericUpDown2.Value)
-        s.Count4 = CInt(SpinEdit1.Value)
-        s.Level = TrackBarControl1.Value
-        s.Mode1Index = RadioGroup1.SelectedIndex
-        s.Mode2Index = RadioGroup2.SelectedIndex
-        s.Mode3Index = RadioGroup3.SelectedIndex
-        s.Mode4Index = RadioGroup4.SelectedIndex
-        s.Mode5Index = RadioGroup5.SelectedIndex
-        s.Mode6Index = RadioGroup6.SelectedIndex
+        s.Interval = CInt(SpinEdit1.Value)
+        s.Quality = TrackBarControl1.Value
+        s.ImageCountMode = RadioGroup1.SelectedIndex
+        s.RepeatMode = RadioGroup2.SelectedIndex
+        s.SaveMode = RadioGroup3.SelectedIndex
+        s.IntervalMode = RadioGroup4.SelectedIndex
+        s.SizeMode = RadioGroup5.SelectedIndex
+        s.FolderLayout = RadioGroup6.SelectedIndex
     End Sub
 
     ''' <summary>

@@ -19,12 +19,12 @@ Partial Public Class Form1
     End Sub
 
     ' The watermark page's position (the checked gallery caption) and its custom x (TextBox7) and
-    ' y (TextBox8) go to ReportConfig, which QtGifHandler.WatermarkHandle reads.
+    ' y (TextBox8) go to WatermarkConfig, which QtGifHandler.WatermarkHandle reads.
     Private Sub ApplyWatermarkPosition(c As Object, e As EventArgs)
         Dim checkedItem As DevExpress.XtraBars.Ribbon.GalleryItem = GalleryControl1.Gallery.GetCheckedItem()
-        If checkedItem IsNot Nothing Then FormSettingsSync.AppSettings.ReportConfig.ReportTitle = checkedItem.Caption
-        Integer.TryParse(TextBox7.Text, FormSettingsSync.AppSettings.ReportConfig.MaxLines)
-        Integer.TryParse(TextBox8.Text, FormSettingsSync.AppSettings.ReportConfig.PageSize)
+        If checkedItem IsNot Nothing Then FormSettingsSync.AppSettings.WatermarkConfig.Position = checkedItem.Caption
+        Integer.TryParse(TextBox7.Text, FormSettingsSync.AppSettings.WatermarkConfig.X)
+        Integer.TryParse(TextBox8.Text, FormSettingsSync.AppSettings.WatermarkConfig.Y)
     End Sub
 
 #End Region

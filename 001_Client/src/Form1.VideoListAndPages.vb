@@ -163,15 +163,15 @@ ShowList:
             SetTextEditText(GetTextBox6(Me), GetSelectedFileName(ofnFile))
             SetPreviewImage(GetPictureEdit1(Me), LoadImageFromFile(GetSelectedFileName(ofnFile)))
             ' Only the folder is remembered, so the next browse starts there. The full path goes
-            ' to ReportFooter.
+            ' to ImagePath.
             WriteConfig(FormSettingsSync.AppSettings.XmlConfig, ResolveObject(9824), GetDirectoryName(GetSelectedFileName(ofnFile)))
-            CType(FormSettingsSync.AppSettings.ReportConfig, FormSettingsSync.AppSettings.ReportSettings).ReportFooter = GetSelectedFileName(ofnFile)
+            FormSettingsSync.AppSettings.WatermarkConfig.ImagePath = GetSelectedFileName(ofnFile)
         End If
         ofnFile.Dispose()
     End Sub
 
     ''' <summary>
-    ''' One toggle drives the panel, the tile text, the tile check and IsReportEnabled together.
+    ''' One toggle drives the panel, the tile text, the tile check and IsWatermarkEnabled together.
     ''' Both branches must set the same four things.
     ''' </summary>
     Private Sub UpdateControlsState(c As Object, e As EventArgs)
@@ -182,12 +182,12 @@ ShowList:
             SetControlEnabled(GetPanelControl2(Me), True)
             SetElementText(GetElementAt(GetTileItemElements(GetTileBarItem4(Me)), 1), ResolveObject(9878))
             SetTileItemChecked(GetTileBarItem4(Me), True)
-            CType(FormSettingsSync.AppSettings.ReportConfig, FormSettingsSync.AppSettings.ReportSettings).IsReportEnabled = True
+            FormSettingsSync.AppSettings.WatermarkConfig.IsWatermarkEnabled = True
         Else
             SetControlEnabled(GetPanelControl2(Me), False)
             SetElementText(GetElementAt(GetTileItemElements(GetTileBarItem4(Me)), 1), ResolveObject(9888))
             SetTileItemChecked(GetTileBarItem4(Me), False)
-            CType(FormSettingsSync.AppSettings.ReportConfig, FormSettingsSync.AppSettings.ReportSettings).IsReportEnabled = False
+            FormSettingsSync.AppSettings.WatermarkConfig.IsWatermarkEnabled = False
         End If
 
     End Sub

@@ -43,101 +43,101 @@ Public Module FormSettingsSync
         Public Shared XmlConfig As Lh.Config.Xml_Config = New Lh.Config.Xml_Config()
         Public Shared TextLogSink As Qt.Config.TextLog = New Qt.Config.TextLog()
 
-        Public Shared ScheduleConfig As New ScheduleSettings
+        Public Shared BasisConfig As New ScheduleSettings
         Public Shared ExportConfig As New ExportSettings
-        Public Shared ReportConfig As New ReportSettings
-        Public Shared RetryConfig As New RetrySettings
-        Public Shared FeatureConfig As New FeatureSettings
-        Public Shared TimingConfig As New TimingSettings
+        Public Shared WatermarkConfig As New ReportSettings
+        Public Shared CropConfig As New RetrySettings
+        Public Shared ColorConfig As New FeatureSettings
+        Public Shared FilterConfig As New TimingSettings
 
         ''' <summary>The basis-settings page (filled by Form1.StartWorker before a run).</summary>
         Public Class ScheduleSettings
             ''' <summary>Head and tail trim.</summary>
-            Public FirstStartTime As TimeSpan = TimeSpan.Zero
-            Public FirstEndTime As TimeSpan = TimeSpan.Zero
-            ''' <summary>Capture start (SecondEndTime) and end (SecondStartTime) inside the trimmed span.</summary>
-            Public SecondEndTime As TimeSpan = TimeSpan.Zero
-            Public SecondStartTime As TimeSpan = TimeSpan.FromSeconds(10)
+            Public SkipStart As TimeSpan = TimeSpan.Zero
+            Public SkipEnd As TimeSpan = TimeSpan.Zero
+            ''' <summary>Capture start and end inside the trimmed span.</summary>
+            Public CaptureStart As TimeSpan = TimeSpan.Zero
+            Public CaptureEnd As TimeSpan = TimeSpan.FromSeconds(10)
             Public ImageCount As Integer = 10
-            Public Mode1Index As Integer
-            Public Mode2Index As Integer
-            Public Mode3Index As Integer
-            Public Mode4Index As Integer
-            Public Mode5Index As Integer
-            Public Mode6Index As Integer
+            Public ImageCountMode As Integer
+            Public RepeatMode As Integer
+            Public SaveMode As Integer
+            Public IntervalMode As Integer
+            Public SizeMode As Integer
+            Public FolderLayout As Integer
             ''' <summary>Output width and height.</summary>
-            Public Count1 As Integer = 320
-            Public Count2 As Integer = 240
+            Public Width As Integer = 320
+            Public Height As Integer = 240
             ''' <summary>Frame interval in ms.</summary>
-            Public Count4 As Integer = 200
+            Public Interval As Integer = 200
             Public FontSize As Integer
             ''' <summary>Output root folder.</summary>
-            Public Label As String = Application.StartupPath & "\Gif"
-            Public Level As Integer
+            Public OutputFolder As String = Application.StartupPath & "\Gif"
+            Public Quality As Integer
         End Class
 
         ''' <summary>Moving finished GIFs.</summary>
         Public Class ExportSettings
             Public IsExportEnabled As Boolean
-            Public ExportVersion As Integer
+            Public TargetMode As Integer
             Public ExportFolder As String = ""
-            Public ExportCount As Integer
+            Public FolderLayout As Integer
             Public DefaultFolderName As String = ""
             Public FileNameSuffix As String = ""
         End Class
 
         ''' <summary>The watermark.</summary>
         Public Class ReportSettings
-            Public IsReportEnabled As Boolean
-            Public ReportFooter As String = ""
-            Public ReportTitle As String = ""
-            Public PageSize As Integer
-            Public MaxLines As Integer
+            Public IsWatermarkEnabled As Boolean
+            Public ImagePath As String = ""
+            Public Position As String = ""
+            Public Y As Integer
+            Public X As Integer
         End Class
 
         ''' <summary>Cropping: left, right, top, bottom.</summary>
         Public Class RetrySettings
-            Public IsRetryEnabled As Boolean
-            Public BackoffSteps As Integer
-            Public TimeoutSeconds As Integer
-            Public MinDelay As Integer
-            Public MaxDelay As Integer
+            Public IsCropEnabled As Boolean
+            Public Left As Integer
+            Public Right As Integer
+            Public Top As Integer
+            Public Bottom As Integer
         End Class
 
         ''' <summary>Colour effects (ImageColor).</summary>
         Public Class FeatureSettings
-            Public UseCache As Boolean
-            Public UseCompression As Boolean
-            Public UseEncryption As Boolean
-            Public UseLogging As Boolean
-            Public UseValidation As Boolean
-            Public UseNotifications As Boolean
-            Public UseAudit As Boolean
-            Public UseTelemetry As Boolean
-            Public UseBackup As Boolean
-            Public UseSync As Boolean
-            Public UseStrictMode As Boolean
-            Public BatchSize As Integer
-            Public WorkerCount As Integer
-            Public QueueLimit As Integer
-            Public Notes As String = ""
+            Public IsColorEnabled As Boolean
+            Public UseFlipLeftRight As Boolean
+            Public UseFlipUpDown As Boolean
+            Public UseGray As Boolean
+            Public UseChannelOffsets As Boolean
+            Public UseEmboss As Boolean
+            Public UseInvert As Boolean
+            Public UseSoften As Boolean
+            Public UseSharpen As Boolean
+            Public UseAtomization As Boolean
+            Public UsePlugin As Boolean
+            Public RedOffset As Integer
+            Public BlueOffset As Integer
+            Public GreenOffset As Integer
+            Public PluginPath As String = ""
         End Class
 
         ''' <summary>The video filter (QtGifHandler.IsFileFilter).</summary>
         Public Class TimingSettings
-            Public IsTimingEnabled As Boolean
-            Public IsTimingPaused As Boolean
-            Public IsStrict As Boolean
-            Public IsQueued As Boolean
-            Public IsVerbose As Boolean
-            Public ShiftLength As TimeSpan = TimeSpan.Zero
-            Public PollInterval As TimeSpan = TimeSpan.Zero
-            Public WarnThresholdMs As Integer
-            Public RetryLimit As Integer
+            Public IsFilterEnabled As Boolean
+            Public FilterByDuration As Boolean
+            Public FilterBySize As Boolean
+            Public FilterByName As Boolean
+            Public FilterByExtension As Boolean
+            Public MaxDuration As TimeSpan = TimeSpan.Zero
+            Public MinDuration As TimeSpan = TimeSpan.Zero
+            Public MinWidth As Integer
+            Public MaxWidth As Integer
             Public MinHeight As Integer
-            Public MaxRetries As Integer
-            Public TimingLabel As String = ""
-            Public TimingStatus As String = ""
+            Public MaxHeight As Integer
+            Public NameKeywords As String = ""
+            Public Extensions As String = ""
         End Class
     End Class
 

@@ -40,32 +40,32 @@ Public Class ImageClip
         ' those may exceed 1000.
         BoundsChanged = True
         ' The sliders' Maximum is 1000, so larger stored values are capped here.
-        If CType(AppSettings.RetryConfig, AppSettings.RetrySettings).BackoffSteps >= 1000 Then
+        If AppSettings.CropConfig.Left >= 1000 Then
             TrackBarControl_Left.Value = 1000
         Else
-            TrackBarControl_Left.Value = CType(AppSettings.RetryConfig, AppSettings.RetrySettings).BackoffSteps
+            TrackBarControl_Left.Value = AppSettings.CropConfig.Left
         End If
-        If CType(AppSettings.RetryConfig, AppSettings.RetrySettings).TimeoutSeconds >= 1000 Then
+        If AppSettings.CropConfig.Right >= 1000 Then
             TrackBarControl_Right.Value = 1000
         Else
-            TrackBarControl_Right.Value = CType(AppSettings.RetryConfig, AppSettings.RetrySettings).TimeoutSeconds
+            TrackBarControl_Right.Value = AppSettings.CropConfig.Right
         End If
-        If CType(AppSettings.RetryConfig, AppSettings.RetrySettings).MinDelay >= 1000 Then
+        If AppSettings.CropConfig.Top >= 1000 Then
             TrackBarControl_Top.Value = 1000
         Else
-            TrackBarControl_Top.Value = CType(AppSettings.RetryConfig, AppSettings.RetrySettings).MinDelay
+            TrackBarControl_Top.Value = AppSettings.CropConfig.Top
         End If
-        If CType(AppSettings.RetryConfig, AppSettings.RetrySettings).MaxDelay >= 1000 Then
+        If AppSettings.CropConfig.Bottom >= 1000 Then
             TrackBarControl_Bottom.Value = 1000
         Else
-            TrackBarControl_Bottom.Value = CType(AppSettings.RetryConfig, AppSettings.RetrySettings).MaxDelay
+            TrackBarControl_Bottom.Value = AppSettings.CropConfig.Bottom
         End If
         ' Cleared before the text boxes are filled, so their handlers update the marker labels.
         BoundsChanged = False
-        TextEdit_Left.Text = CStr(CType(AppSettings.RetryConfig, AppSettings.RetrySettings).BackoffSteps)
-        TextEdit_Right.Text = CStr(CType(AppSettings.RetryConfig, AppSettings.RetrySettings).TimeoutSeconds)
-        TextEdit_Top.Text = CStr(CType(AppSettings.RetryConfig, AppSettings.RetrySettings).MinDelay)
-        TextEdit_Bottom.Text = CStr(CType(AppSettings.RetryConfig, AppSettings.RetrySettings).MaxDelay)
+        TextEdit_Left.Text = CStr(AppSettings.CropConfig.Left)
+        TextEdit_Right.Text = CStr(AppSettings.CropConfig.Right)
+        TextEdit_Top.Text = CStr(AppSettings.CropConfig.Top)
+        TextEdit_Bottom.Text = CStr(AppSettings.CropConfig.Bottom)
     End Sub
 
     ''' <summary>
@@ -83,13 +83,13 @@ Public Class ImageClip
             Form1.TileBarItem2.Elements(1).Text = "On"
             PanelControl2.Enabled = True
             PanelControl3.Enabled = True
-            CType(AppSettings.RetryConfig, AppSettings.RetrySettings).IsRetryEnabled = True
+            AppSettings.CropConfig.IsCropEnabled = True
         Else
             Form1.TileBarItem2.Checked = False
             Form1.TileBarItem2.Elements(1).Text = "Off"
             PanelControl2.Enabled = False
             PanelControl3.Enabled = False
-            CType(AppSettings.RetryConfig, AppSettings.RetrySettings).IsRetryEnabled = False
+            AppSettings.CropConfig.IsCropEnabled = False
         End If
     End Sub
 
@@ -164,15 +164,15 @@ Public Class ImageClip
         ' CInt throws on empty or non-numeric text. Any failure resets all four values to 20,
         ' including those already assigned above.
         Try
-            CType(AppSettings.RetryConfig, AppSettings.RetrySettings).BackoffSteps = CInt(TextEdit_Left.Text)
-            CType(AppSettings.RetryConfig, AppSettings.RetrySettings).TimeoutSeconds = CInt(TextEdit_Right.Text)
-            CType(AppSettings.RetryConfig, AppSettings.RetrySettings).MinDelay = CInt(TextEdit_Top.Text)
-            CType(AppSettings.RetryConfig, AppSettings.RetrySettings).MaxDelay = CInt(TextEdit_Bottom.Text)
+            AppSettings.CropConfig.Left = CInt(TextEdit_Left.Text)
+            AppSettings.CropConfig.Right = CInt(TextEdit_Right.Text)
+            AppSettings.CropConfig.Top = CInt(TextEdit_Top.Text)
+            AppSettings.CropConfig.Bottom = CInt(TextEdit_Bottom.Text)
         Catch ex As Exception
-            CType(AppSettings.RetryConfig, AppSettings.RetrySettings).BackoffSteps = 20
-            CType(AppSettings.RetryConfig, AppSettings.RetrySettings).TimeoutSeconds = 20
-            CType(AppSettings.RetryConfig, AppSettings.RetrySettings).MinDelay = 20
-            CType(AppSettings.RetryConfig, AppSettings.RetrySettings).MaxDelay = 20
+            AppSettings.CropConfig.Left = 20
+            AppSettings.CropConfig.Right = 20
+            AppSettings.CropConfig.Top = 20
+            AppSettings.CropConfig.Bottom = 20
         End Try
 
     End Sub

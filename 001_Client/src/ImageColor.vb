@@ -17,7 +17,7 @@ Partial Public Class ImageColor
         CheckButton1.Checked = CBool(AppSettings.XmlConfig.Read("", True.ToString()))
         UpdatePreviewImage(Nothing, Nothing)
         ' The switch copies the main tile state. UpdateControlStates then writes it back and sets
-        ' the panels and UseCache to match.
+        ' the panels and IsColorEnabled to match.
         If MainForm.TileBarItem.Checked = True Then
             ToggleSwitch1.IsOn = True
         Else
@@ -25,20 +25,20 @@ Partial Public Class ImageColor
         End If
         UpdateControlStates(Nothing, Nothing)
 
-        ToggleSwitchRevPicLR.IsOn = AppSettings.FeatureConfig.UseCompression
-        ToggleSwitchRevPicUD.IsOn = AppSettings.FeatureConfig.UseEncryption
-        ToggleSwitchGrayImage.IsOn = AppSettings.FeatureConfig.UseLogging
-        ToggleSwitchEmbossmentImage.IsOn = AppSettings.FeatureConfig.UseNotifications
-        ToggleSwitchRePic.IsOn = AppSettings.FeatureConfig.UseAudit
-        ToggleSwitchSoftenImage.IsOn = AppSettings.FeatureConfig.UseTelemetry
-        ToggleSwitchSharpenImage.IsOn = AppSettings.FeatureConfig.UseBackup
-        ToggleSwitchAtomizationImage.IsOn = AppSettings.FeatureConfig.UseSync
-        ToggleSwitchLDPic.IsOn = AppSettings.FeatureConfig.UseValidation
-        TrackBarControl1.Value = AppSettings.FeatureConfig.BatchSize
-        TrackBarControl2.Value = AppSettings.FeatureConfig.WorkerCount
-        TrackBarControl3.Value = AppSettings.FeatureConfig.QueueLimit
-        ToggleSwitchDll.IsOn = AppSettings.FeatureConfig.UseStrictMode
-        TextEdit1.Text = AppSettings.FeatureConfig.Notes
+        ToggleSwitchRevPicLR.IsOn = AppSettings.ColorConfig.UseFlipLeftRight
+        ToggleSwitchRevPicUD.IsOn = AppSettings.ColorConfig.UseFlipUpDown
+        ToggleSwitchGrayImage.IsOn = AppSettings.ColorConfig.UseGray
+        ToggleSwitchEmbossmentImage.IsOn = AppSettings.ColorConfig.UseEmboss
+        ToggleSwitchRePic.IsOn = AppSettings.ColorConfig.UseInvert
+        ToggleSwitchSoftenImage.IsOn = AppSettings.ColorConfig.UseSoften
+        ToggleSwitchSharpenImage.IsOn = AppSettings.ColorConfig.UseSharpen
+        ToggleSwitchAtomizationImage.IsOn = AppSettings.ColorConfig.UseAtomization
+        ToggleSwitchLDPic.IsOn = AppSettings.ColorConfig.UseChannelOffsets
+        TrackBarControl1.Value = AppSettings.ColorConfig.RedOffset
+        TrackBarControl2.Value = AppSettings.ColorConfig.BlueOffset
+        TrackBarControl3.Value = AppSettings.ColorConfig.GreenOffset
+        ToggleSwitchDll.IsOn = AppSettings.ColorConfig.UsePlugin
+        TextEdit1.Text = AppSettings.ColorConfig.PluginPath
 
         If ToggleSwitchLDPic.IsOn = True Then
             PanelControl4.Enabled = True
@@ -71,7 +71,7 @@ Partial Public Class ImageColor
     End Sub
 
     ''' <summary>
-    ''' Keeps the tile, PanelControl2, PanelControl3 and UseCache in one state with ToggleSwitch1.
+    ''' Keeps the tile, PanelControl2, PanelControl3 and IsColorEnabled in one state with ToggleSwitch1.
     ''' </summary>
     Private Sub UpdateControlStates(ByVal sender As Object, ByVal e As EventArgs)
         If ToggleSwitch1.IsOn = True Then
@@ -79,13 +79,13 @@ Partial Public Class ImageColor
             MainForm.TileBarItem.Elements(1).Text = "On"
             PanelControl2.Enabled = True
             PanelControl3.Enabled = True
-            AppSettings.FeatureConfig.UseCache = True
+            AppSettings.ColorConfig.IsColorEnabled = True
         Else
             MainForm.TileBarItem.Checked = False
             MainForm.TileBarItem.Elements(1).Text = "Off"
             PanelControl2.Enabled = False
             PanelControl3.Enabled = False
-            AppSettings.FeatureConfig.UseCache = False
+            AppSettings.ColorConfig.IsColorEnabled = False
         End If
     End Sub
 #End Region
@@ -319,20 +319,20 @@ Partial Public Class ImageColor
     ''' </summary>
     Private Sub ImageColor_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         _refreshTimer.Enabled = False
-        AppSettings.FeatureConfig.UseCompression = ToggleSwitchRevPicLR.IsOn
-        AppSettings.FeatureConfig.UseEncryption = ToggleSwitchRevPicUD.IsOn
-        AppSettings.FeatureConfig.UseLogging = ToggleSwitchGrayImage.IsOn
-        AppSettings.FeatureConfig.UseNotifications = ToggleSwitchEmbossmentImage.IsOn
-        AppSettings.FeatureConfig.UseAudit = ToggleSwitchRePic.IsOn
-        AppSettings.FeatureConfig.UseTelemetry = ToggleSwitchSoftenImage.IsOn
-        AppSettings.FeatureConfig.UseBackup = ToggleSwitchSharpenImage.IsOn
-        AppSettings.FeatureConfig.UseSync = ToggleSwitchAtomizationImage.IsOn
-        AppSettings.FeatureConfig.UseValidation = ToggleSwitchLDPic.IsOn
-        AppSettings.FeatureConfig.BatchSize = TrackBarControl1.Value
-        AppSettings.FeatureConfig.WorkerCount = TrackBarControl2.Value
-        AppSettings.FeatureConfig.QueueLimit = TrackBarControl3.Value
-        AppSettings.FeatureConfig.UseStrictMode = ToggleSwitchDll.IsOn
-        AppSettings.FeatureConfig.Notes = TextEdit1.Text
+        AppSettings.ColorConfig.UseFlipLeftRight = ToggleSwitchRevPicLR.IsOn
+        AppSettings.ColorConfig.UseFlipUpDown = ToggleSwitchRevPicUD.IsOn
+        AppSettings.ColorConfig.UseGray = ToggleSwitchGrayImage.IsOn
+        AppSettings.ColorConfig.UseEmboss = ToggleSwitchEmbossmentImage.IsOn
+        AppSettings.ColorConfig.UseInvert = ToggleSwitchRePic.IsOn
+        AppSettings.ColorConfig.UseSoften = ToggleSwitchSoftenImage.IsOn
+        AppSettings.ColorConfig.UseSharpen = ToggleSwitchSharpenImage.IsOn
+        AppSettings.ColorConfig.UseAtomization = ToggleSwitchAtomizationImage.IsOn
+        AppSettings.ColorConfig.UseChannelOffsets = ToggleSwitchLDPic.IsOn
+        AppSettings.ColorConfig.RedOffset = TrackBarControl1.Value
+        AppSettings.ColorConfig.BlueOffset = TrackBarControl2.Value
+        AppSettings.ColorConfig.GreenOffset = TrackBarControl3.Value
+        AppSettings.ColorConfig.UsePlugin = ToggleSwitchDll.IsOn
+        AppSettings.ColorConfig.PluginPath = TextEdit1.Text
     End Sub
 #End Region
 

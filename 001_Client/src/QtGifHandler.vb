@@ -187,19 +187,19 @@ Public Class QtGifHandler
             End If
             Dim w As String = ""
             Dim h As String = ""
-            ' Width and height come from the video itself when Mode5Index is 0, otherwise from
-            ' Count1 and Count2.
-            If AppSettings.ScheduleConfig.Mode5Index = 0 Then
+            ' Width and height come from the video itself when SizeMode is 0, otherwise from
+            ' Width and Height.
+            If AppSettings.BasisConfig.SizeMode = 0 Then
                 w = VInfo.VideoFileInfo.Video_Width.ToString
                 h = VInfo.VideoFileInfo.Video_Height.ToString
             Else
-                w = AppSettings.ScheduleConfig.Count1.ToString
-                h = AppSettings.ScheduleConfig.Count2.ToString
+                w = AppSettings.BasisConfig.Width.ToString
+                h = AppSettings.BasisConfig.Height.ToString
             End If
 
             Dim p As New Process
             p.StartInfo.FileName = (Application.StartupPath & "\Client\bin\ffmpeg.exe")
-            p.StartInfo.Arguments = String.Format(" -i ""{0}"" -r {3} -q 0 -t {5} -ss {4} -vf scale={1}:{2} ""{7}%05d.jpg"" ", VInfo.VideoFileInfo.FilePth, w, h, VInfo.GeneratevImageCount, VInfo.GenerateStartTimer.ToString, VInfo.GenerateTimeLong.ToString, If(AppSettings.ScheduleConfig.Mode1Index = 0, " " & AppSettings.ScheduleConfig.FontSize.ToString, ""), Path.GetFullPath(imgSavedir))
+            p.StartInfo.Arguments = String.Format(" -i ""{0}"" -r {3} -q 0 -t {5} -ss {4} -vf scale={1}:{2} ""{7}%05d.jpg"" ", VInfo.VideoFileInfo.FilePth, w, h, VInfo.GeneratevImageCount, VInfo.GenerateStartTimer.ToString, VInfo.GenerateTimeLong.ToString, If(AppSettings.BasisConfig.ImageCountMode = 0, " " & AppSettings.BasisConfig.FontSize.ToString, ""), Path.GetFullPath(imgSavedir))
             p.StartInfo.UseShellExecute = False ' 是否使用操作系统shell启动
             p.StartInfo.CreateNoWindow = True ' 不显示程序窗口
             p.StartInfo.RedirectStandardInput = True ' 接受来自调用程序的输入信息
@@ -316,46 +316,46 @@ Public Class QtGifHandler
         Try
             Dim bitMap As New Bitmap(VImagePath)
             '左右反转
-            If AppSettings.FeatureConfig.UseCompression Then
+            If AppSettings.ColorConfig.UseFlipLeftRight Then
                 ' The steps run in this fixed order, and each one takes the previous result, so
                 ' reordering them changes the output.
                 bitMap = Client.Qt.Image.ImageClass.RevPicLR(bitMap, bitMap.Width, bitMap.Height)
             End If
             '上下反转
-            If AppSettings.FeatureConfig.UseEncryption Then
+            If AppSettings.ColorConfig.UseFlipUpDown Then
                 bitMap = Client.Qt.Image.ImageClass.RevPicUD(bitMap, bitMap.Width, bitMap.Height)
             End If
             '灰色图片处理
-            If AppSettings.FeatureConfig.UseLogging Then
+            If AppSettings.ColorConfig.UseGray Then
                 bitMap = Client.Qt.Image.LockBitmapImage.GrayImage(bitMap, 0)
             End If
             '晕影
-            If AppSettings.FeatureConfig.UseValidation Then
-                bitMap = Client.Qt.Image.ImageClass.LDPic(bitMap, bitMap.Width, bitMap.Height, AppSettings.FeatureConfig.BatchSize, AppSettings.FeatureConfig.WorkerCount, AppSettings.FeatureConfig.QueueLimit)
+            If AppSettings.ColorConfig.UseChannelOffsets Then
+                bitMap = Client.Qt.Image.ImageClass.LDPic(bitMap, bitMap.Width, bitMap.Height, AppSettings.ColorConfig.RedOffset, AppSettings.ColorConfig.BlueOffset, AppSettings.ColorConfig.GreenOffset)
             End If
             '浮雕化
-            If AppSettings.FeatureConfig.UseNotifications Then
+            If AppSettings.ColorConfig.UseEmboss Then
                 bitMap = Client.Qt.Image.LockBitmapImage.EmbossmentImage(bitMap)
 
             End If
             '修改图片大小
-            If AppSettings.FeatureConfig.UseAudit Then
+            If AppSettings.ColorConfig.UseInvert Then
                 bitMap = Client.Qt.Image.ImageClass.RePic(bitMap)
             End If
             '模糊
-            If AppSettings.FeatureConfig.UseTelemetry Then
+            If AppSettings.ColorConfig.UseSoften Then
                 bitMap = Client.Qt.Image.LockBitmapImage.SoftenImage(bitMap)
             End If
             '锐化
-            If AppSettings.FeatureConfig.UseBackup Then
+            If AppSettings.ColorConfig.UseSharpen Then
                 bitMap = Client.Qt.Image.LockBitmapImage.SharpenImage(bitMap)
             End If
             '雾化器
-            If AppSettings.FeatureConfig.UseSync Then
+            If AppSettings.ColorConfig.UseAtomization Then
                 bitMap = Client.Qt.Image.LockBitmapImage.AtomizationImage(bitMap)
             End If
-            If AppSettings.FeatureConfig.UseStrictMode Then
-                SetQuality(AppSettings.FeatureConfig.Notes, bitMap)
+            If AppSettings.ColorConfig.UsePlugin Then
+                SetQuality(AppSettings.ColorConfig.PluginPath, bitMap)
             End If
             '赋“VImagePath”值，释放被替换的原图
             VImagePath.Dispose()
@@ -368,7 +368,7 @@ Public Class QtGifHandler
 
     Private Shared Sub SetQuality(ByVal v As Object, ByRef bmp As Bitmap)
         Try
-            ' The assembly named by the Notes path is loaded and called by reflection. If that
+            ' The assembly named by the PluginPath path is loaded and called by reflection. If that
             ' file is missing, the step is skipped without logging.
             Dim bSet As Boolean = Not File.Exists(v)
             If bSet Then Return
@@ -385,17 +385,17 @@ Public Class QtGifHandler
     End Sub
     Public Shared Sub WatermarkHandle(ByRef VImagePath As System.Drawing.Image)
         Do While True
-            ' Nothing is drawn when the feature is disabled or the ReportFooter file is missing.
-            Dim bSet As Boolean = Not AppSettings.ReportConfig.IsReportEnabled
+            ' Nothing is drawn when the feature is disabled or the ImagePath file is missing.
+            Dim bSet As Boolean = Not AppSettings.WatermarkConfig.IsWatermarkEnabled
             If bSet Then Return
-            Dim cSet As Boolean = Not File.Exists(AppSettings.ReportConfig.ReportFooter)
+            Dim cSet As Boolean = Not File.Exists(AppSettings.WatermarkConfig.ImagePath)
             If cSet Then Return
             Try
-                Dim img As Image = Image.FromFile(AppSettings.ReportConfig.ReportFooter)
-                ' Any ReportTitle other than the five listed values leaves the mark at (10,10).
+                Dim img As Image = Image.FromFile(AppSettings.WatermarkConfig.ImagePath)
+                ' Any Position other than the five listed values leaves the mark at (10,10).
                 Dim x = 10
                 Dim y = 10
-                Select Case AppSettings.ReportConfig.ReportTitle
+                Select Case AppSettings.WatermarkConfig.Position
                     Case "左上"
                         x = 2
                         y = 2
@@ -416,9 +416,9 @@ Public Class QtGifHandler
                         x = VImagePath.Width - img.Width - 2
                         Exit Select
                     Case "自定义"
-                        ' Custom placement takes y from PageSize and x from MaxLines.
-                        y = AppSettings.ReportConfig.PageSize
-                        x = AppSettings.ReportConfig.MaxLines
+                        ' Custom placement takes y from Y and x from X.
+                        y = AppSettings.WatermarkConfig.Y
+                        x = AppSettings.WatermarkConfig.X
                         Exit Select
 
                 End Select
@@ -439,12 +439,12 @@ Public Class QtGifHandler
     Public Shared Sub ClipHandle(ByRef VImage As System.Drawing.Image)
         Try
             ' When cropping is off, the image is left untouched.
-            If AppSettings.RetryConfig.IsRetryEnabled = False Then Return
+            If AppSettings.CropConfig.IsCropEnabled = False Then Return
             Dim ToWidth As Integer = VImage.Width
             Dim ToHeight As Integer = VImage.Height
-            Dim ClipHeight = AppSettings.RetryConfig.MinDelay
-            Dim ClipWidth = AppSettings.RetryConfig.BackoffSteps
-            ' MinDelay is the number of rows cut from the top and BackoffSteps the number of
+            Dim ClipHeight = AppSettings.CropConfig.Top
+            Dim ClipWidth = AppSettings.CropConfig.Left
+            ' Top is the number of rows cut from the top and Left the number of
             ' columns cut from the left. Clamping to size minus one keeps at least one row or
             ' column.
             If ClipHeight >= VImage.Height Then
@@ -459,10 +459,10 @@ Public Class QtGifHandler
             Else
                 ToWidth = ToWidth - ClipWidth
             End If
-            ' TimeoutSeconds and MaxDelay then trim the right and bottom edges, and the result is
+            ' Right and Bottom then trim the right and bottom edges, and the result is
             ' floored at 1.
-            ToWidth = ToWidth - AppSettings.RetryConfig.TimeoutSeconds
-            ToHeight = ToHeight - AppSettings.RetryConfig.MaxDelay
+            ToWidth = ToWidth - AppSettings.CropConfig.Right
+            ToHeight = ToHeight - AppSettings.CropConfig.Bottom
             If ToWidth <= 0 Then ToWidth = 1
             If ToHeight <= 0 Then ToHeight = 1
 
@@ -484,42 +484,42 @@ Public Class QtGifHandler
     ''' <returns></returns>
     Public Shared Function IsFileFilter(ByRef VInfo As Form1.VVideoHandeInfo) As Boolean
         ' True means the video should be skipped. With filtering off, nothing is skipped.
-        If Not AppSettings.TimingConfig.IsTimingEnabled Then
+        If Not AppSettings.FilterConfig.IsFilterEnabled Then
             Return False
         End If
         '是否过滤时长
-        If AppSettings.TimingConfig.IsTimingPaused Then
+        If AppSettings.FilterConfig.FilterByDuration Then
             Dim vTime As New TimeSpan(0, 0, CInt(VInfo.VideoFileInfo.Video_TimerLong))
-            ' Videos longer than ShiftLength or shorter than PollInterval are skipped. Lengths
+            ' Videos longer than MaxDuration or shorter than MinDuration are skipped. Lengths
             ' equal to either bound are kept.
-            If vTime > AppSettings.TimingConfig.ShiftLength Then
+            If vTime > AppSettings.FilterConfig.MaxDuration Then
                 Return True
             End If
-            If vTime < AppSettings.TimingConfig.PollInterval Then
+            If vTime < AppSettings.FilterConfig.MinDuration Then
                 Return True
             End If
         End If
         '是否过滤尺寸
-        If AppSettings.TimingConfig.IsStrict Then
-            ' Width must lie within WarnThresholdMs to RetryLimit and height within MinHeight to
-            ' MaxRetries, bounds inclusive, or the video is skipped.
-            If AppSettings.TimingConfig.WarnThresholdMs > VInfo.VideoFileInfo.Video_Width Then
+        If AppSettings.FilterConfig.FilterBySize Then
+            ' Width must lie within MinWidth to MaxWidth and height within MinHeight to
+            ' MaxHeight, bounds inclusive, or the video is skipped.
+            If AppSettings.FilterConfig.MinWidth > VInfo.VideoFileInfo.Video_Width Then
                 Return True
             End If
-            If AppSettings.TimingConfig.RetryLimit < VInfo.VideoFileInfo.Video_Width Then
+            If AppSettings.FilterConfig.MaxWidth < VInfo.VideoFileInfo.Video_Width Then
                 Return True
             End If
-            If AppSettings.TimingConfig.MinHeight > VInfo.VideoFileInfo.Video_Height Then
+            If AppSettings.FilterConfig.MinHeight > VInfo.VideoFileInfo.Video_Height Then
                 Return True
             End If
-            If AppSettings.TimingConfig.MaxRetries < VInfo.VideoFileInfo.Video_Height Then
+            If AppSettings.FilterConfig.MaxHeight < VInfo.VideoFileInfo.Video_Height Then
                 Return True
             End If
         End If
         '是否过滤文件名
-        If AppSettings.TimingConfig.IsQueued Then
+        If AppSettings.FilterConfig.FilterByName Then
             Dim vFileName As String = Path.GetFileNameWithoutExtension(VInfo.VideoFileInfo.FilePth)
-            Dim aryvFileNames() As String = AppSettings.TimingConfig.TimingLabel.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+            Dim aryvFileNames() As String = AppSettings.FilterConfig.NameKeywords.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
             For Each itemFileName In aryvFileNames
                 ' Both sides are lowercased. Matching is by substring, so "ad" also hits
                 ' "download".
@@ -529,9 +529,9 @@ Public Class QtGifHandler
             Next
         End If
         '是否过滤文件格式
-        If AppSettings.TimingConfig.IsVerbose Then
+        If AppSettings.FilterConfig.FilterByExtension Then
             Dim f As String = Path.GetExtension(VInfo.VideoFileInfo.FilePth)
-            Dim aryvFileType() As String = AppSettings.TimingConfig.TimingStatus.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+            Dim aryvFileType() As String = AppSettings.FilterConfig.Extensions.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
             For Each itemType In aryvFileType
                 ' Both sides are lowercased and matched by substring, so "mp4" matches ".mp4" and
                 ' ".MP4". Empty entries between semicolons are dropped.

@@ -44,7 +44,7 @@ Partial Class SelectHandle
         Me.ToggleSwitch1.Properties.OffText = "Move finished GIFs: Off"
         Me.ToggleSwitch1.Size = New System.Drawing.Size(260, 24)
         '
-        'PanelControl2: RadioGroup1 = ExportVersion (0, 1, 2), RadioGroup2 = ExportCount (0, 1)
+        'PanelControl2: RadioGroup1 = TargetMode (0, 1, 2), RadioGroup2 = FolderLayout (0, 1)
         '
         Me.PanelControl2.Controls.Add(Me.LabelControl1)
         Me.PanelControl2.Controls.Add(Me.RadioGroup1)

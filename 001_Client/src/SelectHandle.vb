@@ -10,9 +10,9 @@ Public Class SelectHandle
         ToggleSwitch1.IsOn = Form1.TileBarItem8.Checked
         ' Called directly, as ImageClip does, because setting IsOn to its current value raises no Toggled.
         ToggleSwitch1_Toggled(Nothing, Nothing)
-        RadioGroup1.SelectedIndex = AppSettings.ExportConfig.ExportVersion
+        RadioGroup1.SelectedIndex = AppSettings.ExportConfig.TargetMode
         TextEdit1.Text = AppSettings.ExportConfig.ExportFolder
-        RadioGroup2.SelectedIndex = AppSettings.ExportConfig.ExportCount
+        RadioGroup2.SelectedIndex = AppSettings.ExportConfig.FolderLayout
         TextEdit2.Text = AppSettings.ExportConfig.DefaultFolderName
         TextEdit3.Text = AppSettings.ExportConfig.FileNameSuffix
     End Sub
@@ -42,9 +42,9 @@ Public Class SelectHandle
     End Sub
 
     Private Sub SelectHandle_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        AppSettings.ExportConfig.ExportVersion = RadioGroup1.SelectedIndex
+        AppSettings.ExportConfig.TargetMode = RadioGroup1.SelectedIndex
         AppSettings.ExportConfig.ExportFolder = TextEdit1.Text
-        AppSettings.ExportConfig.ExportCount = RadioGroup2.SelectedIndex
+        AppSettings.ExportConfig.FolderLayout = RadioGroup2.SelectedIndex
         AppSettings.ExportConfig.DefaultFolderName = TextEdit2.Text
         AppSettings.ExportConfig.FileNameSuffix = TextEdit3.Text
     End Sub

@@ -3,8 +3,8 @@ Public Class DesignerTests
     Implements IDisposable
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Client.AppSettings.ScheduleConfig = New Client.AppSettings.ScheduleSettings
-        Client.AppSettings.ReportConfig = New Client.AppSettings.ReportSettings
+        Client.AppSettings.BasisConfig = New Client.AppSettings.ScheduleSettings
+        Client.AppSettings.WatermarkConfig = New Client.AppSettings.ReportSettings
     End Sub
 
     Private Shared Function R(n As Integer) As String
@@ -85,22 +85,22 @@ Public Class DesignerTests
             CType(f.GridControl1.DataSource, IList).Add(New Client.Form1.VideoInfo With {.State = R(8064)})
             f.GridView1.RefreshData()
             f.Button1.PerformClick()
-            Assert.Equal(640, Client.AppSettings.ScheduleConfig.Count1)
-            Assert.Equal(480, Client.AppSettings.ScheduleConfig.Count2)
-            Assert.Equal(1, Client.AppSettings.ScheduleConfig.Mode5Index)
-            Assert.Equal(outDir, Client.AppSettings.ScheduleConfig.Label)
+            Assert.Equal(640, Client.AppSettings.BasisConfig.Width)
+            Assert.Equal(480, Client.AppSettings.BasisConfig.Height)
+            Assert.Equal(1, Client.AppSettings.BasisConfig.SizeMode)
+            Assert.Equal(outDir, Client.AppSettings.BasisConfig.OutputFolder)
             Assert.Equal(R(8292), f.Button1.Tag)
 
             ' Watermark page: the switch, the position and the custom place.
             f.ToggleSwitch1.IsOn = True
-            Assert.True(Client.AppSettings.ReportConfig.IsReportEnabled)
+            Assert.True(Client.AppSettings.WatermarkConfig.IsWatermarkEnabled)
             Assert.True(f.TileBarItem4.Checked AndAlso f.PanelControl2.Enabled)
             f.GalleryControl1.Gallery.Groups(0).Items(4).Checked = True
             f.TextBox7.Text = "33"
             f.TextBox8.Text = "44"
-            Assert.Equal("自定义", Client.AppSettings.ReportConfig.ReportTitle)
-            Assert.Equal(33, Client.AppSettings.ReportConfig.MaxLines)
-            Assert.Equal(44, Client.AppSettings.ReportConfig.PageSize)
+            Assert.Equal("自定义", Client.AppSettings.WatermarkConfig.Position)
+            Assert.Equal(33, Client.AppSettings.WatermarkConfig.X)
+            Assert.Equal(44, Client.AppSettings.WatermarkConfig.Y)
         End Using
         If IO.Directory.Exists(outDir) Then IO.Directory.Delete(outDir, True)
     End Sub

@@ -1,10 +1,10 @@
-' The tile dialogs: ImageColor (live preview, plug-in, FeatureConfig), VideoFilter (TimingConfig), SelectHandle (ExportConfig), ImgeFreed (its tile).
+' The tile dialogs: ImageColor (live preview, plug-in, ColorConfig), VideoFilter (FilterConfig), SelectHandle (ExportConfig), ImgeFreed (its tile).
 Public Class DialogTests
     Implements IDisposable
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Client.AppSettings.FeatureConfig = New Client.AppSettings.FeatureSettings
-        Client.AppSettings.TimingConfig = New Client.AppSettings.TimingSettings
+        Client.AppSettings.ColorConfig = New Client.AppSettings.FeatureSettings
+        Client.AppSettings.FilterConfig = New Client.AppSettings.TimingSettings
         Client.AppSettings.ExportConfig = New Client.AppSettings.ExportSettings
     End Sub
 
@@ -40,10 +40,10 @@ Public Class DialogTests
             Assert.True(PumpUntil(Function() Enumerable.Range(10, 120).Any(Function(x) Px(f.PictureEdit1.Image, x, 20).ToArgb() = Color.White.ToArgb())), "plug-in")
             f.Close()
         End Using
-        Assert.True(Client.AppSettings.FeatureConfig.UseCache)
-        Assert.True(Client.AppSettings.FeatureConfig.UseLogging)
-        Assert.True(Client.AppSettings.FeatureConfig.UseStrictMode)
-        Assert.Equal(dll, Client.AppSettings.FeatureConfig.Notes)
+        Assert.True(Client.AppSettings.ColorConfig.IsColorEnabled)
+        Assert.True(Client.AppSettings.ColorConfig.UseGray)
+        Assert.True(Client.AppSettings.ColorConfig.UsePlugin)
+        Assert.Equal(dll, Client.AppSettings.ColorConfig.PluginPath)
         Assert.Equal("On", Client.My.MyProject.Forms.Form1.TileBarItem3.Elements(1).Text)
     End Sub
 
@@ -104,9 +104,9 @@ Public Class DialogTests
         End Using
         Dim c = Client.AppSettings.ExportConfig
         Assert.True(c.IsExportEnabled)
-        Assert.Equal(2, c.ExportVersion)
+        Assert.Equal(2, c.TargetMode)
         Assert.Equal("/tmp/gifs", c.ExportFolder)
-        Assert.Equal(1, c.ExportCount)
+        Assert.Equal(1, c.FolderLayout)
         Assert.Equal("_done", c.FileNameSuffix)
     End Sub
 

@@ -9,11 +9,11 @@ Public Class PipelineTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Client.AppSettings.ScheduleConfig = New Client.AppSettings.ScheduleSettings
-        Client.AppSettings.RetryConfig = New Client.AppSettings.RetrySettings
-        Client.AppSettings.FeatureConfig = New Client.AppSettings.FeatureSettings
-        Client.AppSettings.ReportConfig = New Client.AppSettings.ReportSettings
-        Client.AppSettings.TimingConfig = New Client.AppSettings.TimingSettings
+        Client.AppSettings.BasisConfig = New Client.AppSettings.ScheduleSettings
+        Client.AppSettings.CropConfig = New Client.AppSettings.RetrySettings
+        Client.AppSettings.ColorConfig = New Client.AppSettings.FeatureSettings
+        Client.AppSettings.WatermarkConfig = New Client.AppSettings.ReportSettings
+        Client.AppSettings.FilterConfig = New Client.AppSettings.TimingSettings
         Client.AppSettings.TextLogSink = New Client.Qt.Config.TextLog()
         Try
             IO.Directory.Delete(Dir, True)
@@ -36,10 +36,10 @@ Public Class PipelineTests
     Public Sub ShortVideoBecomesGif()
         Dim video = IO.Path.Combine(Dir, "t." & HiddenStrings.ObjectResolver.ResolveObject(9312))
         Process.Start(New ProcessStartInfo("ffmpeg", "-loglevel error -f lavfi -i testsrc=duration=2:size=320x240:rate=10 -f mp4 """ & video & """") With {.UseShellExecute = False}).WaitForExit()
-        Client.AppSettings.RetryConfig = New Client.AppSettings.RetrySettings With {.IsRetryEnabled = True, .BackoffSteps = 10, .TimeoutSeconds = 10, .MinDelay = 5, .MaxDelay = 5}
-        Client.AppSettings.FeatureConfig = New Client.AppSettings.FeatureSettings With {.UseCache = True, .UseCompression = True, .UseLogging = True, .UseTelemetry = True, .UseSync = True,
-            .UseStrictMode = True, .Notes = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(PipelineTests).Assembly.Location), "Plugins", "ImageDll.dll")}
-        Client.AppSettings.ReportConfig = New Client.AppSettings.ReportSettings With {.IsReportEnabled = True, .ReportFooter = Mark(20, 10), .ReportTitle = "右下"}
+        Client.AppSettings.CropConfig = New Client.AppSettings.RetrySettings With {.IsCropEnabled = True, .Left = 10, .Right = 10, .Top = 5, .Bottom = 5}
+        Client.AppSettings.ColorConfig = New Client.AppSettings.FeatureSettings With {.IsColorEnabled = True, .UseFlipLeftRight = True, .UseGray = True, .UseSoften = True, .UseAtomization = True,
+            .UsePlugin = True, .PluginPath = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(PipelineTests).Assembly.Location), "Plugins", "ImageDll.dll")}
+        Client.AppSettings.WatermarkConfig = New Client.AppSettings.ReportSettings With {.IsWatermarkEnabled = True, .ImagePath = Mark(20, 10), .Position = "右下"}
         Using f As New Client.Form1()
             f.Show()
             Client.AppSettings.TextLogSink = New Client.Qt.Config.TextLog(IO.Path.Combine(Dir, "Log"))
@@ -58,7 +58,7 @@ Public Class PipelineTests
             Assert.Equal(HiddenStrings.ObjectResolver.ResolveObject(8292), f.Button1.Tag)
         End Using
 
-        ' No step logged an error, SetQuality loaded the plug-in from the Notes path, and the one new file is the GIF
+        ' No step logged an error, SetQuality loaded the plug-in from the PluginPath path, and the one new file is the GIF
         ' (its name joins the folder and the video's name with the hidden pieces 3628 and 8368, so it lies beside "out").
         Assert.Empty(IO.Directory.GetFiles(IO.Path.Combine(Dir, "Log")))
         Assert.Contains(AppDomain.CurrentDomain.GetAssemblies(), Function(a) a.GetType("QualityPlugin.Quality") IsNot Nothing)
@@ -128,7 +128,7 @@ Public Class PipelineTests
             Graphics.FromImage(b).Clear(Color.Red)
             g.AddFrame(b)
         End Using
-        Client.AppSettings.FeatureConfig = New Client.AppSettings.FeatureSettings With {.UseLogging = True}
+        Client.AppSettings.ColorConfig = New Client.AppSettings.FeatureSettings With {.UseGray = True}
         Dim target = IO.Path.Combine(Dir, "grey.gif")
         Client.QtGifHandler.ImageColorHandle(source, target)
         Using img = Image.FromFile(target)
@@ -147,7 +147,7 @@ Public Class PipelineTests
 
     <Fact>
     Public Sub FilterKeywordsMatchWhateverTheirCase()
-        Client.AppSettings.TimingConfig = New Client.AppSettings.TimingSettings With {.IsTimingEnabled = True, .IsQueued = True, .TimingLabel = "x;Trailer"}
+        Client.AppSettings.FilterConfig = New Client.AppSettings.TimingSettings With {.IsFilterEnabled = True, .FilterByName = True, .NameKeywords = "x;Trailer"}
         Dim info As New Client.Form1.VVideoHandeInfo With {.VideoFileInfo = New Client.Form1.VideoInfo With {.FilePth = "/v/My trailer.mp4"}}
         Assert.True(Client.QtGifHandler.IsFileFilter(info))
         info.VideoFileInfo.FilePth = "/v/holiday.mp4"
@@ -156,7 +156,7 @@ Public Class PipelineTests
 
     <Fact>
     Public Sub FilterKeepsSizesOnTheBounds()
-        Client.AppSettings.TimingConfig = New Client.AppSettings.TimingSettings With {.IsTimingEnabled = True, .IsStrict = True, .WarnThresholdMs = 320, .RetryLimit = 640, .MinHeight = 240, .MaxRetries = 480}
+        Client.AppSettings.FilterConfig = New Client.AppSettings.TimingSettings With {.IsFilterEnabled = True, .FilterBySize = True, .MinWidth = 320, .MaxWidth = 640, .MinHeight = 240, .MaxHeight = 480}
         Dim info As New Client.Form1.VVideoHandeInfo With {.VideoFileInfo = New Client.Form1.VideoInfo With {.Video_Width = 640, .Video_Height = 240}}
         Assert.False(Client.QtGifHandler.IsFileFilter(info))
         info.VideoFileInfo.Video_Height = 481
@@ -165,7 +165,7 @@ Public Class PipelineTests
 
     <Fact>
     Public Sub CropCutsEachEdge()
-        Client.AppSettings.RetryConfig = New Client.AppSettings.RetrySettings With {.IsRetryEnabled = True, .BackoffSteps = 4, .TimeoutSeconds = 6, .MinDelay = 3, .MaxDelay = 5}
+        Client.AppSettings.CropConfig = New Client.AppSettings.RetrySettings With {.IsCropEnabled = True, .Left = 4, .Right = 6, .Top = 3, .Bottom = 5}
         Dim img As Image = New Bitmap(40, 30)
         DirectCast(img, Bitmap).SetPixel(4, 3, Color.Blue)
         DirectCast(img, Bitmap).SetPixel(33, 24, Color.Green)
@@ -177,7 +177,7 @@ Public Class PipelineTests
 
     <Fact>
     Public Sub WatermarkGoesToTheChosenCorner()
-        Client.AppSettings.ReportConfig = New Client.AppSettings.ReportSettings With {.IsReportEnabled = True, .ReportFooter = Mark(8, 6), .ReportTitle = "左下"}
+        Client.AppSettings.WatermarkConfig = New Client.AppSettings.ReportSettings With {.IsWatermarkEnabled = True, .ImagePath = Mark(8, 6), .Position = "左下"}
         Dim img As Image = New Bitmap(50, 40)
         Client.QtGifHandler.WatermarkHandle(img)
         Dim b = DirectCast(img, Bitmap)
@@ -189,7 +189,7 @@ Public Class PipelineTests
 
     <Fact>
     Public Sub FlipsMoveEveryEdgePixel()
-        Client.AppSettings.FeatureConfig = New Client.AppSettings.FeatureSettings With {.UseCache = True, .UseCompression = True, .UseEncryption = True}
+        Client.AppSettings.ColorConfig = New Client.AppSettings.FeatureSettings With {.IsColorEnabled = True, .UseFlipLeftRight = True, .UseFlipUpDown = True}
         Dim img As Image = New Bitmap(5, 4)
         DirectCast(img, Bitmap).SetPixel(0, 0, Color.Blue)
         DirectCast(img, Bitmap).SetPixel(4, 3, Color.Green)
