@@ -7,71 +7,71 @@ Imports MediaInfoNET
 Partial Public Class Form1
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Private Sub AddVideos(ext As DisplayMode, DirPath() As String, Optional DirPath2 As String = "")
-        _currentState = ext
+    Private Sub AddVideos(mode As DisplayMode, filePaths() As String, Optional folderPath As String = "")
+        _currentState = mode
         ' Clears the stop flag for the new run. Every loop and queued item checks _isDirty and
         ' returns early once it is set.
         _isDirty = False
         _pageIndex = 0
         AddVideoCount = 0
 
-        Select Case ext
+        Select Case mode
             Case DisplayMode.FolderCheck
                 SetControlVisible(GetPanelControl13(Me), True)
                 ProcessPendingEvents()
-                QueueWorkItem(New WaitCallback(AddressOf AppendLogLine), DirPath2)
+                QueueWorkItem(New WaitCallback(AddressOf ScanFolderTreeCallback), folderPath)
 
             Case DisplayMode.FolderList
                 SetControlVisible(GetPanelControl13(Me), True)
                 ProcessPendingEvents()
-                QueueWorkItem(New WaitCallback(AddressOf AppendLogText), DirPath2)
+                QueueWorkItem(New WaitCallback(AddressOf ScanSingleFolderCallback), folderPath)
 
             Case DisplayMode.FileList
-                Dim fls = New List(Of String)
+                Dim videoFiles = New List(Of String)
 
-                For py = 0 To DirPath.Count - 1
-                    If MatchesRegexPattern(GetFileExtension(DirPath(py)), ResolveObject(9312), (RegexOptions.IgnoreCase Or RegexOptions.RightToLeft)) = False Then
+                For i = 0 To filePaths.Count - 1
+                    If MatchesRegexPattern(GetFileExtension(filePaths(i)), ResolveObject(9312), (RegexOptions.IgnoreCase Or RegexOptions.RightToLeft)) = False Then
                     Else
-                        fls.Add(DirPath(py))
+                        videoFiles.Add(filePaths(i))
                     End If
                 Next
 
                 ' The count is set before any item is queued, so it already holds the full total
                 ' while items are being handled.
-                AddVideoCount = CType(fls.LongCount, ULong)
+                AddVideoCount = CType(videoFiles.LongCount, ULong)
 
-                For pys = 0 To GetListCount(fls) - 1
+                For i = 0 To GetListCount(videoFiles) - 1
                     If _isDirty Then
                         Return
                     End If
-                    QueueWorkItem(New WaitCallback(AddressOf ShowStatusText), fls(pys))
+                    QueueWorkItem(New WaitCallback(AddressOf ReadListedFileCallback), videoFiles(i))
                 Next
 
             Case DisplayMode.FileCheck
                 SetControlVisible(GetPanelControl13(Me), True)
                 ProcessPendingEvents()
 
-                Dim mavi As New List(Of String)
-                For min113 = 0 To DirPath.Count - 1
+                Dim videoFiles As New List(Of String)
+                For i = 0 To filePaths.Count - 1
                     If _isDirty Then
                         Return
                     End If
-                    If MatchesRegexPattern(GetFileExtension(DirPath(min113)), ResolveObject(9312), (RegexOptions.IgnoreCase Or RegexOptions.RightToLeft)) = False Then
+                    If MatchesRegexPattern(GetFileExtension(filePaths(i)), ResolveObject(9312), (RegexOptions.IgnoreCase Or RegexOptions.RightToLeft)) = False Then
                     Else
-                        mavi.Add(DirPath(min113))
+                        videoFiles.Add(filePaths(i))
                         ' Lets the form handle pending events between files, so it stays
                         ' responsive during long lists.
                         ProcessPendingEvents()
                     End If
                 Next
 
-                AddVideoCount = CType(mavi.LongCount, ULong)
+                AddVideoCount = CType(videoFiles.LongCount, ULong)
 
-                For min111 = 0 To GetListCount(mavi) - 1
+                For i = 0 To GetListCount(videoFiles) - 1
                     If _isDirty Then
                         Return
                     End If
-                    QueueWorkItem(New WaitCallback(AddressOf ShowErrorText), mavi(min111))
+                    QueueWorkItem(New WaitCallback(AddressOf ReadCheckedFileCallback), videoFiles(i))
                     ProcessPendingEvents()
                 Next
         End Select
@@ -84,13 +84,13 @@ Partial Public Class Form1
 
         Select Case _currentState
             Case DisplayMode.FolderList
-                AddVideAddThreadScan_(DirPath)
+                ScanFolder(DirPath)
             Case DisplayMode.FolderCheck
-                AddVideAddThreadScan_(DirPath)
+                ScanFolder(DirPath)
         End Select
     End Sub
 
-    Public Sub AddVideAddThreadScan_(DirPath As String)
+    Public Sub ScanFolder(DirPath As String)
         If _isDirty Then
             Return
         End If
@@ -101,18 +101,18 @@ Partial Public Class Form1
             If _isDirty Then
                 Return
             End If
-            If Not IsIgnoredPath(file) Then
+            If Not IsVideoFile(file) Then
                 Continue For
             End If
-            ' The folder modes count files as they are found, under _hostLock, because scans and
+            ' The folder modes count files as they are found, under _videoCountLock, because scans and
             ' queued items can run at the same time. The file modes set the count once, before
             ' anything is queued.
             If _currentState = DisplayMode.FolderList OrElse _currentState = DisplayMode.FolderCheck Then
-                SyncLock _hostLock
+                SyncLock _videoCountLock
                     AddVideoCount += 1
                 End SyncLock
             End If
-            QueueWorkItem(New WaitCallback(AddressOf ShowInfoText), file)
+            QueueWorkItem(New WaitCallback(AddressOf ReadScannedFileCallback), file)
         Next
 
         ' FolderList stops at the top folder. Only FolderCheck goes on into each subfolder, depth
@@ -127,11 +127,11 @@ Partial Public Class Form1
             If _isDirty Then
                 Return
             End If
-            AddVideAddThreadScan_(folder)
+            ScanFolder(folder)
         Next
     End Sub
 
-    Private Function IsIgnoredPath(path As String) As Boolean
+    Private Function IsVideoFile(path As String) As Boolean
         Return MatchesRegexPattern(GetFileExtension(path), ResolveObject(9312), RegexOptions.IgnoreCase Or RegexOptions.RightToLeft)
     End Function
 
@@ -140,7 +140,7 @@ Partial Public Class Form1
             Return
         End If
 
-        Dim callback As New ScanCallback(AddressOf ProcessVideo)
+        Dim callback As New ScanCallback(AddressOf OnVideoRead)
         Dim info As New VideoInfo()
         Dim attempt As Integer = 0
 

@@ -405,18 +405,18 @@ Partial Class Form1
         AddHandler Me.SizeChanged, AddressOf ConfigureTileLayout
         AddHandler Me.TileBar1.ItemClick, AddressOf HandleTileItemClick
         AddHandler Me.DropDownButton1.Click, AddressOf BrowseAndLoadFile
-        AddHandler Me.BarButtonItem1.ItemClick, AddressOf BrowseFolderForSetting
-        AddHandler Me.BarButtonItem2.ItemClick, AddressOf BrowseFolderAndSave
+        AddHandler Me.BarButtonItem1.ItemClick, AddressOf BrowseFolderTree
+        AddHandler Me.BarButtonItem2.ItemClick, AddressOf BrowseSingleFolder
         AddHandler Me.Button1.Click, AddressOf OnGenerateClick
         AddHandler Me.GridView1.RowStyle, AddressOf ApplyRowStyle
         AddHandler Me.GridView1.CustomDrawRowIndicator, AddressOf DrawRowIndicator
-        AddHandler Me.AddVideoMenuItem.Click, AddressOf HandleRefresh
-        AddHandler Me.DeleteSelectedMenuItem.Click, AddressOf OnLoadCheck
-        AddHandler Me.清空全部ToolStripMenuItem.Click, AddressOf RefreshVideoList
+        AddHandler Me.AddVideoMenuItem.Click, AddressOf AddVideosFromMenu
+        AddHandler Me.DeleteSelectedMenuItem.Click, AddressOf DeleteSelectedVideos
+        AddHandler Me.清空全部ToolStripMenuItem.Click, AddressOf ClearAllVideos
         AddHandler Me.重载失败ToolStripMenuItem.Click, AddressOf ReadVideoInfo
-        AddHandler Me.打开文件ToolStripMenuItem.Click, AddressOf ProcessVideo
-        AddHandler Me.打开所在ToolStripMenuItem.Click, AddressOf ValidateVideoInfo
-        AddHandler Me.SimpleButton3.Click, AddressOf ResetAndRefresh
+        AddHandler Me.打开文件ToolStripMenuItem.Click, AddressOf OpenVideoFile
+        AddHandler Me.打开所在ToolStripMenuItem.Click, AddressOf OpenContainingFolder
+        AddHandler Me.SimpleButton3.Click, AddressOf CancelLoading
         AddHandler Me.SimpleButton1.Click, AddressOf ResetView
         AddHandler Me.SimpleButton2.Click, AddressOf ResetView
         AddHandler Me.Button3.Click, AddressOf ShowMenuBelow
@@ -424,8 +424,8 @@ Partial Class Form1
             AddHandler preset.Click, AddressOf OnMenuItemClick
         Next
         AddHandler Me.Button4.Click, AddressOf BrowseFolder
-        AddHandler Me.Button5.Click, AddressOf BrowseConfigFile
-        AddHandler Me.ToggleSwitch1.Toggled, AddressOf UpdateControlsState
+        AddHandler Me.Button5.Click, AddressOf BrowseWatermarkImage
+        AddHandler Me.ToggleSwitch1.Toggled, AddressOf ToggleWatermark
         AddHandler Me.GalleryControl1.Gallery.ItemCheckedChanged, AddressOf ApplyWatermarkPosition
         AddHandler Me.TextBox7.EditValueChanged, AddressOf ApplyWatermarkPosition
         AddHandler Me.TextBox8.EditValueChanged, AddressOf ApplyWatermarkPosition

@@ -8,12 +8,12 @@ Imports FormSettingsSync
 Partial Public Class Form1
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Private Sub ValidateVideoInfo(c As Object, e As EventArgs)
+    Private Sub OpenContainingFolder(c As Object, e As EventArgs)
         If GridView1.SelectedRowsCount <= 0 Then Return
         Process.Start(ResolveObject(8822), ResolveObject(8850) & CType(GridView1.GetFocusedRow(), VideoInfo).FilePth)
     End Sub
 
-    Private Sub ProcessVideo(c As Object, e As EventArgs)
+    Private Sub OpenVideoFile(c As Object, e As EventArgs)
         If GridView1.SelectedRowsCount <= 0 Then Return
         Try
             Process.Start(CType(GridView1.GetFocusedRow(), VideoInfo).FilePth)
@@ -76,7 +76,7 @@ Partial Public Class Form1
             OpenFileDialog.Title = ResolveObject(9270)
             If OpenFileDialog.ShowDialog() <> DialogResult.OK Then Return
             If OpenFileDialog.FileNames.Count() < 0 Then Return
-            ' The panel stays disabled while loading. ResetAndRefresh turns it back on.
+            ' The panel stays disabled while loading. CancelLoading turns it back on.
             PanelControl1.Enabled = False
             ' The folder remembered for next time is the folder of the first selected file.
             CType(AppSettings.XmlConfig, Xml_Config).Write(ResolveObject(9232), Path.GetDirectoryName(OpenFileDialog.FileNames(0)))
@@ -93,7 +93,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub BrowseFolderForSetting(c As Object, e As ItemClickEventArgs)
+    Private Sub BrowseFolderTree(c As Object, e As ItemClickEventArgs)
         Dim FolderBrowserDialog As New FolderBrowserDialog
         FolderBrowserDialog.ShowNewFolderButton = False
         If Directory.Exists(CType(AppSettings.XmlConfig, Xml_Config).Read(CStr(ResolveObject(9282)), "")) Then
@@ -107,10 +107,10 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' This matches BrowseFolderForSetting and shares its setting key. Only the DisplayMode is
+    ''' This matches BrowseFolderTree and shares its setting key. Only the DisplayMode is
     ''' different.
     ''' </summary>
-    Private Sub BrowseFolderAndSave(c As Object, e As ItemClickEventArgs)
+    Private Sub BrowseSingleFolder(c As Object, e As ItemClickEventArgs)
         Dim FolderBrowserDialog As New FolderBrowserDialog
         FolderBrowserDialog.ShowNewFolderButton = False
         If Directory.Exists(CType(AppSettings.XmlConfig, Xml_Config).Read(CStr(ResolveObject(9282)), "")) Then
@@ -122,8 +122,8 @@ Partial Public Class Form1
         AddVideos(DisplayMode.FolderList, Nothing, FolderBrowserDialog.SelectedPath)
     End Sub
 
-    Private Sub ResetAndRefresh(c As Object, e As EventArgs)
-        ProcessVideo(2, Nothing, Nothing)
+    Private Sub CancelLoading(c As Object, e As EventArgs)
+        OnVideoRead(2, Nothing, Nothing)
         Me._isDirty = True
         PanelControl1.Enabled = True
         PanelControl13.Visible = False

@@ -54,7 +54,7 @@ Partial Public Class Form1
         End If
 
         SetSelectedPageIndex(GetNavigationFrame(Me), 0)
-        StartWorker(AppSettings.BasisConfig)
+        SaveBasisSettings(AppSettings.BasisConfig)
         ProcessPendingEvents()
 
         ' The button tag works as a toggle. With tag 8292 the jobs are queued below. Any other tag

@@ -145,7 +145,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub OnLoadCheck(c As Object, e As EventArgs)
+    Private Sub DeleteSelectedVideos(c As Object, e As EventArgs)
 
         ' With no rows selected, nothing is deleted and the count is not reported again.
         If GetSelectedRowsCount(GetGridView1(Me)) <= 0 Then
@@ -176,7 +176,7 @@ Partial Public Class Form1
         SetSpinEditText(GetTextBox2(Me), GetAccessibleName(o))
     End Sub
 
-    Private Sub RefreshVideoList(c As Object, _
+    Private Sub ClearAllVideos(c As Object, _
                                  e As EventArgs)
         ' The list is cleared before the grid refresh so the grid does not keep showing stale
         ' rows.

@@ -26,7 +26,7 @@ Partial Public Class Form1
         视频信息 = MP4List
         _fileNames = New List(Of String)
         _syncRoot = New Object
-        _hostLock = New Object
+        _videoCountLock = New Object
 
         With AppSettings.BasisConfig
             TextBox1.EditValue = .Width
@@ -56,7 +56,7 @@ Partial Public Class Form1
     ''' Fills the schedule settings from the basis-settings page before a run (the reverse of
     ''' Initail's restore).
     ''' </summary>
-    Private Sub StartWorker(s As AppSettings.ScheduleSettings)
+    Private Sub SaveBasisSettings(s As AppSettings.ScheduleSettings)
         s.Width = CInt(TextBox1.Value)
         s.Height = CInt(TextBox2.Value)
         s.CaptureStart = TextBox3.TimeSpan
@@ -96,23 +96,23 @@ Partial Public Class Form1
         ConvertVideoToGif(DirectCast(o, VVideoHandeInfo))
     End Sub
 
-    Private Sub AppendLogLine(o As Object)
+    Private Sub ScanFolderTreeCallback(o As Object)
         DispatchScan(CStr(o))
     End Sub
 
-    Private Sub AppendLogText(o As Object)
+    Private Sub ScanSingleFolderCallback(o As Object)
         DispatchScan(CStr(o))
     End Sub
 
-    Private Sub ShowStatusText(o As Object)
+    Private Sub ReadListedFileCallback(o As Object)
         ReadVideoInfo(CStr(o))
     End Sub
 
-    Private Sub ShowErrorText(o As Object)
+    Private Sub ReadCheckedFileCallback(o As Object)
         ReadVideoInfo(CStr(o))
     End Sub
 
-    Private Sub ShowInfoText(o As Object)
+    Private Sub ReadScannedFileCallback(o As Object)
         ReadVideoInfo(CStr(o))
     End Sub
 

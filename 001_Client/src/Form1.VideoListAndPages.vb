@@ -13,7 +13,7 @@ Partial Public Class Form1
     ''' c = 1 records one added video and updates progress for the current display mode. c = 2 ends
     ''' loading: it binds MP4List to the grid and re-enables the panel.
     ''' </summary>
-    Private Sub ProcessVideo(c As Integer, e As VideoInfo, o As String)
+    Private Sub OnVideoRead(c As Integer, e As VideoInfo, o As String)
         ' _isDirty is set only when the list is shown and is never cleared here. After the first
         ' full load, every later call returns at once, whatever c is.
         If _isDirty Then
@@ -101,9 +101,9 @@ ShowList:
 #Region "Row"
 
     ''' <summary>
-    ''' Refresh reuses the browse handler with no sender or arguments.
+    ''' The menu reuses the browse handler with no sender or arguments.
     ''' </summary>
-    Private Sub HandleRefresh(c As Object, e As EventArgs)
+    Private Sub AddVideosFromMenu(c As Object, e As EventArgs)
         BrowseAndLoadFile(Nothing, Nothing)
     End Sub
 #End Region
@@ -144,7 +144,7 @@ ShowList:
         SetSelectedPageIndex(GetNavigationFrame(Me), 0)
     End Sub
 
-    Private Sub BrowseConfigFile(c As Object, e As EventArgs)
+    Private Sub BrowseWatermarkImage(c As Object, e As EventArgs)
         Dim ofnFile = New OpenFileDialog
         Dim Closed As Boolean
         SetFileDialogFilter(ofnFile, ResolveObject(9746))
@@ -174,7 +174,7 @@ ShowList:
     ''' One toggle drives the panel, the tile text, the tile check and IsWatermarkEnabled together.
     ''' Both branches must set the same four things.
     ''' </summary>
-    Private Sub UpdateControlsState(c As Object, e As EventArgs)
+    Private Sub ToggleWatermark(c As Object, e As EventArgs)
         Dim HideFolderSave As Boolean
         HideFolderSave = IsToggleOn(GetToggleSwitch1(Me))
 

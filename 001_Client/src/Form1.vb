@@ -43,7 +43,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' This also starts as Nothing, and the same SyncLock rule applies.
     ''' </summary>
-    Private _hostLock As Object
+    Private _videoCountLock As Object
 
     ''' <summary>
     ''' This is Public and Integer, so any code in the program can change it, and it overflows past

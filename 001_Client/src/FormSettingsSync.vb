@@ -50,7 +50,7 @@ Public Module FormSettingsSync
         Public Shared ColorConfig As New FeatureSettings
         Public Shared FilterConfig As New TimingSettings
 
-        ''' <summary>The basis-settings page (filled by Form1.StartWorker before a run).</summary>
+        ''' <summary>The basis-settings page (filled by Form1.SaveBasisSettings before a run).</summary>
         Public Class ScheduleSettings
             ''' <summary>Head and tail trim.</summary>
             Public SkipStart As TimeSpan = TimeSpan.Zero

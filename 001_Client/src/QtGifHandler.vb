@@ -98,7 +98,7 @@ Public Class QtGifHandler
                 Dim fd As New FrameDimension(img1.FrameDimensionsList(0))
                 '获取帧总
                 Dim count As Integer = img1.GetFrameCount(fd)
-                Dim strlj As String = ""
+                Dim framePath As String = ""
                 ' Each frame has its own Try, so a failing frame is logged and the rest continue.
                 ' A frame's path is added only after Save succeeds.
                 For j As Int32 = 0 To count - 1
@@ -106,9 +106,9 @@ Public Class QtGifHandler
                         '抓取当前帧
                         img1.SelectActiveFrame(fd, j)
                         'gif新帧命名为图片路径名+帧数.jpg
-                        strlj = strTempDirPath & j.ToString & ".jpg"
-                        img1.Save(strlj, System.Drawing.Imaging.ImageFormat.Jpeg)
-                        VimagerList.Add(strlj)
+                        framePath = strTempDirPath & j.ToString & ".jpg"
+                        img1.Save(framePath, System.Drawing.Imaging.ImageFormat.Jpeg)
+                        VimagerList.Add(framePath)
                         Dim n As Int32
                         For n = 0 To img1.PropertyIdList.Length - 1
                             Dim led As Int32 = CInt(Fix(img1.PropertyIdList.GetValue(n)))
@@ -366,30 +366,27 @@ Public Class QtGifHandler
         End Try
     End Sub
 
-    Private Shared Sub SetQuality(ByVal v As Object, ByRef bmp As Bitmap)
+    Private Shared Sub SetQuality(ByVal pluginPath As Object, ByRef bmp As Bitmap)
         Try
             ' The assembly named by the PluginPath path is loaded and called by reflection. If that
             ' file is missing, the step is skipped without logging.
-            Dim bSet As Boolean = Not File.Exists(v)
-            If bSet Then Return
-            Dim ct As Assembly = Assembly.LoadFile(v)
-            Dim cmd As Type = ct.GetType("QualityPlugin.Quality")
+            If Not File.Exists(pluginPath) Then Return
+            Dim plugin As Assembly = Assembly.LoadFile(pluginPath)
+            Dim qualityType As Type = plugin.GetType("QualityPlugin.Quality")
             ' The return value is ignored, so the static SetQuality must change the bitmap in
-            ' place. A missing type leaves cmd as Nothing, and the resulting exception is logged
+            ' place. A missing type leaves qualityType as Nothing, and the resulting exception is logged
             ' like a load failure.
-            cmd.InvokeMember("SetQuality", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.InvokeMethod, Nothing, Nothing, New Object() {bmp})
+            qualityType.InvokeMember("SetQuality", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.InvokeMethod, Nothing, Nothing, New Object() {bmp})
         Catch ex As Exception
             Dim etextLog As Exception = ex
-            AppSettings.TextLogSink.WriteLog("加载图片插件错误，" & v, etextLog)
+            AppSettings.TextLogSink.WriteLog("加载图片插件错误，" & pluginPath, etextLog)
         End Try
     End Sub
-    Public Shared Sub WatermarkHandle(ByRef VImagePath As System.Drawing.Image)
+    Public Shared Sub WatermarkHandle(ByRef VImage As System.Drawing.Image)
         Do While True
             ' Nothing is drawn when the feature is disabled or the ImagePath file is missing.
-            Dim bSet As Boolean = Not AppSettings.WatermarkConfig.IsWatermarkEnabled
-            If bSet Then Return
-            Dim cSet As Boolean = Not File.Exists(AppSettings.WatermarkConfig.ImagePath)
-            If cSet Then Return
+            If Not AppSettings.WatermarkConfig.IsWatermarkEnabled Then Return
+            If Not File.Exists(AppSettings.WatermarkConfig.ImagePath) Then Return
             Try
                 Dim img As Image = Image.FromFile(AppSettings.WatermarkConfig.ImagePath)
                 ' Any Position other than the five listed values leaves the mark at (10,10).
@@ -404,16 +401,16 @@ Public Class QtGifHandler
                         ' Corner positions keep a 2-pixel margin, so a 100-wide mark on a 640-wide
                         ' frame lands at x = 538. A mark larger than the frame gives a negative
                         ' offset.
-                        x = VImagePath.Width - img.Width - 2
+                        x = VImage.Width - img.Width - 2
                         y = 2
                         Exit Select
                     Case "左下"
-                        y = VImagePath.Height - img.Height - 2
+                        y = VImage.Height - img.Height - 2
                         x = 2
                         Exit Select
                     Case "右下"
-                        y = VImagePath.Height - img.Height - 2
-                        x = VImagePath.Width - img.Width - 2
+                        y = VImage.Height - img.Height - 2
+                        x = VImage.Width - img.Width - 2
                         Exit Select
                     Case "自定义"
                         ' Custom placement takes y from Y and x from X.
@@ -424,13 +421,13 @@ Public Class QtGifHandler
                 End Select
                 ' This draws onto the caller's image in place. Graphics.FromImage throws for
                 ' indexed pixel formats, and that exception is caught and logged.
-                Using g As Graphics = Graphics.FromImage(VImagePath)
+                Using g As Graphics = Graphics.FromImage(VImage)
                     g.DrawImage(img, New Rectangle(x, y, img.Width, img.Height))
                 End Using
                 img.Dispose()
 
-            Catch expreCustomDic As Exception
-                Dim etextLog As Exception = expreCustomDic
+            Catch ex As Exception
+                Dim etextLog As Exception = ex
                 AppSettings.TextLogSink.WriteLog("绘制水印image错误。", etextLog)
             End Try
             Exit Do
@@ -550,29 +547,29 @@ Public Class QtGifHandler
     ''' <param name="VQt"></param>
     ''' <returns></returns>
     Public Shared Function VaryQualityLevel(ByVal VImagePath As String, ByVal VQt As Integer) As Image
-        Dim jgeg As ImageCodecInfo
-        Dim jegcd As Encoder
-        Dim jgep As EncoderParameters
-        Dim jegp As EncoderParameter
+        Dim jpegCodec As ImageCodecInfo
+        Dim qualityEncoder As Encoder
+        Dim encoderParams As EncoderParameters
+        Dim qualityParam As EncoderParameter
         Dim img As Image
 
         ' 图片转换类  
-        jgeg = GetEncoder(ImageFormat.Jpeg)
+        jpegCodec = GetEncoder(ImageFormat.Jpeg)
 
         ' 默认的品质水平（0~100）  
-        jegcd = System.Drawing.Imaging.Encoder.Quality
+        qualityEncoder = System.Drawing.Imaging.Encoder.Quality
 
         ' 设置编码参数  
-        jgep = New EncoderParameters(1)
-        jegp = New EncoderParameter(jegcd, VQt)
+        encoderParams = New EncoderParameters(1)
+        qualityParam = New EncoderParameter(qualityEncoder, VQt)
 
-        jgep.Param(0) = jegp
+        encoderParams.Param(0) = qualityParam
 
         img = Image.FromFile(VImagePath)
         Using img
             ' 保存到 MemoryStream  
             Using stream As New MemoryStream
-                img.Save(stream, jgeg, jgep)
+                img.Save(stream, jpegCodec, encoderParams)
                 Using fromStream = Image.FromStream(stream)
                     ' Copying into a new Bitmap detaches the result from the stream and the source
                     ' file, both of which are disposed on return. The JPEG re-encode at quality

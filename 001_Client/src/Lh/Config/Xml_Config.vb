@@ -8,8 +8,7 @@ Public Class Xml_Config
     Public Sub New(Optional ByVal xmlfilename As String = "")
 
         XmlPath = ""
-        Dim IFxmlexists As Boolean = String.IsNullOrWhiteSpace(xmlfilename)
-        If IFxmlexists Then
+        If String.IsNullOrWhiteSpace(xmlfilename) Then
             XmlPath = Application.StartupPath & "\Config.xml"
         Else
             XmlPath = xmlfilename
@@ -18,8 +17,7 @@ Public Class Xml_Config
 
         ' A missing file starts as a document holding only the XML declaration; an existing file
         ' is loaded as is.
-        Dim IClore As Boolean = File.Exists(XmlPath)
-        If IClore = False Then
+        If File.Exists(XmlPath) = False Then
 
             Dim xmlpropfile As XmlDeclaration = _Xml.CreateXmlDeclaration("1.0", "utf-8", Nothing)
             _Xml.AppendChild(xmlpropfile)

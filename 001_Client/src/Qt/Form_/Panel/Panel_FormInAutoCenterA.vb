@@ -5,21 +5,21 @@ Namespace Qt.Form_.Panel
     ''' 父窗体调节大小时， 子窗体自动保持在父窗口的中央
     ''' </summary>
     Public Class Panel_FormInAutoCenterA
-        Dim ParentForm As Form, Sondow As Control
+        Dim ParentForm As Form, Ctrl As Control
 
 
-        Public Shared Sub Create(ByVal ParentForm As Form, ByVal Panel As Control, ByRef VTager As Control)
+        Public Shared Sub Create(ByVal ParentForm As Form, ByVal Panel As Control, ByRef VTarget As Control)
             ' The instance needs no variable, because the Resize handler on ParentForm keeps a
             ' reference to it.
-            Dim Path As New Panel_FormInAutoCenterA(ParentForm, Panel, VTager)
+            Dim PanelAutoCenter As New Panel_FormInAutoCenterA(ParentForm, Panel, VTarget)
         End Sub
 
 
-        Public Sub New(ByVal ParentForm As Form, ByVal Panel As Control, ByRef VTager As Control)
+        Public Sub New(ByVal ParentForm As Form, ByVal Panel As Control, ByRef VTarget As Control)
             Me.ParentForm = ParentForm
-            Me.Sondow = Panel
+            Me.Ctrl = Panel
 
-            Me.VTager = VTager
+            Me.VTarget = VTarget
             AddHandler ParentForm.Resize, AddressOf Me.Resize
             ' Places the panel once right away, so it does not wait for the first resize.
             Me.Resize(ParentForm, New EventArgs)
@@ -27,24 +27,24 @@ Namespace Qt.Form_.Panel
         End Sub
 
 
-        Private VTager As Control
+        Private VTarget As Control
 
-        Private Sub Resize(c As Object, e As EventArgs)
+        Private Sub Resize(sender As Object, e As EventArgs)
 
-            Dim aSize As Size = VTager.Size
-            Dim e22 As Double = Int(aSize.Width / 2)
+            Dim aSize As Size = VTarget.Size
+            Dim x As Double = Int(aSize.Width / 2)
 
-            aSize = Sondow.Size
+            aSize = Ctrl.Size
             ' Example: host width 801 and panel width 300 give Int(400.5)=400, minus 150, so
             ' x=250. The final y is then moved 20 pixels up.
-            Dim asx As Integer = CInt(e22 - Int(aSize.Width / 2))
+            Dim x1 As Integer = CInt(x - Int(aSize.Width / 2))
 
-            aSize = VTager.Size
-            Dim e2 As Double = Int(aSize.Height / 2)
+            aSize = VTarget.Size
+            Dim y As Double = Int(aSize.Height / 2)
 
-            aSize = Sondow.Size
-            Dim asy As Integer = CInt(e2 - Int(aSize.Height / 2))
-            Sondow.Location = New Point(asx, asy - 20)
+            aSize = Ctrl.Size
+            Dim y1 As Integer = CInt(y - Int(aSize.Height / 2))
+            Ctrl.Location = New Point(x1, y1 - 20)
 
         End Sub
 
