@@ -16,7 +16,7 @@ Partial Public Class Form1
 
         ' Uses And, not AndAlso, so both spin texts are always read; the run is refused only when
         ' both match the same value.
-        If CompareStrings(GetSpinEditText(GetTextBox1(Me)), ResolveObject(8124), False) = 0 And CompareStrings(GetSpinEditText(GetTextBox2(Me)), ResolveObject(8124), False) = 0 Then
+        If GetSpinEditText(GetTextBox1(Me)) = ResolveObject(8124) And GetSpinEditText(GetTextBox2(Me)) = ResolveObject(8124) Then
             ShowMessageBox(ResolveObject(8132), MsgBoxStyle.OkOnly, "")
             Return
         End If
@@ -60,7 +60,7 @@ Partial Public Class Form1
         ' The button tag works as a toggle. With tag 8292 the jobs are queued below. Any other tag
         ' stops the run: processes are killed, the idle state is restored, and the method returns
         ' without queueing.
-        If ConditionalCompareEqual(GetControlTag(GetFirstButton(Me)), ResolveObject(8292), False) Then
+        If GetControlTag(GetFirstButton(Me)) = ResolveObject(8292) Then
             _isCancelled = True
             SetButtonText(GetFirstButton(Me), ResolveObject(8300))
             SetControlTag(GetFirstButton(Me), ResolveObject(8300))
@@ -105,13 +105,13 @@ Partial Public Class Form1
                 End If
 
                 ' Rows in these states, or whose state contains 8006, are skipped and not counted.
-                If CompareStrings(GetVideoState(.VideoFileInfo), ResolveObject(8040), False) = 0 Then
+                If GetVideoState(.VideoFileInfo) = ResolveObject(8040) Then
                     Continue For
                 End If
-                If CompareStrings(GetVideoState(.VideoFileInfo), ResolveObject(8052), False) = 0 Then
+                If GetVideoState(.VideoFileInfo) = ResolveObject(8052) Then
                     Continue For
                 End If
-                If CompareStrings(GetVideoState(.VideoFileInfo), ResolveObject(8064), False) = 0 Then
+                If GetVideoState(.VideoFileInfo) = ResolveObject(8064) Then
                     Continue For
                 End If
                 If IndexOfText(GetVideoState(.VideoFileInfo), ResolveObject(8006)) > -1 Then

@@ -10,9 +10,8 @@ Partial Public Class Form1
     Private VideoList As List(Of VideoInfo)
 
     Private Sub OnFormLoad(c As Object, e As EventArgs)
-        ' Fix truncates toward zero before the compare, so a reported 60.9 becomes 60 and is
-        ' blocked. Only values of 61 or more pass.
-        Dim isOldWindows As Boolean = CInt(Fix(GetWindowsVersionInfo())) < 61
+        ' Windows older than 7 (6.1) is refused.
+        Dim isOldWindows As Boolean = GetWindowsVersionInfo() < Qt.Computer.WindowsVersion.WindowsVersionInfo.Win7_WinSer2008R2
         If isOldWindows Then
             ShowMessageBox(ResolveObject(7142), MsgBoxStyle.OkOnly, "")
             ExitApplication()
@@ -61,7 +60,7 @@ Partial Public Class Form1
 
         ' On a match, these calls reuse the first keys and widths of the block above with other
         ' second values.
-        Dim isEmptyText As Boolean = CompareStrings(AppSettings.EmptyText, ResolveObject(52), False) = 0
+        Dim isEmptyText As Boolean = AppSettings.EmptyText = ResolveObject(52)
         If isEmptyText Then
             SetConfigValue(ResolveObject(7216), ResolveObject(7584), 140)
             SetConfigValue(ResolveObject(7248), ResolveObject(7596), 90)
@@ -136,8 +135,7 @@ Partial Public Class Form1
 
             ' The loop does not stop at a match, so every listed entry is compared.
             For Each bdx As String In str
-                Dim d As Boolean = CompareStrings(cd, bdx, False) = 0
-                If d Then
+                If cd = bdx Then
                     SetImage(GetContextImageOptions(r), LoadImageFromFile(ConcatFour(GetStartupPath(), ResolveObject(7956), ReplaceText(cd, ResolveObject(3452), ""), ResolveObject(7994))))
                 End If
             Next

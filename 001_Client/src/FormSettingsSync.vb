@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports System.Threading
-Imports Microsoft.VisualBasic.CompilerServices
 Imports DevExpress.Utils
 Imports DevExpress.Utils.Taskbar
 Imports DevExpress.Utils.Taskbar.Core
@@ -570,12 +569,6 @@ Public Module FormSettingsSync
 
 #Region "Runtime"
 
-    Public Function CompareStrings(a As String, b As String, textCompare As Boolean) As Integer
-        Return Operators.CompareString(a, b, textCompare)
-    End Function
-    Public Function ConditionalCompareEqual(a As Object, b As Object, textCompare As Boolean) As Boolean
-        Return Operators.ConditionalCompareObjectEqual(a, b, textCompare)
-    End Function
     Public Function ConcatTwo(a As String, b As String) As String
         Return String.Concat(a, b)
     End Function

@@ -18,7 +18,7 @@ Partial Public Class ImageColor
         UpdatePreviewImage(Nothing, Nothing)
         ' The switch copies the main tile state. UpdateControlStates then writes it back and sets
         ' the panels and IsColorEnabled to match.
-        If MainForm.TileBarItem.Checked = True Then
+        If Form1.TileBarItem3.Checked = True Then
             ToggleSwitch1.IsOn = True
         Else
             ToggleSwitch1.IsOn = False
@@ -75,14 +75,14 @@ Partial Public Class ImageColor
     ''' </summary>
     Private Sub UpdateControlStates(ByVal sender As Object, ByVal e As EventArgs)
         If ToggleSwitch1.IsOn = True Then
-            MainForm.TileBarItem.Checked = True
-            MainForm.TileBarItem.Elements(1).Text = "On"
+            Form1.TileBarItem3.Checked = True
+            Form1.TileBarItem3.Elements(1).Text = "On"
             PanelControl2.Enabled = True
             PanelControl3.Enabled = True
             AppSettings.ColorConfig.IsColorEnabled = True
         Else
-            MainForm.TileBarItem.Checked = False
-            MainForm.TileBarItem.Elements(1).Text = "Off"
+            Form1.TileBarItem3.Checked = False
+            Form1.TileBarItem3.Elements(1).Text = "Off"
             PanelControl2.Enabled = False
             PanelControl3.Enabled = False
             AppSettings.ColorConfig.IsColorEnabled = False
@@ -221,17 +221,6 @@ Partial Public Class ImageColor
     ''' </summary>
     Private Image_Source As Image
     Private _refreshWait As Integer
-
-    ''' <summary>
-    ''' MainForm.TileBarItem is the colour tile on the main window.
-    ''' </summary>
-    Private NotInheritable Class MainForm
-        Public Shared ReadOnly Property TileBarItem As DevExpress.XtraBars.Navigation.TileBarItem
-            Get
-                Return Form1.TileBarItem3
-            End Get
-        End Property
-    End Class
 
     ''' <summary>
     ''' Shows the unedited picture, and renders it when CheckButton1 (live preview) is down.
