@@ -3,7 +3,6 @@ Imports DevExpress.XtraBars
 Imports DevExpress.LookAndFeel
 Imports DevExpress.XtraGrid.Views.Grid
 Imports Client.Lh.Config
-Imports FormSettingsSync
 
 Partial Public Class Form1
     Inherits DevExpress.XtraEditors.XtraForm

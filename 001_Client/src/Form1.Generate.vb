@@ -1,6 +1,5 @@
 Imports System.Threading
 Imports DevExpress.Utils.Taskbar.Core
-Imports FormSettingsSync
 
 Partial Public Class Form1
     Inherits DevExpress.XtraEditors.XtraForm

@@ -4,7 +4,6 @@ Imports DevExpress.Utils
 Imports Client.Qt.Config
 Imports AnimatedGif
 Imports Client.DirectoryFileAssist
-Imports FormSettingsSync
 
 Partial Public Class Form1
     Inherits DevExpress.XtraEditors.XtraForm

@@ -1,7 +1,6 @@
 Imports DevExpress.Utils
 Imports DevExpress.XtraEditors.Controls
 Imports DevExpress.XtraEditors.Repository
-Imports FormSettingsSync
 
 Partial Public Class Form1
     Inherits DevExpress.XtraEditors.XtraForm

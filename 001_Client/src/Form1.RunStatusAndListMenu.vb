@@ -1,12 +1,10 @@
 Imports Client.Qt.Config
 Imports DevExpress.Utils.Taskbar.Core
-Imports QtGifCustom
 Imports DevExpress.Utils.Menu
 Imports DevExpress.XtraBars
 Imports DevExpress.Utils
 Imports DevExpress.XtraGrid
 Imports DevExpress.XtraGrid.Views.Base
-Imports FormSettingsSync
 
 Partial Public Class Form1
     Inherits DevExpress.XtraEditors.XtraForm

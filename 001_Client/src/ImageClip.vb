@@ -1,5 +1,4 @@
 Imports DevExpress.XtraEditors
-Imports FormSettingsSync
 
 Public Class ImageClip
     Private BoundsChanged As Boolean = False

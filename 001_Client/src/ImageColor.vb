@@ -2,7 +2,6 @@ Imports System.IO
 Imports DevExpress.XtraBars
 Imports System.Reflection
 Imports System.Threading
-Imports FormSettingsSync
 
 Partial Public Class ImageColor
     Inherits DevExpress.XtraEditors.XtraForm

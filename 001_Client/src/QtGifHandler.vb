@@ -1,7 +1,6 @@
 Imports System.Drawing.Imaging
 Imports System.IO
 Imports System.Reflection
-Imports FormSettingsSync
 
 Public Class QtGifHandler
     ''' <summary>
