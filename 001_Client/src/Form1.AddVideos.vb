@@ -9,10 +9,10 @@ Partial Public Class Form1
 
     Private Sub AddVideos(mode As DisplayMode, filePaths() As String, Optional folderPath As String = "")
         _currentState = mode
-        ' Clears the stop flag for the new run. Every loop and queued item checks _isDirty and
+        ' Clears the stop flag for the new run. Every loop and queued item checks _loadStopped and
         ' returns early once it is set.
-        _isDirty = False
-        _pageIndex = 0
+        _loadStopped = False
+        _loadedCount = 0
         AddVideoCount = 0
 
         Select Case mode
@@ -41,7 +41,7 @@ Partial Public Class Form1
                 AddVideoCount = CType(videoFiles.LongCount, ULong)
 
                 For i = 0 To GetListCount(videoFiles) - 1
-                    If _isDirty Then
+                    If _loadStopped Then
                         Return
                     End If
                     QueueWorkItem(New WaitCallback(AddressOf ReadListedFileCallback), videoFiles(i))
@@ -53,7 +53,7 @@ Partial Public Class Form1
 
                 Dim videoFiles As New List(Of String)
                 For i = 0 To filePaths.Count - 1
-                    If _isDirty Then
+                    If _loadStopped Then
                         Return
                     End If
                     If MatchesRegexPattern(GetFileExtension(filePaths(i)), ResolveObject(9312), (RegexOptions.IgnoreCase Or RegexOptions.RightToLeft)) = False Then
@@ -68,7 +68,7 @@ Partial Public Class Form1
                 AddVideoCount = CType(videoFiles.LongCount, ULong)
 
                 For i = 0 To GetListCount(videoFiles) - 1
-                    If _isDirty Then
+                    If _loadStopped Then
                         Return
                     End If
                     QueueWorkItem(New WaitCallback(AddressOf ReadCheckedFileCallback), videoFiles(i))
@@ -78,7 +78,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub DispatchScan(DirPath As String)
-        If _isDirty Then
+        If _loadStopped Then
             Return
         End If
 
@@ -91,14 +91,14 @@ Partial Public Class Form1
     End Sub
 
     Public Sub ScanFolder(DirPath As String)
-        If _isDirty Then
+        If _loadStopped Then
             Return
         End If
 
         Dim files = CType(ListFilesInFolder(DirPath, ResolveObject(9508), SearchOption.TopDirectoryOnly), String())
 
         For Each file In files
-            If _isDirty Then
+            If _loadStopped Then
                 Return
             End If
             If Not IsVideoFile(file) Then
@@ -124,7 +124,7 @@ Partial Public Class Form1
         Dim folders = CType(ListSubfolders(DirPath, ResolveObject(9508), SearchOption.TopDirectoryOnly), String())
 
         For Each folder In folders
-            If _isDirty Then
+            If _loadStopped Then
                 Return
             End If
             ScanFolder(folder)
@@ -136,7 +136,7 @@ Partial Public Class Form1
     End Function
 
     Private Sub ReadVideoInfo(filePath As String)
-        If _isDirty Then
+        If _loadStopped Then
             Return
         End If
 

@@ -123,7 +123,7 @@ Partial Public Class Form1
 
     Private Sub CancelLoading(c As Object, e As EventArgs)
         OnVideoRead(2, Nothing, Nothing)
-        Me._isDirty = True
+        _loadStopped = True
         PanelControl1.Enabled = True
         PanelControl13.Visible = False
     End Sub

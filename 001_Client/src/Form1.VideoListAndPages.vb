@@ -14,9 +14,9 @@ Partial Public Class Form1
     ''' loading: it binds MP4List to the grid and re-enables the panel.
     ''' </summary>
     Private Sub OnVideoRead(c As Integer, e As VideoInfo, o As String)
-        ' _isDirty is set only when the list is shown and is never cleared here. After the first
+        ' _loadStopped is set only when the list is shown and is never cleared here. After the first
         ' full load, every later call returns at once, whatever c is.
-        If _isDirty Then
+        If _loadStopped Then
             Return
         End If
         Select Case c
@@ -28,13 +28,13 @@ Partial Public Class Form1
                         MP4List.Add(e)
                         SetGridTopRowIndex(GetGridView1(Me), GetRowCount(GetGridView1(Me)) - 1)
                         RefreshGridData2(GetGridView1(Me))
-                        _pageIndex += 1
-                        SetFormText(Me, ConcatStrings(New String() {FormSettingsSync.AppSettings.FirstConfigValue, ResolveObject(8380), _pageIndex.ToString(), ResolveObject(8552), AddVideoCount.ToString()}))
-                        ' Loading counts as finished when _pageIndex reaches AddVideoCount. For
+                        _loadedCount += 1
+                        SetFormText(Me, ConcatStrings(New String() {FormSettingsSync.AppSettings.FirstConfigValue, ResolveObject(8380), _loadedCount.ToString(), ResolveObject(8552), AddVideoCount.ToString()}))
+                        ' Loading counts as finished when _loadedCount reaches AddVideoCount. For
                         ' example, with AddVideoCount = 5, the fifth add restores the plain title
                         ' and re-enables the panel. If AddVideoCount is 0, the first add already
                         ' counts as finished.
-                        If _pageIndex >= AddVideoCount Then
+                        If _loadedCount >= AddVideoCount Then
                             SetFormText(Me, FormSettingsSync.AppSettings.FirstConfigValue)
                             SetControlEnabled(GetPanelControl1(Me), True)
                             If GetRowCount(GetGridView1(Me)) > 10000 Then
@@ -43,35 +43,35 @@ Partial Public Class Form1
                         End If
                         ReportVideoCount()
                     Case DisplayMode.FolderCheck
-                        _pageIndex += 1
+                        _loadedCount += 1
                         MP4List.Add(e)
-                        SetProgressCaption(GetProgressPanel1(Me), ConcatThree(_pageIndex.ToString(), ResolveObject(8552), AddVideoCount.ToString()))
+                        SetProgressCaption(GetProgressPanel1(Me), ConcatThree(_loadedCount.ToString(), ResolveObject(8552), AddVideoCount.ToString()))
                         SetProgressDescription(GetProgressPanel1(Me), GetDirectoryName(GetVideoFilePath(e)))
-                        If _pageIndex >= AddVideoCount Then
+                        If _loadedCount >= AddVideoCount Then
                             ' This jumps into the Case 2 block. In FolderCheck, FileCheck and FolderList mode,
                             ' the grid is bound only once, after the last expected video arrives.
                             GoTo ShowList
                         End If
                     Case DisplayMode.FileCheck
-                        _pageIndex += 1
+                        _loadedCount += 1
                         MP4List.Add(e)
-                        SetProgressCaption(GetProgressPanel1(Me), ConcatTwo(_pageIndex.ToString(), ResolveObject(8546)))
+                        SetProgressCaption(GetProgressPanel1(Me), ConcatTwo(_loadedCount.ToString(), ResolveObject(8546)))
                         SetProgressDescription(GetProgressPanel1(Me), GetFileNameWithoutExtension(GetVideoFilePath(e)))
-                        If _pageIndex >= AddVideoCount Then
+                        If _loadedCount >= AddVideoCount Then
                             GoTo ShowList
                         End If
                     Case DisplayMode.FolderList
-                        _pageIndex += 1
+                        _loadedCount += 1
                         MP4List.Add(e)
-                        SetProgressCaption(GetProgressPanel1(Me), ConcatTwo(_pageIndex.ToString(), ResolveObject(8546)))
+                        SetProgressCaption(GetProgressPanel1(Me), ConcatTwo(_loadedCount.ToString(), ResolveObject(8546)))
                         SetProgressDescription(GetProgressPanel1(Me), GetFileNameWithoutExtension(GetVideoFilePath(e)))
-                        If _pageIndex >= AddVideoCount Then
+                        If _loadedCount >= AddVideoCount Then
                             GoTo ShowList
                         End If
                 End Select
             Case 2
 ShowList:
-                _isDirty = True
+                _loadStopped = True
                 SetControlVisible(GetPanelControl13(Me), False)
                 RefreshGridData(GetGridControl1(Me))
                 SetGridDataSource(GetGridControl1(Me), MP4List)

@@ -27,7 +27,7 @@ Partial Public Class Form1
     ''' be assigned before other threads can reach it.
     ''' </summary>
     Private _syncRoot As Object
-    Private _isDirty As Boolean
+    Private _loadStopped As Boolean
 
     ''' <summary>
     ''' ULong cannot go below zero, so with default overflow checking, subtracting past zero throws
@@ -58,7 +58,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Dim at class level is Private, the same as the fields above.
     ''' </summary>
-    Dim _pageIndex As Integer
+    Dim _loadedCount As Integer
 
 #End Region
 
