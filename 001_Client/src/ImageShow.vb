@@ -191,7 +191,7 @@ Public Class ImageShow
     Private Sub SimpleButton7_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SimpleButton7.Click
         ' The animation is built from the whole list, not just the current page, and then the form
         ' closes.
-        LookGif.GeneragertPer(VImageList, CStr(FormSettingsSync.AppSettings.FirstConfigValue), 100)
+        LookGif.ShowCombinedGif(VImageList, FormSettingsSync.AppSettings.FirstConfigValue, 100)
         System.GC.Collect()
         Me.Close()
     End Sub

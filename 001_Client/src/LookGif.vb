@@ -7,7 +7,7 @@ Public Class LookGif
     ''' that plays VDelay milliseconds a frame (frames take the first frame's size), and shows it in
     ''' a window titled VTitle. Returns the GIF's path, or "" when no frame could be read.
     ''' </summary>
-    Public Shared Function GeneragertPer(ByVal VGifList As List(Of String), ByVal VTitle As String, ByVal VDelay As Integer) As String
+    Public Shared Function ShowCombinedGif(ByVal VGifList As List(Of String), ByVal VTitle As String, ByVal VDelay As Integer) As String
         Dim VSavePath As String = IO.Path.Combine(IO.Path.GetTempPath(), "LookGif" & Now.ToString("yyyyMMddHHmmssfff") & ".gif")
         Dim VCount As Integer = 0
         Using AnimatedGifCreator = AnimatedGif.AnimatedGif.Create(VSavePath, VDelay, 0)

@@ -65,7 +65,7 @@ Public Class ListTests
 
     <Fact>
     Public Sub Start_TrialMode_TitleTileAndGridSetUp()
-        Assert.False(CInt(GetWindowsVersionInfo()) < 61)
+        Assert.False(GetWindowsVersionInfo() < Qt.Computer.WindowsVersion.WindowsVersionInfo.Win7_WinSer2008R2)
         Assert.Equal(0, FormSettingsSync.AppSettings.Zero)
         Assert.True(FormSettingsSync.AppSettings.DefaultLimit < 50000)
         Assert.Equal(ResolveObject(6872) & FormSettingsSync.AppSettings.ThirdConfigValue & ResolveObject(7204), F.Text)
