@@ -24,7 +24,7 @@ Public Class DialogTests
     End Function
 
     <Fact>
-    Public Sub ImageColorPreviewsEffectAndPluginAndWritesFeatureConfig()
+    Public Sub ImageColorPreviewsEffectAndPluginAndWritesColorConfig()
         Dim dll = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Client.ImageColor).Assembly.Location), "Plugins", "ImageDll.dll")
         Using f As New Client.ImageColor()
             f.Show()

@@ -142,8 +142,8 @@ Public Class ViewerTests
 
     <Fact>
     Public Sub ImageClip_WritesMarginsToTheCropSettingsThePipelineUses()
-        Dim retry = Global.Client.FormSettingsSync.AppSettings.CropConfig
-        retry.Left = 0
+        Dim crop = Global.Client.FormSettingsSync.AppSettings.CropConfig
+        crop.Left = 0
         Using c As New Client.ImageClip()
             c.Show()
             c.ToggleSwitch1.IsOn = True
@@ -155,8 +155,8 @@ Public Class ViewerTests
             Assert.Equal("On", Client.My.MyProject.Forms.Form1.TileBarItem2.Elements(1).Text)
             c.Close()
         End Using
-        Assert.True(retry.IsCropEnabled)
-        Assert.Equal({20, 30, 10, 40}, {retry.Left, retry.Right, retry.Top, retry.Bottom})
+        Assert.True(crop.IsCropEnabled)
+        Assert.Equal({20, 30, 10, 40}, {crop.Left, crop.Right, crop.Top, crop.Bottom})
         Dim img As Image = New Bitmap(640, 480)
         Client.QtGifHandler.ClipHandle(img)
         Assert.Equal(New Size(590, 430), img.Size)
