@@ -12,13 +12,13 @@ namespace UpdateFile.Qt.Serialization
     public class Serialization
     {
         //序列化对象为String
-        public static string JsionSerialization(object VObject)
+        public static string JsonSerialization(object VObject)
         {
-            DataContractJsonSerializer VJsion;
+            DataContractJsonSerializer VJson;
             MemoryStream VMStream;
-            VJsion = new DataContractJsonSerializer(VObject.GetType());
+            VJson = new DataContractJsonSerializer(VObject.GetType());
             VMStream = new MemoryStream();
-            VJsion.WriteObject(VMStream, VObject);
+            VJson.WriteObject(VMStream, VObject);
             VMStream.Position = 0;
             byte[] VBytes = new byte[VMStream.Length];
             VMStream.Read(VBytes, 0, VBytes.Length);
@@ -27,18 +27,18 @@ namespace UpdateFile.Qt.Serialization
             return Encoding.UTF8.GetString(VBytes);
         }
         //反序列化对象
-        public static object JsionDeSerialization(string Context, Type VObject)
+        public static object JsonDeSerialization(string Context, Type VObject)
         {
             object VBack;
-            DataContractJsonSerializer VJsion;
+            DataContractJsonSerializer VJson;
             MemoryStream VMStream;
             byte[] VBytes;
-            VJsion = new DataContractJsonSerializer(VObject);
+            VJson = new DataContractJsonSerializer(VObject);
             VMStream = new MemoryStream();
             VBytes = Encoding.UTF8.GetBytes(Context);
             VMStream.Write(VBytes, 0, VBytes.Length);
             VMStream.Position = 0;
-            VBack = VJsion.ReadObject(VMStream);
+            VBack = VJson.ReadObject(VMStream);
             VMStream.Close();
 
             return VBack;
