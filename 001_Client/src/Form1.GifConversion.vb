@@ -83,7 +83,7 @@ Partial Public Class Form1
             Me.Invoke(ThreadReturnInfo, New Object() {2, ResolveObject(8404), VideoHandeInfo.GridViewRowIndex})
 
             Dim videoImgList As New List(Of String)
-            QtGifHandler.FfmpedGetImage(videoImgList, VideoHandeInfo)
+            QtGifHandler.FfmpegGetImage(videoImgList, VideoHandeInfo)
 
             ' Stopping after capture still removes the captured frames.
             If False = _isCancelled Then

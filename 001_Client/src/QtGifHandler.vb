@@ -170,11 +170,11 @@ Public Class QtGifHandler
         End Try
     End Sub
     ''' <summary>
-    ''' 使用ffmped获取视频图片
+    ''' 使用ffmpeg获取视频图片
     ''' </summary>
     ''' <param name="VimagerList"></param>
     ''' <param name="VInfo"></param>
-    Public Shared Sub FfmpedGetImage(ByRef VimagerList As List(Of String), ByRef VInfo As Form1.VVideoHandeInfo)
+    Public Shared Sub FfmpegGetImage(ByRef VimagerList As List(Of String), ByRef VInfo As Form1.VVideoHandeInfo)
         '启动后台程序转换
         Try
             Dim imgSavedir As String = My.Computer.FileSystem.GetTempFileName().ToString
