@@ -19,12 +19,12 @@ Partial Public Class Form1
             Case DisplayMode.FolderCheck
                 SetControlVisible(GetPanelControl13(Me), True)
                 ProcessPendingEvents()
-                QueueWorkItem(New WaitCallback(AddressOf ScanFolderTreeCallback), folderPath)
+                QueueWorkItem(New WaitCallback(AddressOf ScanFolderCallback), folderPath)
 
             Case DisplayMode.FolderList
                 SetControlVisible(GetPanelControl13(Me), True)
                 ProcessPendingEvents()
-                QueueWorkItem(New WaitCallback(AddressOf ScanSingleFolderCallback), folderPath)
+                QueueWorkItem(New WaitCallback(AddressOf ScanFolderCallback), folderPath)
 
             Case DisplayMode.FileList
                 Dim videoFiles = New List(Of String)
@@ -44,7 +44,7 @@ Partial Public Class Form1
                     If _loadStopped Then
                         Return
                     End If
-                    QueueWorkItem(New WaitCallback(AddressOf ReadListedFileCallback), videoFiles(i))
+                    QueueWorkItem(New WaitCallback(AddressOf ReadVideoInfoCallback), videoFiles(i))
                 Next
 
             Case DisplayMode.FileCheck
@@ -71,7 +71,7 @@ Partial Public Class Form1
                     If _loadStopped Then
                         Return
                     End If
-                    QueueWorkItem(New WaitCallback(AddressOf ReadCheckedFileCallback), videoFiles(i))
+                    QueueWorkItem(New WaitCallback(AddressOf ReadVideoInfoCallback), videoFiles(i))
                     ProcessPendingEvents()
                 Next
         End Select
@@ -112,7 +112,7 @@ Partial Public Class Form1
                     AddVideoCount += 1
                 End SyncLock
             End If
-            QueueWorkItem(New WaitCallback(AddressOf ReadScannedFileCallback), file)
+            QueueWorkItem(New WaitCallback(AddressOf ReadVideoInfoCallback), file)
         Next
 
         ' FolderList stops at the top folder. Only FolderCheck goes on into each subfolder, depth

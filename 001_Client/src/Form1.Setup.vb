@@ -96,23 +96,11 @@ Partial Public Class Form1
         ConvertVideoToGif(DirectCast(o, VVideoHandeInfo))
     End Sub
 
-    Private Sub ScanFolderTreeCallback(o As Object)
+    Private Sub ScanFolderCallback(o As Object)
         DispatchScan(CStr(o))
     End Sub
 
-    Private Sub ScanSingleFolderCallback(o As Object)
-        DispatchScan(CStr(o))
-    End Sub
-
-    Private Sub ReadListedFileCallback(o As Object)
-        ReadVideoInfo(CStr(o))
-    End Sub
-
-    Private Sub ReadCheckedFileCallback(o As Object)
-        ReadVideoInfo(CStr(o))
-    End Sub
-
-    Private Sub ReadScannedFileCallback(o As Object)
+    Private Sub ReadVideoInfoCallback(o As Object)
         ReadVideoInfo(CStr(o))
     End Sub
 
