@@ -95,6 +95,22 @@ Public Class ListTests
         Assert.Equal(FormSettingsSync.AppSettings.FirstConfigValue, F.Text)
     End Sub
 
+    ' The start button caps the thread pool at five workers (Form1.Generate); each file is read on a pool
+    ' thread, so adding more files than that after a run must still fill every row.
+    <Fact>
+    Public Sub AddVideos_FillsEveryRowWithThePoolCappedAsAfterARun()
+        Dim workers, ports As Integer
+        Threading.ThreadPool.GetMaxThreads(workers, ports)
+        Assert.True(FormSettingsSync.SetMaxThreads(5, 10))
+        Try
+            AddFiles(Form1.DisplayMode.FileList, Enumerable.Range(0, 7).Select(Function(i) MakeVideo("v" & i)).ToArray())
+            Assert.Equal(7, Rows.Count)
+            Assert.All(Rows, Sub(r) Assert.Equal(ResolveObject(8028), r.State))
+        Finally
+            Threading.ThreadPool.SetMaxThreads(workers, ports)
+        End Try
+    End Sub
+
     ' The add-files dialog's filter is the stand-in text of the hidden ResolveObject(9028), no valid filter, so
     ' the add fails before the dialog shows: a message box tells it and the list panel stays usable.
     <Fact>
